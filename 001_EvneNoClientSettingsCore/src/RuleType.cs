@@ -1,0 +1,8 @@
+namespace EvneNo.ClientSettings.Core
+{
+    public enum RuleType
+    {
+        Allow,
+        Deny
+    }
+}

@@ -1,0 +1,31 @@
+namespace EvneNo.Console.Processing.Filtering
+{
+	using System;
+
+	using EvneNo.Server.Data.SqlBuilder;
+	using EvneNo.Server.Lib;
+
+
+	public interface IFilterCondition
+	{
+		bool					HasValue { get; }
+
+		FilterItem				Item { get; set; }
+
+		int						Id { get; }
+
+		int						GetValidId ();
+
+		ISqlWhereClause			GetSql (string columnDefinition);
+
+		IFilterCondition		Clone ();
+	}
+
+
+	public enum DateFilterType
+	{
+		Nothing,
+		Date,
+		Integer
+	}
+}

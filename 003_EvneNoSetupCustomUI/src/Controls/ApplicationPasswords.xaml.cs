@@ -1,0 +1,66 @@
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Input;
+
+namespace EvneNo.Setup.CustomUI.Controls
+{
+    public partial class ApplicationPasswords : UserControl
+    {
+        public ApplicationPasswords()
+        {
+            InitializeComponent();
+        }
+
+        public void SetupPasswords()
+        {
+        }
+
+        private void passwordBox1_KeyUp(object sender, KeyEventArgs e)
+        {
+            if (string.IsNullOrEmpty(passwordBox2.Password))
+            {
+                return;
+            }
+
+            checkPassword1();
+        }
+
+        private void passwordBox2_KeyUp(object sender, KeyEventArgs e)
+        {
+            checkPassword1();
+        }
+
+        private void checkPassword1()
+        {
+            ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay = passwordBox1.Password == passwordBox2.Password &&
+                !string.IsNullOrEmpty(passwordBox1.Password);
+
+            ((SessionViewModel)this.DataContext).PasswordsOkay = ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay &&
+                ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay;
+        }
+
+        private void checkPassword3()
+        {
+            ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay = passwordBox3.Password == passwordBox4.Password &&
+                !string.IsNullOrEmpty(passwordBox3.Password);
+
+            ((SessionViewModel)this.DataContext).PasswordsOkay = ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay &&
+                ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay;
+        }
+
+        private void passwordBox3_KeyUp(object sender, KeyEventArgs e)
+        {
+            if (string.IsNullOrEmpty(passwordBox4.Password))
+            {
+                return;
+            }
+
+            checkPassword3();
+        }
+
+        private void passwordBox4_KeyUp(object sender, KeyEventArgs e)
+        {
+            checkPassword3();
+        }
+    }
+}

@@ -1,0 +1,3 @@
+Partial Public Class ScheduleMonthsWindow
+	Inherits System.Web.UI.UserControl
+End Class

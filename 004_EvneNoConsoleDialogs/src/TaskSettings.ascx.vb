@@ -1,0 +1,3 @@
+Partial Public Class TaskSettings
+	Inherits System.Web.UI.UserControl
+End Class

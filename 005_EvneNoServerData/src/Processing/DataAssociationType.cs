@@ -1,0 +1,8 @@
+namespace EvneNo.Server.Data.Processing
+{
+	public enum DataAssociationType
+	{
+		Endpoint = 0,
+		Tag = 1,
+	}
+}

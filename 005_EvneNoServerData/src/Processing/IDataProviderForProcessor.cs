@@ -1,0 +1,7 @@
+namespace EvneNo.Server.Data.Processing
+{
+	public interface IDataProviderForProcessor
+	{
+		object this[string name] { get; set; }
+	}
+}

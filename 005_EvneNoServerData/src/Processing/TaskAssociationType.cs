@@ -1,0 +1,8 @@
+namespace EvneNo.Server.Data.Processing
+{
+	public enum TaskAssociationType
+	{
+		Regular = 0,
+		PrivatePolicy = 1
+	}
+}

@@ -1,0 +1,7 @@
+namespace EvneNo.Server.Data.ServiceJobs
+{
+    public interface IServiceJob
+    {
+        void Process(IServiceProcessor processor);    
+    }
+}

@@ -1,0 +1,7 @@
+namespace EvneNo.Server.Data.ServiceJobs
+{
+    public interface IServiceProcessor
+    {
+        bool IsStop { get; } 
+    }
+}

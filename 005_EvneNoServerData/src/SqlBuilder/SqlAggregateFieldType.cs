@@ -1,0 +1,9 @@
+namespace EvneNo.Server.Data.SqlBuilder
+{
+    public enum SqlAggregateFieldType
+    {
+        Count,
+        Sum,
+        Max,
+    }
+}

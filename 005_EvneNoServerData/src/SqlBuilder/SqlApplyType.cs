@@ -1,0 +1,8 @@
+namespace EvneNo.Server.Data.SqlBuilder
+{
+    public enum SqlApplyType
+    {
+        Cross,
+        Outer,
+    }
+}

@@ -1,0 +1,11 @@
+using System;
+
+namespace EvneNo.Server.Data.SqlBuilder
+{
+    public enum ValueMode
+    {
+        Raw,
+        String,
+        UnicodeString,
+    }
+}

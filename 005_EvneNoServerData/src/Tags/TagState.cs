@@ -1,0 +1,16 @@
+namespace EvneNo.Server.Data.Tags
+{
+    public enum TagState
+    {
+        None,
+        Modified,
+    }
+
+    public enum TagType
+    {
+        Simple,
+        IPRange,
+        LdapQuery,
+        Auto,
+    }
+}

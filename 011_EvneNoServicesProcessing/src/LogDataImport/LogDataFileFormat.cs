@@ -1,0 +1,31 @@
+using System.Runtime.Serialization;
+using EvneNo.Server.Data;
+using EvneNo.Server.Data.Account;
+using EvneNo.Server.Data.ApplicationBuilder;
+using EvneNo.Server.Data.Common;
+using EvneNo.Server.Data.SqlBuilder;
+
+namespace EvneNo.Services.Processing.LogDataImport
+{
+    #region LogDataFileFormat
+
+    [DataContract(Namespace = "http://www.evneno.com/Services/Import")]
+    public enum LogDataFileFormat
+    {
+        [EnumMember]
+        Database,
+
+        [EnumMember]
+        Comma,
+
+        [EnumMember]
+        Tab,
+
+        [EnumMember]
+        Fixed,
+
+        [EnumMember]
+        MultiTab
+    }
+    #endregion
+}

@@ -1,0 +1,9 @@
+namespace EvneNo.Services.Processing
+{
+    public enum UploadType
+    {
+        MatchData,
+
+        LogData
+    }
+}
