@@ -1,0 +1,48 @@
+#!/usr/bin/env bash
+# One entry point for building, testing and starting the product (see README.md).
+set -euo pipefail
+cd "$(dirname "$0")"
+ROOT=$(pwd)
+XUNIT=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+
+build() {
+    dotnet build EvneNo.sln -nologo -v q -clp:ErrorsOnly
+}
+
+# Creates or upgrades a PostgreSQL database from 005_EvneNoServerData/Database (default: evneno).
+db() {
+    if [ -x 005_EvneNoServerData/Database/apply.sh ]; then
+        005_EvneNoServerData/Database/apply.sh "${1:-evneno}"
+    fi
+}
+
+# Builds everything, creates a fresh test database and runs all tests; prints "N passed, N failed".
+test_all() {
+    build
+    if [ -x 005_EvneNoServerData/Database/apply.sh ]; then
+        su postgres -c "dropdb --if-exists evneno_test" >/dev/null
+        db evneno_test
+    fi
+    local total=0 failed=0 skipped=0 status=0
+    for dll in tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll tests/EvneNoConsoleDialogs.Tests/bin/Debug/EvneNoConsoleDialogs.Tests.dll; do
+        [ -f "$dll" ] || continue
+        local out
+        out=$(cd "$(dirname "$dll")" && mono "$XUNIT" "$(basename "$dll")" -noshadow 2>&1) || status=1
+        echo "$out"
+        local summary
+        summary=$(echo "$out" | grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n 1)
+        [ -n "$summary" ] || { status=1; continue; }
+        local t e f s
+        read -r t e f s < <(echo "$summary" | sed -E 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/\1 \2 \3 \4/')
+        total=$((total + t)); failed=$((failed + e + f)); skipped=$((skipped + s))
+    done
+    echo "$((total - failed - skipped)) passed, ${failed} failed, ${skipped} skipped"
+    [ "$status" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$total" -gt 0 ]
+}
+
+case "${1:-}" in
+    build) build ;;
+    db) db "${2:-}" ;;
+    test) test_all ;;
+    *) echo "usage: ./run.sh build | db [name] | test"; exit 2 ;;
+esac
