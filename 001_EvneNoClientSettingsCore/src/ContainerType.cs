@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Xml.Serialization;
 
 namespace EvneNo.ClientSettings.Core
 {
@@ -38,5 +39,20 @@ namespace EvneNo.ClientSettings.Core
         /// Dummy Element to cover all settings.
         /// </summary>
         All         = System | User | UserDefault | Task | LocalFile,
+        /// <summary>
+        /// The local system (console name of System).
+        /// </summary>
+        [XmlIgnore]
+        Local       = System,
+        /// <summary>
+        /// Default type of a new policy (System).
+        /// </summary>
+        [XmlIgnore]
+        Subnet      = System,
+        /// <summary>
+        /// Scope of the whole organization (All).
+        /// </summary>
+        [XmlIgnore]
+        Organizational = All,
     }
 }

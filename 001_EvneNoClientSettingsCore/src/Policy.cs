@@ -5,7 +5,6 @@ using System.Xml;
 using System.Xml.Linq;
 using System.Xml.Serialization;
 using EvneNo.Serialization;
-using EvneNo.Validation;
 
 namespace EvneNo.ClientSettings.Core
 {

@@ -14,5 +14,7 @@ namespace EvneNo.ClientSettings.Core
         String = 2,
         Integer = 3,
         Binary = 4,
+        StringList = 5,
+        Path = 6,
     }
 }

@@ -13,6 +13,10 @@ namespace EvneNo.ClientSettings.Core
         /// <summary>
         /// A manual, scheduled, search
         /// </summary>
-        SearchNow
+        SearchNow,
+        /// <summary>
+        /// An export of the logs
+        /// </summary>
+        LogsExport
     }
 }
