@@ -4,12 +4,11 @@ using System.Windows;
 using System.Windows.Forms;
 using Microsoft.Deployment.WindowsInstaller;
 using System.Threading;
-using EvneNo.Setup.CustomMessages;
 using System.Resources;
 using EvneNo.Setup.CustomUI.Controls;
 using System.Windows.Threading;
 using MessageBox = System.Windows.MessageBox;
-using InstallUtilities;
+using EvneNo.Setup.InstallUtilities;
 
 
 namespace EvneNo.Setup.CustomUI

@@ -68,7 +68,7 @@ namespace EvneNo.Setup.CustomUI
             // websites can only be listed when IIS is installed
             if (IISTool.IsIISInstalled()) {
                 List<EvneNo.Setup.InstallUtilities.IIS.Site> siteObject = null;
-                EvneNo.Setup.InstallUtilities.Helpers.GetIISSites(ref siteObject);
+                EvneNo.Setup.InstallUtilities.Helpers.GetIISSites(out siteObject);
                 ((SessionViewModel)this.pageRuleRunner.DataContext).Websites = siteObject;
             }
             LoadInstallRules();

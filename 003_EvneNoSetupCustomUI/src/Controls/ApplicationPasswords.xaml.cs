@@ -13,6 +13,10 @@ namespace EvneNo.Setup.CustomUI.Controls
 
         public void SetupPasswords()
         {
+            // show what the session already holds (upgrade) or was typed before
+            SessionViewModel vm = (SessionViewModel)this.DataContext;
+            passwordBox1.Password = passwordBox2.Password = vm.DatabaseEncryptionPassphrase ?? string.Empty;
+            passwordBox3.Password = passwordBox4.Password = vm.ConsoleAdminPassword ?? string.Empty;
         }
 
         private void passwordBox1_KeyUp(object sender, KeyEventArgs e)
@@ -32,6 +36,7 @@ namespace EvneNo.Setup.CustomUI.Controls
 
         private void checkPassword1()
         {
+            ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphrase = passwordBox1.Password;
             ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay = passwordBox1.Password == passwordBox2.Password &&
                 !string.IsNullOrEmpty(passwordBox1.Password);
 
@@ -41,6 +46,7 @@ namespace EvneNo.Setup.CustomUI.Controls
 
         private void checkPassword3()
         {
+            ((SessionViewModel)this.DataContext).ConsoleAdminPassword = passwordBox3.Password;
             ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay = passwordBox3.Password == passwordBox4.Password &&
                 !string.IsNullOrEmpty(passwordBox3.Password);
 

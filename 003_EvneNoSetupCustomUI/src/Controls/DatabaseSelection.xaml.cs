@@ -1,0 +1,12 @@
+using System.Windows.Controls;
+
+namespace EvneNo.Setup.CustomUI.Controls
+{
+    public partial class DatabaseSelection : UserControl
+    {
+        public DatabaseSelection()
+        {
+            InitializeComponent();
+        }
+    }
+}
