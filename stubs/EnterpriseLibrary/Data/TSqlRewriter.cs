@@ -4,7 +4,8 @@
 //   N'..' -> '..', AS 'alias' -> AS "alias", 0x0A0B -> '\x0A0B'::bytea, SET DEADLOCK_PRIORITY n -> dropped,
 //   SCOPE_IDENTITY() -> lastval(), CONVERT(VARBINARY(MAX)|NVARCHAR(MAX), x) -> CAST(x AS bytea|text),
 //   SELECT TOP n .. -> SELECT .. LIMIT n, OUTER APPLY x a -> LEFT JOIN LATERAL x a ON TRUE,
-//   CROSS APPLY -> CROSS JOIN LATERAL, DELETE t FROM t JOIN .. -> DELETE FROM t WHERE ctid IN (SELECT t.ctid FROM t JOIN ..).
+//   CROSS APPLY -> CROSS JOIN LATERAL, DELETE t FROM t JOIN .. -> DELETE FROM t WHERE ctid IN (SELECT t.ctid FROM t JOIN ..),
+//   UPDATE t SET t.c=.. -> UPDATE t SET c=.. (PostgreSQL takes no table name on an assigned column).
 using System.Collections.Generic;
 using System.Text;
 using System.Text.RegularExpressions;
@@ -25,6 +26,7 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
         private static readonly Regex Top = new Regex(@"\bSELECT\s+TOP\s+(\d+)\s+", RegexOptions.IgnoreCase);
         private static readonly Regex Apply = new Regex(@"\b(OUTER|CROSS)\s+APPLY\s+", RegexOptions.IgnoreCase);
         private static readonly Regex JoinedDelete = new Regex(@"^\s*DELETE\s+(""[^""]*""|\w+)\s+FROM\s+\1\s+(.*)$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+        private static readonly Regex UpdatedTable = new Regex(@"^\s*UPDATE\s+(""[^""]*""|\w+)\s+SET\s", RegexOptions.IgnoreCase);
         private static readonly Regex Masked = new Regex(LiteralStart + @"(\d+)" + LiteralEnd);
 
         public static string ToPostgreSql(string sql)
@@ -43,6 +45,7 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
             text = RewriteTop(text);
             text = RewriteApply(text);
             text = JoinedDelete.Replace(text, "DELETE FROM $1 WHERE ctid IN (SELECT $1.ctid FROM $1 $2)");
+            text = RewriteUpdateSet(text);
             return Masked.Replace(text, m => literals[int.Parse(m.Groups[1].Value)]);
         }
 
@@ -167,6 +170,19 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
                     + text.Substring(m.Index + m.Length, i - m.Index - m.Length) + (outer ? " ON TRUE" : string.Empty) + text.Substring(i);
             }
             return text;
+        }
+
+        /// <summary>
+        /// Drops the table name from the columns that an UPDATE assigns (after SET or a comma).
+        /// </summary>
+        private static string RewriteUpdateSet(string text)
+        {
+            Match m = UpdatedTable.Match(text);
+            if (!m.Success)
+                return text;
+
+            var assigned = new Regex(@"(\bSET\s+|,\s*)" + Regex.Escape(m.Groups[1].Value) + @"\.(""[^""]*""|\w+)\s*=", RegexOptions.IgnoreCase);
+            return assigned.Replace(text, "$1$2=");
         }
 
         private static int SkipSpaces(string text, int i)

@@ -33,6 +33,9 @@ namespace EvneNo.Tests.EnterpriseLibrary
             "DELETE FROM \"logs\" WHERE ctid IN (SELECT \"logs\".ctid FROM \"logs\" INNER JOIN (SELECT \"id\" FROM \"logs\" LIMIT 10) DeletedRows ON \"logs\".\"id\"=\"deletedrows\".\"id\")")]
         // CONVERT(VARBINARY(MAX), ..)
         [InlineData("SET [Match]=CONVERT(VARBINARY(MAX), EncryptByPassPhrase(N'p', N'v'))", "SET \"match\"=CAST(EncryptByPassPhrase('p', 'v') AS bytea)")]
+        // UPDATE t SET t.c=..
+        [InlineData("UPDATE [VersionInfo] SET [VersionInfo].[Initialized]=1, [VersionInfo].[Date]='x' WHERE [VersionInfo].[Id]=2",
+            "UPDATE \"versioninfo\" SET \"initialized\"=1, \"date\"='x' WHERE \"versioninfo\".\"id\"=2")]
         // SET DEADLOCK_PRIORITY, SCOPE_IDENTITY()
         [InlineData("SET DEADLOCK_PRIORITY -5", "")]
         [InlineData("INSERT INTO [Jobs] ([Type]) VALUES (1);SELECT SCOPE_IDENTITY()", "INSERT INTO \"jobs\" (\"type\") VALUES (1);SELECT lastval()")]
