@@ -11,18 +11,13 @@ build() {
 
 # Creates or upgrades a PostgreSQL database from 005_EvneNoServerData/Database (default: evneno).
 db() {
-    if [ -x 005_EvneNoServerData/Database/apply.sh ]; then
-        005_EvneNoServerData/Database/apply.sh "${1:-evneno}"
-    fi
+    005_EvneNoServerData/Database/apply.sh "${1:-evneno}" ${2:-}
 }
 
-# Builds everything, creates a fresh test database and runs all tests; prints "N passed, N failed".
+# Builds everything, creates a fresh test database (evneno_test) and runs all tests; prints "N passed, N failed".
 test_all() {
     build
-    if [ -x 005_EvneNoServerData/Database/apply.sh ]; then
-        su postgres -c "dropdb --if-exists evneno_test" >/dev/null
-        db evneno_test
-    fi
+    db evneno_test --fresh
     local total=0 failed=0 skipped=0 status=0
     for dll in tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll tests/EvneNoConsoleDialogs.Tests/bin/Debug/EvneNoConsoleDialogs.Tests.dll; do
         [ -f "$dll" ] || continue
@@ -42,7 +37,7 @@ test_all() {
 
 case "${1:-}" in
     build) build ;;
-    db) db "${2:-}" ;;
+    db) db "${2:-}" "${3:-}" ;;
     test) test_all ;;
-    *) echo "usage: ./run.sh build | db [name] | test"; exit 2 ;;
+    *) echo "usage: ./run.sh build | db [name [--fresh]] | test"; exit 2 ;;
 esac
