@@ -5,6 +5,7 @@ using System.Linq;
 
 using iTextSharp.text;
 using iTextSharp.text.pdf;
+using Color = iTextSharp.text.BaseColor; // the served port of iTextSharp 4 names its color BaseColor
 
 using EvneNo.Server.Data.Export.Charts;
 using EvneNo.Server.Data.Processing;
@@ -37,19 +38,19 @@ namespace EvneNo.Server.Data.Export
                 titlePhrase.Add(new Chunk(companyName, titleFont));
 
                 string documentTitle = exporter.config.Title ?? string.Empty;
-                titlePhrase.Add("\n");
+                titlePhrase.Add(new Chunk("\n"));
                 var subtitleFont = new Font(exporter.boldFont, TitleFontSize, Font.NORMAL, EvneNo.Server.Data.Export.PdfExporter.TitleFontColor);
                 titlePhrase.Add(new Chunk(documentTitle, subtitleFont));
 
                 header.AddCell(new PdfPCell(titlePhrase) { PaddingLeft = InToPt(LeftHFMarginIn), Border = Rectangle.NO_BORDER, HorizontalAlignment = Element.ALIGN_LEFT, VerticalAlignment = Element.ALIGN_BOTTOM });
 
-                var logoImg = Image.GetInstance(Properties.Resources.ReportHeaderLogo, System.Drawing.Imaging.ImageFormat.Png);
+                var logoImg = Image.GetInstance(Properties.Resources.ReportHeaderLogo);
                 var logoWidth = InToPt(LogoWidthIn);
                 var logoHeight = logoImg.Height * (logoWidth / logoImg.Width);
                 logoImg.ScaleAbsolute(logoWidth, logoHeight);
                 header.AddCell(new PdfPCell(logoImg, false) { Border = Rectangle.NO_BORDER, PaddingTop = InToPt(HeaderHeightIn) - logoHeight, PaddingRight = InToPt(RightHFMarginIn), HorizontalAlignment = PdfPCell.ALIGN_RIGHT, VerticalAlignment = Element.ALIGN_BOTTOM });
 
-                header.AddCell(new PdfPCell(Image.GetInstance(Properties.Resources.ReportHeaderHorizontalStrip, System.Drawing.Imaging.ImageFormat.Png), true) { Border = Rectangle.NO_BORDER, Colspan = 2 });
+                header.AddCell(new PdfPCell(Image.GetInstance(Properties.Resources.ReportHeaderHorizontalStrip), true) { Border = Rectangle.NO_BORDER, Colspan = 2 });
 
                 #endregion
 
@@ -63,12 +64,12 @@ namespace EvneNo.Server.Data.Export
                 var pageNoWidth = InToPt(0.75f);
                 footer.SetWidths(new float[]{ dateWidth, footer.TotalWidth - dateWidth - spacerWidth - pageNoWidth, spacerWidth, pageNoWidth });
 
-                footer.AddCell(new PdfPCell(Image.GetInstance(Properties.Resources.ReportFooterHorizontalStrip, System.Drawing.Imaging.ImageFormat.Png), true) { Border = Rectangle.NO_BORDER, Colspan = 4 });
+                footer.AddCell(new PdfPCell(Image.GetInstance(Properties.Resources.ReportFooterHorizontalStrip), true) { Border = Rectangle.NO_BORDER, Colspan = 4 });
 
                 footerFont = new Font(exporter.regularFont, FooterFontSize, Font.NORMAL, EvneNo.Server.Data.Export.PdfExporter.FooterFontColor);
                 footer.AddCell(new PdfPCell(new Phrase(DateTime.Now.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), footerFont)) { Border = Rectangle.NO_BORDER, PaddingLeft = InToPt(LeftHFMarginIn), HorizontalAlignment = Element.ALIGN_LEFT, VerticalAlignment = Element.ALIGN_TOP });
                 footer.AddCell(new PdfPCell(new Phrase("Page", footerFont)) { Border = Rectangle.NO_BORDER, HorizontalAlignment = Element.ALIGN_RIGHT, VerticalAlignment = Element.ALIGN_TOP });
-                var pageNoStrip = Image.GetInstance(Properties.Resources.ReportFooterPageNoStrip, System.Drawing.Imaging.ImageFormat.Png);
+                var pageNoStrip = Image.GetInstance(Properties.Resources.ReportFooterPageNoStrip);
                 pageNoStrip.ScaleAbsoluteHeight(TitleFontSize);
                 footer.AddCell(new PdfPCell(pageNoStrip, false) { Border = Rectangle.NO_BORDER, HorizontalAlignment = Element.ALIGN_CENTER, VerticalAlignment = Element.ALIGN_TOP });
                 footer.AddCell(new PdfPCell(new Phrase("0", footerFont)) { Border = Rectangle.NO_BORDER, HorizontalAlignment = Element.ALIGN_LEFT, VerticalAlignment = Element.ALIGN_TOP });
@@ -96,7 +97,7 @@ namespace EvneNo.Server.Data.Export
                 PagesCount = document.PageNumber;
 
                 header.WriteSelectedRows(0, -1, 0, document.PageSize.Height, writer.DirectContent);
-                ((PdfPRow)footer.Rows[1]).Cells[3].Phrase = new Phrase(document.PageNumber.ToString(), footerFont);
+                ((PdfPRow)footer.Rows[1]).GetCells()[3].Phrase = new Phrase(document.PageNumber.ToString(), footerFont);
                 footer.WriteSelectedRows(0, -1, 0, InToPt(0.5f), writer.DirectContent);
             }
 
@@ -136,7 +137,7 @@ namespace EvneNo.Server.Data.Export
         private static readonly Color FooterFontColor = new Color(MELVIZAColorPalette.Colors["Blue12"]);
         private static readonly Color TableBorderColor = new Color(MELVIZAColorPalette.Colors["Blue8"]);
         private static readonly Color TableHeaderFontColor = new Color(MELVIZAColorPalette.Colors["Blue9"]);
-        private static readonly Color TableRowFontColor = Color.BLACK;
+        private static readonly Color TableRowFontColor = Color.Black;
 
         #endregion
 
@@ -315,7 +316,7 @@ namespace EvneNo.Server.Data.Export
         public void Export(ExportConfig config, Stream stream)
         {
             this.config = config;
-            document = new Document(iTextSharp.text.PageSize.LETTER.Rotate(), 
+            document = new Document(iTextSharp.text.PageSize.Letter.Rotate(), 
                 InToPt(PageLeftMarginIn), InToPt(PageRightMarginIn), 
                 InToPt(PageTopMarginIn), InToPt(PageBottomMarginIn));
             var writer = PdfWriter.GetInstance(document, stream);

@@ -6,6 +6,7 @@ namespace EvneNo.Server.Data.Matches
 	public enum MatchAction
 	{
 		None = 0,
+		Active = None,
 
 		Ignore = 1 << 0,
 		Quarantine = 1 << 1,

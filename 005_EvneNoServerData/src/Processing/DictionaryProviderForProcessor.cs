@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 
 namespace EvneNo.Server.Data.Processing
@@ -6,7 +7,7 @@ namespace EvneNo.Server.Data.Processing
 	{
 		public DictionaryProviderForProcessor()
 		{
-			Values = new Dictionary<string, object>();
+			Values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase); // column names compare as in SQL
 		}
 
 		public Dictionary<string, object> Values { get; private set; }

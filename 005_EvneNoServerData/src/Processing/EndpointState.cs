@@ -10,6 +10,7 @@ namespace EvneNo.Server.Data.Processing
 		None = 0,
 		[EnumMember] RecalculatePolicies = 1,
 		[EnumMember] HasPolicies = 2,
-		Removed = 4
+		Removed = 4,
+		ToRemove = Removed
 	}
 }

@@ -6,6 +6,7 @@ namespace EvneNo.Server.Data.Security
     {
         Code,
         Tag,
+        Tags = Tag,
     }
 
     [Flags]
@@ -23,6 +24,17 @@ namespace EvneNo.Server.Data.Security
         [PermissionDescription("Unmasked Match Data")]
         Unmask = 0x04,
 
-        All = 0x07
+        All = 0x07,
+
+        // Names the console uses for the same permissions
+        Write = View,
+        PassphraseReadPermission = View,
+        MatchString = Unmask,
+        ViewMasked = View,
+        ExportMasked = View | Export,
+        ViewFull = View | Unmask,
+        ExportFull = All,
+        NormalUser = View | Export,
+        ThisNodeAndChildren = All,
     }
 }

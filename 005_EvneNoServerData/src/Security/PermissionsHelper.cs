@@ -23,10 +23,12 @@ namespace EvneNo.Server.Data.Security
 
 		internal static PermissionDescriptionAttribute GetDescription<T>(T value)
 		{
-			var attributes = (PermissionDescriptionAttribute[])value.GetType().GetField(value.ToString())
-				.GetCustomAttributes(typeof(PermissionDescriptionAttribute), false);
+			// aliases share a value: the description stands on one of the fields of that value
+			var attributes = value.GetType().GetFields(BindingFlags.Public | BindingFlags.Static)
+				.Where(field => field.GetValue(null).Equals(value))
+				.SelectMany(field => field.GetCustomAttributes(typeof(PermissionDescriptionAttribute), false)).ToArray();
 
-			return attributes.Length > 0 ? attributes[0] : null;
+			return attributes.Length > 0 ? (PermissionDescriptionAttribute)attributes[0] : null;
 		}
 
 		public static CategoryMetaData GetPermissionsStructure()
@@ -65,7 +67,7 @@ namespace EvneNo.Server.Data.Security
 				parentMetaData.Categories.Add(categoryMetaData);
 			}
 
-			foreach (Permission value in Enum.GetValues(typeof(Permission)))
+			foreach (Permission value in Enum.GetValues(typeof(Permission)).Cast<Permission>().Distinct())
 			{
 				var descriptionAttribute = GetDescription(value);
 				if (descriptionAttribute == null)
@@ -150,6 +152,11 @@ namespace EvneNo.Server.Data.Security
 			}
 		}
 		
+		public static EndpointsPermissionsList GetEndpointsPermissions(Authorization auth, DataHelper db)
+		{
+			return GetEndpointsPermissions(auth, db, null);
+		}
+
 		public static EndpointsPermissionsList GetEndpointsPermissions(DataHelper db, IEnumerable<int> list)
 		{
 			return GetEndpointsPermissions(null, db, list);

@@ -34,6 +34,11 @@ namespace EvneNo.Server.Data.ServiceJobs
             get { return JobTypes.ExportReport; }
         }
 
+        public override void Process(IServiceProcessor processor)
+        {
+            Config.SendByEmail(MailRecipients, MailBody);
+        }
+
         public override string Info
         {
             get

@@ -1,5 +1,4 @@
 using System;
-using EvneNo.Server.Common.Security;
 
 namespace EvneNo.Server.Data.ServiceJobs
 {
@@ -15,5 +14,18 @@ namespace EvneNo.Server.Data.ServiceJobs
         Remapping = 0x20,
         RemoveEndpoints = 0x40,
         PruneEndpoints = 0x80,
+
+        // Names the service processor uses for the same jobs
+        UtilitiesImport = ADSynchronization,
+        LdapTags = ADSynchronization,
+        Reparse = DataPurging,
+        CacheExpire = EndpointsStateUpdate,
+        EndpointLifespan = EndpointsStateUpdate,
+        TransactionRollup = ExportReport,
+        ManualImportMatches = Importing,
+        DataMiner = Remapping,
+        MappingRefresh = Remapping,
+        CacheEvaluateIndexed = RemoveEndpoints,
+        CachePurge = PruneEndpoints,
     }    
 }

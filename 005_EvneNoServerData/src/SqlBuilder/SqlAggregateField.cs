@@ -1,4 +1,3 @@
-using EvneNo.Server.Data.SqlBuilder.Where;
 using System;
 using System.Linq;
 using System.Text;
@@ -16,6 +15,11 @@ namespace EvneNo.Server.Data.SqlBuilder
                 throw new ArgumentOutOfRangeException("type");
             }
             this.Type = type;
+        }
+
+        public SqlAggregateField(string field)
+            : this(field, SqlAggregateFieldType.Count)
+        {
         }
 
         public SqlAggregateField(string field, SqlAggregateFieldType type)

@@ -8,5 +8,10 @@ namespace EvneNo.Server.Data.SqlBuilder
         GroupBy,
         Having,
         OrderBy,
+        Order = OrderBy,
+        // TOP, DISTINCT and the selected columns all stand in the SELECT clause that the parser splits off
+        Top = Select,
+        Distinct = Select,
+        Totals = Select,
     }
 }

@@ -18,5 +18,17 @@ namespace EvneNo.Server.Data.SqlBuilder
         Between,
         Exists,
         NotExists,
+        // the same operators under the names their callers use
+        Equal = Equals,
+        EqualTo = Equals,
+        EqualsTo = Equals,
+        IsEqualTo = Equals,
+        NotEqual = NotEqualTo,
+        NotEquals = NotEqualTo,
+        DoesNotEqual = NotEqualTo,
+        LessThan = Less,
+        GreaterEquals = GreaterOrEqual,
+        IsEqualToAny = In,
+        Is = IsNull,
     }
 }

@@ -1,5 +1,7 @@
 using System;
+using System.Collections;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Data.SqlClient;
@@ -39,6 +41,36 @@ namespace EvneNo.Server.Data.SqlBuilder {
                 return string.Format(mode == ValueMode.UnicodeString ? UnicodeStringFormat : QuotesStringFormat, StringProcessors.EscapeForSql(value.ToString()));
         }
 
+        /// <summary>
+        /// The value as the SQL takes it in the mode: text quoted in the quoting modes (and in Default),
+        /// as it is in the others; other values by their type; a list as its values separated by commas.
+        /// </summary>
+        public static string GetFormatedValue(ValueMode mode, object value) {
+            if (value == null || value is DBNull)
+                return Null;
+            switch (mode) {
+                case ValueMode.String:
+                case ValueMode.UnicodeString:
+                case ValueMode.BestType:
+                    return GetValue(value, mode);
+            }
+            if (value is string)
+                return mode == ValueMode.Default ? GetValue(value, ValueMode.UnicodeString) : (string)value;
+            if (value is byte[])
+                return GetValue(value, ValueMode.BestType);
+            if (value is bool)
+                return (bool)value ? "1" : "0";
+            if (value is DateTime)
+                return GetValue(((DateTime)value).ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture), ValueMode.String);
+            if (value is Guid)
+                return GetValue(value, ValueMode.String);
+            if (value is Enum)
+                return Convert.ToInt64(value).ToString(CultureInfo.InvariantCulture);
+            if (value is IEnumerable)
+                return ((IEnumerable)value).Cast<object>().Join(",", item => GetFormatedValue(mode, item));
+            return Convert.ToString(value, CultureInfo.InvariantCulture);
+        }
+
         public static string GetDateString(DateTime date) {
             return date.ToString("yyyyMMdd");
         }
@@ -49,6 +81,10 @@ namespace EvneNo.Server.Data.SqlBuilder {
 
         internal static string GetEncryptConvert(string value) {
             return string.Format("CONVERT(VARBINARY(MAX), EncryptByPassPhrase({0}, {1}))", GetValue(DataHelper.SqlServerPassPhrase), GetValue(value));
+        }
+
+        internal static string GetDecryptConvert(string field) {
+            return string.Format("CONVERT(NVARCHAR(MAX), DecryptByPassPhrase({0}, {1}))", GetValue(DataHelper.SqlServerPassPhrase), field);
         }
 
         public static string GetXmlForValues<T>(IEnumerable<T> values) {

@@ -5,5 +5,8 @@ namespace EvneNo.Server.Data.SqlBuilder
         Inner,
         Left,
         Right,
+        LeftOuter = Left,
+        LeftOuterJoin = Left,
+        OuterJoin = Left,
     }
 }

@@ -95,7 +95,7 @@ namespace EvneNo.Server.Data.SqlBuilder {
         static SqlParser() {
             ClauseKeywords = new string[] { "select", "from", "where", "group by", "having", "order by" };
             JoinKeywords = new string[] { "join", "inner join", "left outer join", "left join", "right outer join", "right join", "full outer join", "full join", "union join", "cross join" };
-            if (ClauseKeywords.Length != Enum.GetValues(typeof(SqlClause)).Length)
+            if (ClauseKeywords.Length != Enum.GetValues(typeof(SqlClause)).Cast<SqlClause>().Distinct().Count())
                 throw new ApplicationException("The number of clauses is incorrect.");
         }
 

@@ -16,7 +16,7 @@ namespace EvneNo.Server.Data.SqlBuilder
 		{
 			Field = field;
 			ValueMode = valueMode;
-			Value = SqlHelper.GetFormatedValue(valueMode, value);
+			Value = value;
 		}
 
 		public string Field { get; set; }
@@ -25,7 +25,7 @@ namespace EvneNo.Server.Data.SqlBuilder
 
 		public override string ToString()
 		{
-			return Field + "=" + Value;
+			return Field + "=" + SqlHelper.GetFormatedValue(ValueMode, Value);
 		}
 	}
 }

@@ -12,5 +12,9 @@ namespace EvneNo.Server.Data.Tags
         IPRange,
         LdapQuery,
         Auto,
+        Ldap = LdapQuery,
+        Default = Simple,
+        Regular = Simple,
+        ActiveDirectory = Auto,
     }
 }

@@ -133,6 +133,10 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
             var result = new DataSet();
             using (var adapter = new NpgsqlDataAdapter(((SqlServerCommand)command).ToNpgsql()))
                 adapter.Fill(result);
+            var names = SqlServerDataReader.NamesOf(command.CommandText);
+            foreach (DataTable table in result.Tables)
+                foreach (DataColumn column in table.Columns)
+                    column.ColumnName = SqlServerDataReader.NameOf(names, column.ColumnName);
             return result;
         }
     }

@@ -77,7 +77,7 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
 
         protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior)
         {
-            return ToNpgsql().ExecuteReader(behavior);
+            return new SqlServerDataReader(ToNpgsql().ExecuteReader(behavior), CommandText);
         }
 
         internal NpgsqlCommand ToNpgsql()

@@ -1,0 +1,7 @@
+namespace EvneNo.Server.Data.SqlBuilder
+{
+    public interface ISqlClause
+    {
+        string ToString();
+    }
+}
