@@ -20,7 +20,6 @@ using EvneNo.Server.Data.SqlBuilder;
 using EvneNo.Server.Data.Security;
 using EvneNo.Server.Data.Export;
 using EvneNo.Server.Data.Matches;
-using EvneNo.Server.Data.Tasks;
 using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.Tags;
 
@@ -31,7 +30,6 @@ using EvneNo.Console.Controls;
 using EvneNo.Console.Web;
 
 using EvneNo.ClientSettings.Core;
-using EvneNo.ClientSettings.Client;
 
 using EvneNo.Config;
 

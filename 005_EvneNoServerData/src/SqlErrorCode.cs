@@ -4,5 +4,6 @@ namespace EvneNo.Server.Data
 	{
 		Deadlock = 1205,
 		LockTimeOut = 1222,
+		DeadlockVictim = Deadlock,
 	}
 }

@@ -20,6 +20,7 @@ using EvneNo.Console.Processing.Management;
 using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Web;
+using EndpointsData = EvneNo.Console.Processing.EndpointsData;
 
 #endregion
 

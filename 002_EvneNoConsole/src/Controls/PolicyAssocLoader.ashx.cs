@@ -41,7 +41,7 @@ namespace EvneNo.Console.Controls {
         var rawNodeId = context.Request["node"];
         var policyId = context.Request["policyId"];
 
-        if (string.IsNullOrEmpty(policyId) || policyId == "null" || !WebHelper.Authorization.Check(Application.Policies, Right.Read)) {
+        if (string.IsNullOrEmpty(policyId) || policyId == "null" || !WebHelper.Authorization.Check(Permission.ManagePolicies)) {
           return;
         }
 
@@ -64,9 +64,9 @@ namespace EvneNo.Console.Controls {
         }
 
         using(var helper = new DataHelper()) {
-          var mostRecentPolicyVersionValue = helper.ExecuteScalar(mostRecentPolicyVersion).ToLong();
+          var mostRecentPolicyVersionValue = helper.ExecuteScalar<long>(mostRecentPolicyVersion);
           var root = new TreeNodeCollection(false);
-          using(var reader = new DbReader(SpGetElementsForPolicy, System.Data.CommandBehavior.Default, helper, policyGuid, container, 0, 1)) {
+          using(var reader = new RowReader(SpGetElementsForPolicy, System.Data.CommandBehavior.Default, helper, policyGuid, container, 0, 1)) {
             while(reader.Read()) {
               var associationType = (DataAssociationType)reader.GetByte(0);
               var associationId = reader.GetInt(1);

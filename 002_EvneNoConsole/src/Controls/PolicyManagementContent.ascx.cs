@@ -250,7 +250,7 @@ namespace EvneNo.Console.Controls
             }
             catch (Exception ex)
             {
-                ExceptionHelper.HandleException(ex, RedirectToOriginalPage: true);
+                ExceptionHelper.HandleException(ex, true);
             }
         }
 
@@ -384,7 +384,7 @@ namespace EvneNo.Console.Controls
             }
             catch (Exception ex)
             {
-                ExceptionHelper.HandleException(ex, RedirectToOriginalPage: true);
+                ExceptionHelper.HandleException(ex, true);
             }
             finally
             {
@@ -506,7 +506,7 @@ namespace EvneNo.Console.Controls
             }
             catch (Exception ex)
             {
-                ExceptionHelper.HandleException(ex, RedirectToOriginalPage: true);
+                ExceptionHelper.HandleException(ex, true);
             }
         }
 

@@ -172,7 +172,7 @@ namespace EvneNo.Console.Controls
       link.Where.Add(DbSchema.Policies.Id, SqlComparisonOperator.Equal, policyId.ToString());
       db.ExecuteNonQuery(link);
 
-      var realTasks = Processing.Management.TasksDataHandler.GetTasksForPolicy(db, policyId, (task, taskId) => task.LinkedID = taskId);
+      var realTasks = Processing.Management.TasksDataHandler.GetTasksForPolicy(db, policyId, (task, taskId) => { task.LinkedID = taskId; });
       foreach (var task in realTasks)
       {
         if (!Processing.Management.TasksDataHandler.CreateTask(db, task, policy.ID, false))
@@ -211,7 +211,7 @@ namespace EvneNo.Console.Controls
         policy.ID = policyId;
       }
 
-      var realTasks = Processing.Management.TasksDataHandler.GetTasksForPolicy(db, policyId, (task, taskId) => task.ID = taskId);
+      var realTasks = Processing.Management.TasksDataHandler.GetTasksForPolicy(db, policyId, (task, taskId) => { task.ID = taskId; });
       var draftTasks = Processing.Management.TasksDataHandler.GetTasksForPolicy(db, draftPolicyId, null);
 
       foreach (var realTask in realTasks)

@@ -9,7 +9,6 @@ using EvneNo.Console.Web;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Export;
 using EvneNo.Server.Data.SqlBuilder;
-using EvneNo.Server.Logging;
 using EvneNo.Web;
 
 namespace EvneNo.Console.Controls

@@ -8,7 +8,6 @@ using EvneNo.Console.Web;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Security;
 using EvneNo.Web;
-using EvneNo.Web.Security;
 
 namespace EvneNo.Console.Controls
 {

@@ -73,7 +73,7 @@ namespace EvneNo.Console.Controls
                 using (var db = new DataHelper())
                 {
                     var reportInfo = GetSummaryChartReportInfo(WebHelper.Authorization, new ReportNodeData(reportId).ReportId, nodes);
-                    return new ChartGenerator(reportInfo, reportInfo.GetData(db), Convert.ToInt32(height), renderValue: true).Response;
+                    return new ChartGenerator(reportInfo, reportInfo.GetData(db), Convert.ToInt32(height), disableDrillDown: true).Response;
                 }
             }
             catch (Exception e)

@@ -4,6 +4,7 @@ using System.Web.UI;
 using EvneNo.Server.Data.Security;
 using Coolite.Ext.Web;
 using EvneNo.Web;
+using EvneNo.Console.Web;
 
 namespace EvneNo.Console.Dialogs
 {

@@ -2,7 +2,6 @@ using System;
 using Coolite.Ext.Web;
 using EvneNo.Console.Controls;
 using EvneNo.Console.Web;
-using EvneNo.Console.Web.WebHelper;
 using EvneNo.Server.Data.Security;
 using EvneNo.Web;
 
@@ -18,7 +17,7 @@ namespace EvneNo.Console.Dialogs
         {
             if (!IsPostBack)
             {
-                this.oldPasswordTextField.Visible = !Authorization.Check(Permission.ChangeUserPasswordWithoutOldPwd);
+                this.oldPasswordTextField.Visible = !WebHelper.Authorization.Check(Permission.ChangeUserPasswordWithoutOldPwd);
             }
         }
 

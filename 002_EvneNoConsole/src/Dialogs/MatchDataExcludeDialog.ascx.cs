@@ -93,7 +93,7 @@ namespace EvneNo.Console.Dialogs
 							if (isCurrentData)
 							{
 								locProcessedCheckbox.Checked = ((reader.GetInt(2) &
-									(int)MatchDataFlags.ProcessedLocation) != 0) ? hasLocation : false;
+									(int)EvneNo.Server.Data.Matches.LocationType.Processed) != 0) ? hasLocation : false;
 							}
 							else
 							{

@@ -5,6 +5,8 @@ using EvneNo.Console.Processing.Management;
 using EvneNo.Console.Web;
 using EvneNo.Scheduling;
 using EvneNo.Server.Data;
+using EvneNo.Server.Data.Processing;
+using EvneNo.Server.Data.Security;
 using EvneNo.Web;
 using Coolite.Ext.Web;
 

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Web.UI;
 using Coolite.Ext.Web;
 using EvneNo.ClientSettings.Core;
-using EvneNo.Server.Common;
 using EvneNo.Web;
 using EvneNo.Scheduling;
 

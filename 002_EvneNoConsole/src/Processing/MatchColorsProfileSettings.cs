@@ -1,7 +1,6 @@
 using System;
 using System.Runtime.Serialization;
 using EvneNo.Config;
-using EvneNo.Server.Security;
 using System.Drawing;
 using EvneNo.Console.Web;
 

@@ -5,7 +5,6 @@ namespace EvneNo.Console.Web
 	using Coolite.Ext.Web;
 	using Coolite.Ext.Web.ScriptConfig;
 
-	using EvneNo.Server.Lib;
 	using EvneNo.Web;
 
 

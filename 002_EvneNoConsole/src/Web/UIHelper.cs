@@ -6,7 +6,7 @@ namespace EvneNo.Console.Web
 {
     public static class UIHelper
     {
-        public static int? GetExcludeDialogParams(AjaxEventArgs e, out bool isNew, bool onSave)
+        public static int? GetExcludeDialogParams(AjaxEventArgs e, out bool isNew, bool onSave = false)
         {
             string param = e.ExtraParams["data"];
             int? id = null;

@@ -3,7 +3,6 @@ using EvneNo.ClientSettings.Core;
 using EvneNo.Console.Processing.Management;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.SqlBuilder;
-using EvneNo.Server.Data.StoredProcedures;
 
 namespace EvneNo.Console.Web
 {

@@ -5,6 +5,10 @@ namespace EvneNo.Server.Data.Export
 		None = 0,
 		Excel = 1,
 		CSV = 2,
-		PDF = 3
+		PDF = 3,
+
+		// Names the console uses
+		Csv = CSV,
+		Text = CSV
 	}
 }

@@ -21,5 +21,18 @@ namespace EvneNo.Server.Data.Matches
 		Mapped = 1 << 30,
 
 		Flags = (Processed | Extracted | Mapped),
+
+		// the same values under the names the import uses
+		Unknown = None,
+		Mail = Email,
+		Browser = HiddenWebData,
+		RedirectedEndpoint = Processed,
+		LocationHost = ExtractedName,
+		LocationIpAddress = ExtractedIP,
+		NetworkHost = ExtractedName,
+		NetworkShare = ExtractedIP,
+		Redirected = Mapped,
+		// not a kind of location: cleared before a location's type is added to its endpoint's
+		Online = 1 << 26,
 	}
 }

@@ -11,6 +11,8 @@ namespace EvneNo.Server.Data.Processing
 		[EnumMember] RecalculatePolicies = 1,
 		[EnumMember] HasPolicies = 2,
 		Removed = 4,
-		ToRemove = Removed
+		ToRemove = Removed,
+		// the policy state of an endpoint that has an agent
+		WithAgent = RecalculatePolicies | HasPolicies
 	}
 }

@@ -7,6 +7,9 @@ namespace EvneNo.Server.Data.Processing
 	{
 		Up = 1,
 		Down = 2,
-		Both = Up | Down
+		Both = Up | Down,
+
+		// The tag and its parents
+		ItemAndParents = Up
 	}
 }

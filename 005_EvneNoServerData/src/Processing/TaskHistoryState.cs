@@ -18,6 +18,11 @@ namespace EvneNo.Server.Data.Processing
 		Skipped = 3,
 		
 		[EnumMember]
-		Executed = 4
+		Executed = 4,
+
+		// Names the console uses
+		Idle = None,
+		Active = InProgress,
+		Finished = Executed
 	}
 }

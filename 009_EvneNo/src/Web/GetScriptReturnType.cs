@@ -8,6 +8,10 @@ namespace EvneNo.Web
     {
         None = 0,
         Method = 1,
-        False = 2
+        False = 2,
+
+        // Names the console uses
+        ReturnFalse = False,
+        AfterCreate = Method
     }
 }

@@ -19,7 +19,7 @@ namespace EvneNo.Console.Processing.EndpointsData
     {
         protected class FilterConfigInfo
         {
-            public FilterConfigInfo(FilterItem item, DbTable primaryKey)
+            public FilterConfigInfo(FilterItem item, DbTable primaryKey = null)
             {
                 if (item == null)
                     throw new ArgumentNullException("item", "item is null.");
@@ -64,7 +64,7 @@ namespace EvneNo.Console.Processing.EndpointsData
             set;
         }
 
-        protected DataGridState(List<FilterConfigInfo> filterConfig, Authorization authorization)
+        protected DataGridState(List<FilterConfigInfo> filterConfig, Authorization authorization = null)
         {
             FilterConfig = filterConfig;
             Authorization = authorization;

@@ -9,7 +9,6 @@ using EvneNo.Server.Data.Matches;
 using EvneNo.Server.Data.Processing;
 using EvneNo.Web;
 using EvneNo.Server.Data.Security;
-using EvneNo.Server.Common;
 using EvneNo.Console.Web;
 
 namespace EvneNo.Console.Processing.EndpointsData

@@ -3,7 +3,7 @@ using EvneNo.Console.Processing.Filtering;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Export;
 using EvneNo.Server.Data.Processing;
-using EvneNo.Server.Data.Processing.PublicDataSet;
+using static EvneNo.Server.Data.Processing.PublicDataSet;
 using EvneNo.Server.Data.Security;
 using EvneNo.Server.Data.SqlBuilder;
 using EvneNo.Server.Data.Tags;
@@ -100,7 +100,7 @@ namespace EvneNo.Console.Processing.EndpointsData
               var selectTags = new SqlSelect(TagProcessor.GetFuncGetEndpointsForTag(lc.Value));
               selectTags.AddField(DbSchema.EndpointsInTags.EndpointId);
               selectTags.Where.Add(SqlHelper.GetFieldName(DbSchema.EndpointsInTags.Table, DbSchema.EndpointsInTags.EndpointId), SqlComparisonOperator.Equal, DbSchema.LogData.EndpointId);
-              var sqlCondition = new SqlCondition(selectTags.ToString(), lc.Operator == ListFilterCondition.ListOperator.Included ? SqlComparisonOperator.In : SqlComparisonOperator.NotIn);
+              var sqlCondition = new SqlCondition(selectTags.ToString(), lc.Operator == ListConditionOperator.Contains ? SqlComparisonOperator.In : SqlComparisonOperator.NotIn);
               return sqlCondition;
             }
 

@@ -26,6 +26,7 @@ namespace EvneNo.Console.Processing.EndpointsData
 	public enum DataDestination
 	{
 		View,
-		Export
+		Export,
+		Grid = View
 	}
 }

@@ -3,7 +3,6 @@ namespace EvneNo.Console.Processing.Filtering
 	using System;
 
 	using EvneNo.Server.Data.SqlBuilder;
-	using EvneNo.Server.Lib;
 
 
 	public interface IFilterCondition

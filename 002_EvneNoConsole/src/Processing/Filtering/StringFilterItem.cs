@@ -7,18 +7,6 @@ using EvneNo.Server.Data.SqlBuilder;
 
 namespace EvneNo.Console.Processing.Filtering
 {
-	public enum StringConditionOperator
-	{
-		Equals,
-		DoesNotEqual,
-		Contains,
-		DoesNotContain,
-		BeginsWith,
-		DoesNotBeginWith,
-		EndsWith,
-		DoesNotEndWith,
-	}
-
 	[DataContract(Name = "String", Namespace = SerializationStrings.XmlNamespace)]
 	public class StringFilterCondition : BaseStringFilterCondition<StringConditionOperator>
 	{
@@ -98,6 +86,24 @@ namespace EvneNo.Console.Processing.Filtering
 		public override IFilterCondition Clone()
 		{
 			return UpdateCopy(new StringFilterCondition());
+		}
+	}
+
+	[DataContract(Name = "StringItem", Namespace = SerializationStrings.XmlNamespace)]
+	public class StringFilterItem : FilterItem
+	{
+		public StringFilterItem()
+		{
+		}
+
+		public StringFilterItem(int id, string name)
+			: base(id, name)
+		{
+		}
+
+		public override IFilterCondition CreateCondition()
+		{
+			return new StringFilterCondition(this);
 		}
 	}
 }

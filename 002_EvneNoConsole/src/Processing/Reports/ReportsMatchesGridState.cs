@@ -10,7 +10,7 @@ using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.Security;
 using EvneNo.Server.Data.SqlBuilder;
 using Newtonsoft.Json;
-using ProfileSettings = EvneNo.Console.Processing.EndpointsData.ProfileSettings;
+using ProfileSettings = EvneNo.Console.Processing.ProfileSettings;
 
 namespace EvneNo.Console.Processing.Reports
 {
@@ -88,7 +88,7 @@ namespace EvneNo.Console.Processing.Reports
                                 var userId = MembershipHelper.GetUserId();
                                 if (userId != null)
                                 {
-                                    var allowedEndpointsToken = ReportInfo.GetAllowedEndpointsToken(out sql);
+                                    var allowedEndpointsToken = ReportInfo.GetAllowedEndpointsToken(ref sql);
                                     if (!hasFullMatchesPermissions)
                                     {
                                         var sqlUpdated = new SqlParsedSelect(sql);

@@ -9,9 +9,7 @@ namespace EvneNo.Console.Processing.Reports
 	using EvneNo.Console.Processing.Filtering;
 	using EvneNo.Server.Data;
 	using EvneNo.Server.Data.SqlBuilder;
-	using EvneNo.Server.Lib;
 	using EvneNo.Web;
-	using EvneNo.Web.Pages;
 
 
 	public enum SavedFilterAccess
