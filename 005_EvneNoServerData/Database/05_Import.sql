@@ -301,13 +301,14 @@ BEGIN
 END;
 $$;
 
--- Management_ClearEndpointState(endpoint id, flags to keep): resets the endpoint's EndpointState to the given flags it has
-CREATE OR REPLACE FUNCTION Management_ClearEndpointState(p_endpointId integer, p_keep integer) RETURNS integer
+-- Management_ClearEndpointState(endpoint id, EndpointState flags): clears those flags of the endpoint's state
+DROP FUNCTION IF EXISTS Management_ClearEndpointState(integer, integer);
+CREATE OR REPLACE FUNCTION Management_ClearEndpointState(p_endpointId integer, p_flags integer) RETURNS integer
 LANGUAGE plpgsql AS $$
 DECLARE
 	v_count integer;
 BEGIN
-	UPDATE Endpoints SET State = State & p_keep WHERE Id = p_endpointId;
+	UPDATE Endpoints SET State = State & ~p_flags WHERE Id = p_endpointId;
 	GET DIAGNOSTICS v_count = ROW_COUNT;
 	RETURN v_count;
 END;

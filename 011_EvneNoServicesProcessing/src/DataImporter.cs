@@ -6,13 +6,6 @@ using EvneNo.Server.Data.Matches;
 
 namespace EvneNo.Services.Processing
 {
-    interface IDataImporter
-    {
-		void Import();
-	}
-	
-	internal delegate void OnCompleteEventHandler(DataHelper db);
-	
 	internal abstract class DataImporter<T, U> : IDataImporter
 		where T : IDataProcessor<U>
 		where U : class, new()

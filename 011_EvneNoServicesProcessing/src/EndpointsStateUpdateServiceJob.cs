@@ -39,7 +39,7 @@ namespace EvneNo.Services.Processing
 				helper.BeginTransaction(IsolationLevel.Snapshot);
 				var select = new SqlSelect(DbSchema.Endpoints);
 				select.AddField(DbSchema.Endpoints.Id);
-				select.Where.Add(SqlCondition.GetBinaryAnd(DbSchema.Endpoints.State, (int)EndpointsState.WithAgent), SqlComparisonOperator.NotEqual, 0);
+				select.Where.Add(SqlCondition.GetBinaryAnd(DbSchema.Endpoints.State, (int)EndpointState.WithAgent), SqlComparisonOperator.NotEqual, 0);
 				select.Where.Add(DbSchema.Endpoints.RegisteredId, SqlComparisonOperator.IsNotNull);
 
 				var epids = new List<int>();
@@ -78,7 +78,7 @@ namespace EvneNo.Services.Processing
 							if (hasPolicy)
 								PolicyRecalculationHandler.SetHasPolicy(helper, id);
 							else
-								helper.ExecuteStoredProcedure(SpClearEndpointState, id, (int)EndpointsState.WithAgent);
+								helper.ExecuteStoredProcedure(SpClearEndpointState, id, (int)EndpointState.WithAgent);
 							helper.CommitTransaction();
 							break;
 						}

@@ -7,6 +7,8 @@ namespace EvneNo.Services.Processing
     {
         NoData,
 
+        Empty = NoData,
+
         Skip,
 
         HasData

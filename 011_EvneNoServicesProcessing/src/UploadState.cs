@@ -25,6 +25,11 @@ namespace EvneNo.Services.Processing
         Done,
 
         [EnumMember]
-        Error
+        Error,
+
+        // the names the upload code uses for the states above
+        None = Uploading,
+        Processing = Uploaded,
+        Imported = Done
     }
 }

@@ -1,8 +1,5 @@
 using System.Runtime.Serialization;
 using EvneNo.Server.Data;
-using EvneNo.Server.Data.Account;
-using EvneNo.Server.Data.ApplicationBuilder;
-using EvneNo.Server.Data.Common;
 using EvneNo.Server.Data.SqlBuilder;
 
 namespace EvneNo.Services.Processing.LogDataImport

@@ -6,6 +6,7 @@ using System.IO;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.SqlBuilder;
+using EvneNo.Services.Processing.MatchDataImport;
 
 namespace EvneNo.Services.Processing.LogDataImport {
 	internal class DatabaseProcessor : LogDataProcessor {

@@ -40,6 +40,11 @@ namespace EvneNo.Services.Processing.MatchDataImport
 		public static readonly DataVersionDataTable DataVersion = new DataVersionDataTable();
 
 		/// <summary>
+		/// Reference to the Log data table schema (log files in the Database format).
+		/// </summary>
+		public static readonly LogDataTable Log = new LogDataTable();
+
+		/// <summary>
 		/// Endpoints data table schema.
 		/// </summary>
 		public class EndpointsDataTable : DbTable
@@ -239,6 +244,36 @@ namespace EvneNo.Services.Processing.MatchDataImport
 			}
 
 			public string Version { get; private set; }
+		}
+
+		/// <summary>
+		/// Log data table schema.
+		/// </summary>
+		public class LogDataTable : DbTable
+		{
+			/// <summary>
+			/// Gets the table name.
+			/// </summary>
+			public override string RawTableName
+			{
+				get { return "log"; }
+			}
+
+			/// <summary>
+			/// Initializes a new instance of the LogDataTable class.
+			/// </summary>
+			internal LogDataTable()
+			{
+				Timestamp = GetFieldName("timestamp");
+				LogType = GetFieldName("logtype");
+				Message = GetFieldName("message");
+			}
+
+			public string Timestamp { get; private set; }
+
+			public string LogType { get; private set; }
+
+			public string Message { get; private set; }
 		}
 	}
 }

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using EvneNo.Server.Contract;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Matches;
 using EvneNo.Server.Data.Processing;
@@ -206,7 +205,7 @@ namespace EvneNo.Services.Processing.MatchDataImport {
 			try {
 				db.Connection.Open();
 			} catch (System.Data.SQLite.SQLiteException ex) {
-				if (ex.ErrorCode == System.Data.SQLite.SQLiteErrorCode.NotADB) {
+				if (ex.ResultCode == System.Data.SQLite.SQLiteErrorCode.NotADb) {
 					db.Open(filePath, DefaultData);
 					db.Connection.Open();
 				} else {

@@ -1,7 +1,5 @@
 using EvneNo.Server.Data;
-using EvneNo.Server.Data.Extensions;
 using EvneNo.Server.Data.Matches;
-using EvneNo.Server.Data.Parsing;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Server.Data.SqlBuilder;
 using EvneNo.Server.Data.Tags;
@@ -12,8 +10,6 @@ using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
 using System.Text.RegularExpressions;
-using EvneNo.Server.Data.Matches.Processing;
-using EvneNo.Server.Data.ServerConfiguration;
 
 namespace EvneNo.Services.Processing.MatchDataImport
 {
@@ -66,8 +62,10 @@ namespace EvneNo.Services.Processing.MatchDataImport
         protected virtual IMatchesDataProcessor CreateProcessor()
         {
             string passPhrase;
-            using( var reader = new RowReader( new SqlSelect( DbSchema.MatchDataUploads ).AddField( DbSchema.MatchDataUploads.Key ).
-                Where.Add( DbSchema.MatchDataUploads.Id, SqlComparisonOperator.Equals, config.Id.ToString() ), CommandBehavior.SingleRow, CurrentDb ) )
+            var sqlKey = new SqlSelect( DbSchema.MatchDataUploads );
+            sqlKey.AddField( DbSchema.MatchDataUploads.Key );
+            sqlKey.Where.Add( DbSchema.MatchDataUploads.Id, SqlComparisonOperator.Equals, config.Id.ToString() );
+            using( var reader = new RowReader( sqlKey, CommandBehavior.SingleRow, CurrentDb ) )
             {
                 if( !reader.Read() )
                     throw new DataImportException( "The associated record was not found in MatchDataUploads table." );

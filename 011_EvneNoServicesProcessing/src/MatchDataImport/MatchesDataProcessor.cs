@@ -2,12 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using EvneNo.Server.Data;
-using EvneNo.Server.Data.Account;
-using EvneNo.Server.Data.ApplicationBuilder;
-using EvneNo.Server.Data.Common;
 using EvneNo.Server.Data.SqlBuilder;
-using Common;
-using Server.Common.Logging;
 
 namespace EvneNo.Services.Processing.MatchDataImport
 {

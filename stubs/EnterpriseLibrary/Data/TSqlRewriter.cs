@@ -5,7 +5,8 @@
 //   SCOPE_IDENTITY() -> lastval(), CONVERT(VARBINARY(MAX)|NVARCHAR(MAX), x) -> CAST(x AS bytea|text),
 //   SELECT TOP n .. -> SELECT .. LIMIT n, OUTER APPLY x a -> LEFT JOIN LATERAL x a ON TRUE,
 //   CROSS APPLY -> CROSS JOIN LATERAL, DELETE t FROM t JOIN .. -> DELETE FROM t WHERE ctid IN (SELECT t.ctid FROM t JOIN ..),
-//   UPDATE t SET t.c=.. -> UPDATE t SET c=.. (PostgreSQL takes no table name on an assigned column).
+//   UPDATE t SET t.c=.. -> UPDATE t SET c=.. (PostgreSQL takes no table name on an assigned column),
+//   LIKE 'pattern' -> LIKE 'pattern' ESCAPE '' (a backslash, as in Windows paths, is no escape in T-SQL).
 using System.Collections.Generic;
 using System.Text;
 using System.Text.RegularExpressions;
@@ -27,6 +28,7 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
         private static readonly Regex Apply = new Regex(@"\b(OUTER|CROSS)\s+APPLY\s+", RegexOptions.IgnoreCase);
         private static readonly Regex JoinedDelete = new Regex(@"^\s*DELETE\s+(""[^""]*""|\w+)\s+FROM\s+\1\s+(.*)$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         private static readonly Regex UpdatedTable = new Regex(@"^\s*UPDATE\s+(""[^""]*""|\w+)\s+SET\s", RegexOptions.IgnoreCase);
+        private static readonly Regex LikeLiteral = new Regex(@"\bLIKE\s+(" + LiteralStart + @"\d+" + LiteralEnd + ")", RegexOptions.IgnoreCase);
         private static readonly Regex Masked = new Regex(LiteralStart + @"(\d+)" + LiteralEnd);
 
         public static string ToPostgreSql(string sql)
@@ -46,6 +48,7 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
             text = RewriteApply(text);
             text = JoinedDelete.Replace(text, "DELETE FROM $1 WHERE ctid IN (SELECT $1.ctid FROM $1 $2)");
             text = RewriteUpdateSet(text);
+            text = LikeLiteral.Replace(text, "LIKE $1 ESCAPE ''");
             return Masked.Replace(text, m => literals[int.Parse(m.Groups[1].Value)]);
         }
 

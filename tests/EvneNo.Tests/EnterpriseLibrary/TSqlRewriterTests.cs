@@ -36,6 +36,8 @@ namespace EvneNo.Tests.EnterpriseLibrary
         // UPDATE t SET t.c=..
         [InlineData("UPDATE [VersionInfo] SET [VersionInfo].[Initialized]=1, [VersionInfo].[Date]='x' WHERE [VersionInfo].[Id]=2",
             "UPDATE \"versioninfo\" SET \"initialized\"=1, \"date\"='x' WHERE \"versioninfo\".\"id\"=2")]
+        // LIKE without an escape character
+        [InlineData("WHERE [Path] LIKE N'C:\\data\\%' OR [Name] NOT LIKE '%a'", "WHERE \"path\" LIKE 'C:\\data\\%' ESCAPE '' OR \"name\" NOT LIKE '%a' ESCAPE ''")]
         // SET DEADLOCK_PRIORITY, SCOPE_IDENTITY()
         [InlineData("SET DEADLOCK_PRIORITY -5", "")]
         [InlineData("INSERT INTO [Jobs] ([Type]) VALUES (1);SELECT SCOPE_IDENTITY()", "INSERT INTO \"jobs\" (\"type\") VALUES (1);SELECT lastval()")]

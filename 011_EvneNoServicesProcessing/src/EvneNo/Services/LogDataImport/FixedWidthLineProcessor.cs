@@ -1,8 +1,5 @@
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Matches;
-using EvneNo.Server.Data.Parsing;
-using EvneNo.Server.Data.Net;
-using EvneNo.Server.Data.ServerConfiguration;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Server.Data.SqlBuilder;
 using EvneNo.Services.Processing.LogDataImport;
