@@ -22,7 +22,10 @@ test_all() {
     for dll in tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll tests/EvneNoConsoleDialogs.Tests/bin/Debug/EvneNoConsoleDialogs.Tests.dll; do
         [ -f "$dll" ] || continue
         local out
-        out=$(cd "$(dirname "$dll")" && mono "$XUNIT" "$(basename "$dll")" -noshadow 2>&1) || status=1
+        # Mono's System.Web (Membership) reads <system.web> of a program it does not host from "<entry assembly>.config";
+        # the runner's test domain has no entry assembly, so System.Web looks for System.Web.dll.config: the tests' config.
+        out=$(cd "$(dirname "$dll")" && { [ ! -f "$(basename "$dll").config" ] || cp "$(basename "$dll").config" System.Web.dll.config; } \
+            && mono "$XUNIT" "$(basename "$dll")" -noshadow 2>&1) || status=1
         echo "$out"
         local summary
         summary=$(echo "$out" | grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n 1)

@@ -39,5 +39,17 @@ namespace Microsoft.Practices.EnterpriseLibrary.Common.Configuration
             var document = new System.Xml.XmlDocument();
             Element = (System.Xml.XmlElement)document.ReadNode(reader);
         }
+
+        // Mono's System.Web keeps the sections it hands out in a dictionary: sections without configuration
+        // properties would all be equal there, and every section of this type would come back as the first one read.
+        public override bool Equals(object compareTo)
+        {
+            return ReferenceEquals(this, compareTo);
+        }
+
+        public override int GetHashCode()
+        {
+            return System.Runtime.CompilerServices.RuntimeHelpers.GetHashCode(this);
+        }
     }
 }

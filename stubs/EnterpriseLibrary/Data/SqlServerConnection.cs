@@ -56,9 +56,11 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
             Inner.Close();
         }
 
+        // SQL Server's SERIALIZABLE locks what it reads and sees what others committed before; PostgreSQL's works
+        // on a snapshot taken at the first statement. READ COMMITTED reads as SQL Server does.
         protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel)
         {
-            return new SqlServerTransaction(this, Inner.BeginTransaction(isolationLevel));
+            return new SqlServerTransaction(this, Inner.BeginTransaction(isolationLevel == IsolationLevel.Serializable ? IsolationLevel.ReadCommitted : isolationLevel));
         }
 
         protected override DbCommand CreateDbCommand()
