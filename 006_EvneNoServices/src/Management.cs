@@ -76,7 +76,7 @@ namespace EvneNo.Services
 		/// <returns>Client version current and URL</returns>
 		[OperationContract]
 		[FaultContract(typeof(Management.ServiceFault))]
-		Management.VersionsInfo GetVersions();
+		Management.VersionInfo GetVersions();
 	}
 
 	#endregion
@@ -99,6 +99,35 @@ namespace EvneNo.Services.Management
 		IdNotFound,
 		[EnumMember]
 		Retry
+	}
+
+	#endregion
+
+	#region ServiceFault
+
+	/// <summary>
+	/// Class: ServiceFault
+	/// </summary>
+	[DataContract(Namespace = "http://www.evneno.example/Services/Management")]
+	public class ServiceFault
+	{
+		/// <summary>
+		/// Default constructor
+		/// </summary>
+		public ServiceFault()
+		{
+		}
+
+		/// <summary>
+		/// Constructor
+		/// </summary>
+		public ServiceFault(ErrorCode code)
+		{
+			Code = code;
+		}
+
+		[DataMember]
+		public ErrorCode Code { get; set; }
 	}
 
 	#endregion

@@ -1,0 +1,55 @@
+#!/usr/bin/env bash
+# Builds the web site into site/ and serves it on 127.0.0.1: nginx on PORT (default 8080) hands the requests over
+# FastCGI to Debian's fastcgi-mono-server4 (the ASP.NET host). Debian's xsp4 (mono-xsp4 4.2) does not start under
+# Mono 6.8. Applications: /Services (006: ImportService.svc, ManagementService.svc).
+# Usage: web/start.sh [PORT]   (stops with Ctrl-C; FCGI_PORT, default 9000, is the FastCGI port)
+set -euo pipefail
+cd "$(dirname "$0")/.."
+ROOT=$(pwd)
+PORT=${1:-8080}
+FCGI_PORT=${FCGI_PORT:-9000}
+SITE=$ROOT/site
+
+dotnet build 006_EvneNoServices/EvneNo.Services.csproj -nologo -v q -clp:ErrorsOnly
+mkdir -p "$SITE/Services/bin" "$SITE/Uploads" "$SITE/nginx/temp"
+cp 006_EvneNoServices/site/* "$SITE/Services/"
+cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
+APPLICATIONS="/Services:$SITE/Services/"
+
+cat > "$SITE/nginx/nginx.conf" <<CONF
+daemon off;
+worker_processes 1;
+pid $SITE/nginx/nginx.pid;
+error_log $SITE/nginx/error.log;
+events { worker_connections 64; }
+http {
+	access_log $SITE/nginx/access.log;
+	client_body_temp_path $SITE/nginx/temp/body;
+	fastcgi_temp_path $SITE/nginx/temp/fastcgi;
+	proxy_temp_path $SITE/nginx/temp/proxy;
+	uwsgi_temp_path $SITE/nginx/temp/uwsgi;
+	scgi_temp_path $SITE/nginx/temp/scgi;
+	client_max_body_size 16m;
+	server {
+		listen 127.0.0.1:$PORT;
+		root $SITE;
+		location / {
+			fastcgi_pass 127.0.0.1:$FCGI_PORT;
+			include /etc/nginx/fastcgi_params;
+			fastcgi_param PATH_INFO "";
+			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
+		}
+	}
+}
+CONF
+
+nginx -e "$SITE/nginx/error.log" -c "$SITE/nginx/nginx.conf" &
+NGINX=$!
+# ASP.NET loads bin/ from shadow copies: the native SQLite library (System.Data.SQLite) is found on the library path
+LD_LIBRARY_PATH="$SITE/Services/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}" \
+	fastcgi-mono-server4 /applications="$APPLICATIONS" /socket=tcp:127.0.0.1:$FCGI_PORT &
+FASTCGI=$!
+trap 'kill $NGINX $FASTCGI 2>/dev/null' EXIT
+trap 'exit 0' INT TERM
+echo "Serving http://127.0.0.1:$PORT/Services/ImportService.svc and /Services/ManagementService.svc"
+wait
