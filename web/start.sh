@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Builds the web site into site/ and serves it on 127.0.0.1: nginx on PORT (default 8080) hands the requests over
 # FastCGI to Debian's fastcgi-mono-server4 (the ASP.NET host). Debian's xsp4 (mono-xsp4 4.2) does not start under
-# Mono 6.8. Applications: /Services (006: ImportService.svc, ManagementService.svc).
+# Mono 6.8. Applications: /Services (006: ImportService.svc, ManagementService.svc) and /Console (002 + 004).
 # Usage: web/start.sh [PORT]   (stops with Ctrl-C; FCGI_PORT, default 9000, is the FastCGI port)
 set -euo pipefail
 cd "$(dirname "$0")/.."
@@ -14,7 +14,8 @@ dotnet build 006_EvneNoServices/EvneNo.Services.csproj -nologo -v q -clp:ErrorsO
 mkdir -p "$SITE/Services/bin" "$SITE/Uploads" "$SITE/nginx/temp"
 cp 006_EvneNoServices/site/* "$SITE/Services/"
 cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
-APPLICATIONS="/Services:$SITE/Services/"
+web/console.sh
+APPLICATIONS="/Services:$SITE/Services/,/Console:$SITE/Console/"
 
 cat > "$SITE/nginx/nginx.conf" <<CONF
 daemon off;
@@ -46,10 +47,10 @@ CONF
 nginx -e "$SITE/nginx/error.log" -c "$SITE/nginx/nginx.conf" &
 NGINX=$!
 # ASP.NET loads bin/ from shadow copies: the native SQLite library (System.Data.SQLite) is found on the library path
-LD_LIBRARY_PATH="$SITE/Services/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}" \
+LD_LIBRARY_PATH="$SITE/Services/bin:$SITE/Console/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}" \
 	fastcgi-mono-server4 /applications="$APPLICATIONS" /socket=tcp:127.0.0.1:$FCGI_PORT &
 FASTCGI=$!
 trap 'kill $NGINX $FASTCGI 2>/dev/null' EXIT
 trap 'exit 0' INT TERM
-echo "Serving http://127.0.0.1:$PORT/Services/ImportService.svc and /Services/ManagementService.svc"
+echo "Serving http://127.0.0.1:$PORT/Console/Default.aspx, /Services/ImportService.svc and /Services/ManagementService.svc"
 wait

@@ -138,6 +138,21 @@ namespace Coolite.Ext.Web
 
     public class HtmlEditor : TextArea
     {
+        public bool EnableAlignments { get; set; }
+
+        public bool EnableColors { get; set; }
+
+        public bool EnableFont { get; set; }
+
+        public bool EnableFontSize { get; set; }
+
+        public bool EnableFormat { get; set; }
+
+        public bool EnableLinks { get; set; }
+
+        public bool EnableLists { get; set; }
+
+        public bool EnableSourceEdit { get; set; }
     }
 
     public class NumberField : TextFieldBase

@@ -105,7 +105,7 @@ namespace Coolite.Ext.Web
 
         public int ScrollOffset { get; set; }
 
-        public JFunction GetRowClass { get; set; }
+        public JFunction GetRowClass { get; } = new JFunction();
     }
 
     public class GroupingView : GridView

@@ -69,7 +69,7 @@ namespace Coolite.Ext.Web
 
         public void AddScript(string format, params object[] args)
         {
-            this.AddScript(String.Format(format, args));
+            base.AddScript(String.Format(format, args));
         }
 
         public void RegisterIcon(Icon icon)

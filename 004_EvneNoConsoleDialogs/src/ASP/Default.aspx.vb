@@ -129,9 +129,9 @@ Namespace Global.ASP
             Dim ctrl As HtmlLink = New HtmlLink()
             ' The href is relative, so the browser resolves it against the page URL and the icon
             ' file must be reachable next to this page.
-            ctrl.SetAttribute("rel", "icon")
+            DirectCast(ctrl, IAttributeAccessor).SetAttribute("rel", "icon")
             ctrl.Href = "favicon.ico"
-            ctrl.SetAttribute("type", "image/x-icon")
+            DirectCast(ctrl, IAttributeAccessor).SetAttribute("type", "image/x-icon")
             Return ctrl
         End Function
 

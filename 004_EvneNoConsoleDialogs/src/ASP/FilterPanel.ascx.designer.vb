@@ -203,6 +203,12 @@ Partial Public Class controls_filterpanel_ascx
         Return __ctrl
     End Function
 
+    Public Sub __DataBinding__control7(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim target As DropDownList = DirectCast(sender, DropDownList)
+        Dim container As DataListItem = DirectCast(target.BindingContainer, DataListItem)
+        target.SelectedValue = System.Convert.ToString(CInt(CType(TryCast(container.DataItem, Filtering.IntFilterCondition), Filtering.FilterCondition(Of Integer, Filtering.IntConditionOperator)).Operator), System.Globalization.CultureInfo.CurrentCulture)
+    End Sub
+
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control8() As TextBox
         Dim __ctrl As New TextBox()
@@ -214,6 +220,12 @@ Partial Public Class controls_filterpanel_ascx
         AddHandler __ctrl.TextChanged, AddressOf MyBase.intValueTextBox_TextChanged
         Return __ctrl
     End Function
+
+    Public Sub __DataBinding__control8(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim target As TextBox = DirectCast(sender, TextBox)
+        Dim container As DataListItem = DirectCast(target.BindingContainer, DataListItem)
+        target.Text = System.Convert.ToString(CType(TryCast(container.DataItem, Filtering.IntFilterCondition), Filtering.FilterCondition(Of Integer, Filtering.IntConditionOperator)).Value, System.Globalization.CultureInfo.CurrentCulture)
+    End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control9() As AjaxControlToolkit.FilteredTextBoxExtender
@@ -291,6 +303,12 @@ Partial Public Class controls_filterpanel_ascx
         Return __ctrl
     End Function
 
+    Public Sub __DataBinding__control13(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim target As DropDownList = DirectCast(sender, DropDownList)
+        Dim container As DataListItem = DirectCast(target.BindingContainer, DataListItem)
+        target.SelectedValue = System.Convert.ToString(CInt(CType(TryCast(container.DataItem, Filtering.StringFilterCondition), Filtering.FilterCondition(Of String, Filtering.StringConditionOperator)).Operator), System.Globalization.CultureInfo.CurrentCulture)
+    End Sub
+
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control14() As TextBox
         Dim __ctrl As New TextBox()
@@ -302,6 +320,12 @@ Partial Public Class controls_filterpanel_ascx
         AddHandler __ctrl.TextChanged, AddressOf MyBase.stringValueTextBox_TextChanged
         Return __ctrl
     End Function
+
+    Public Sub __DataBinding__control14(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim target As TextBox = DirectCast(sender, TextBox)
+        Dim container As DataListItem = DirectCast(target.BindingContainer, DataListItem)
+        target.Text = System.Convert.ToString(CType(TryCast(container.DataItem, Filtering.StringFilterCondition), Filtering.FilterCondition(Of String, Filtering.StringConditionOperator)).Value, System.Globalization.CultureInfo.CurrentCulture)
+    End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control15() As LinkButton
@@ -496,6 +520,12 @@ Partial Public Class controls_filterpanel_ascx
         AddHandler __ctrl.SelectedIndexChanged, AddressOf MyBase.listOperatorsList_IndexChanged
         Return __ctrl
     End Function
+
+    Public Sub __DataBinding__control25(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim target As DropDownList = DirectCast(sender, DropDownList)
+        Dim container As DataListItem = DirectCast(target.BindingContainer, DataListItem)
+        target.SelectedValue = System.Convert.ToString(CInt(CType(TryCast(container.DataItem, Filtering.ListFilterCondition), Filtering.FilterCondition(Of System.Collections.Generic.List(Of Integer), Filtering.ListConditionOperator)).Operator), System.Globalization.CultureInfo.CurrentCulture)
+    End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control26() As TextBox

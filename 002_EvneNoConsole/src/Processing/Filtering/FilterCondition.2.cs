@@ -25,6 +25,8 @@ namespace EvneNo.Console.Processing.Filtering
 	{
 		Nothing,
 		Date,
-		Integer
+		Integer,
+		None = Nothing,
+		Absolute = Date
 	}
 }
