@@ -5,7 +5,7 @@
 set -euo pipefail
 cd "$(dirname "$0")/.."
 ROOT=$(pwd)
-SITE=$ROOT/site
+SITE=${SITE:-$ROOT/site}
 
 layout() {
 	dotnet build 004_EvneNoConsoleDialogs/src/EvneNoConsoleDialogs.vbproj -nologo -v q -clp:ErrorsOnly

@@ -8,7 +8,7 @@ cd "$(dirname "$0")/.."
 ROOT=$(pwd)
 PORT=${1:-8080}
 FCGI_PORT=${FCGI_PORT:-9000}
-SITE=$ROOT/site
+SITE=${SITE:-$ROOT/site}
 
 dotnet build 006_EvneNoServices/EvneNo.Services.csproj -nologo -v q -clp:ErrorsOnly
 mkdir -p "$SITE/Services/bin" "$SITE/Uploads" "$SITE/nginx/temp"
