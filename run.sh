@@ -14,10 +14,13 @@ db() {
     005_EvneNoServerData/Database/apply.sh "${1:-evneno}" ${2:-}
 }
 
-# Builds everything, creates a fresh test database (evneno_test) and runs all tests; prints "N passed, N failed".
+# Builds everything, creates a fresh test database (TEST_DB, default evneno_test) and runs all tests;
+# prints "N passed, N failed".
 test_all() {
+    local test_db=${TEST_DB:-evneno_test}
     build
-    db evneno_test --fresh
+    db "$test_db" --fresh
+    sed -i "s/Database=evneno_test;/Database=$test_db;/" tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll.config
     local total=0 failed=0 skipped=0 status=0
     for dll in tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll tests/EvneNoConsoleDialogs.Tests/bin/Debug/EvneNoConsoleDialogs.Tests.dll; do
         [ -f "$dll" ] || continue

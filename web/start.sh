@@ -2,7 +2,8 @@
 # Builds the web site into site/ and serves it on 127.0.0.1: nginx on PORT (default 8080) hands the requests over
 # FastCGI to Debian's fastcgi-mono-server4 (the ASP.NET host). Debian's xsp4 (mono-xsp4 4.2) does not start under
 # Mono 6.8. Applications: /Services (006: ImportService.svc, ManagementService.svc) and /Console (002 + 004).
-# Usage: web/start.sh [PORT]   (stops with Ctrl-C; FCGI_PORT, default 9000, is the FastCGI port)
+# Usage: web/start.sh [PORT]   (stops with Ctrl-C; FCGI_PORT, default 9000, is the FastCGI port; SITE, default site/,
+# the folder it is laid out in; DB, default evneno, the database)
 set -euo pipefail
 cd "$(dirname "$0")/.."
 ROOT=$(pwd)
@@ -16,6 +17,7 @@ cp 006_EvneNoServices/site/* "$SITE/Services/"
 cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
 web/console.sh
 APPLICATIONS="/Services:$SITE/Services/,/Console:$SITE/Console/"
+sed -i "s/Database=evneno;/Database=${DB:-evneno};/" "$SITE/Services/web.config" "$SITE/Console/web.config"
 
 cat > "$SITE/nginx/nginx.conf" <<CONF
 daemon off;
