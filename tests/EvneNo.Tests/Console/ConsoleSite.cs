@@ -1,0 +1,155 @@
+using System;
+using System.Collections.Generic;
+using System.Configuration;
+using System.Data.Common;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Text;
+using System.Web;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+using Xunit;
+
+namespace EvneNo.Tests.Console
+{
+    /// <summary>
+    /// The console and the services as README's web/start.sh serves them, on the tests' database.
+    /// </summary>
+    public class ConsoleSite : IDisposable
+    {
+        private const int Port = 18080;
+        private readonly Process server;
+
+        public ConsoleSite()
+        {
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "run.sh")))
+                root = Path.GetDirectoryName(root);
+
+            // A database of its own beside the tests', as the console initializes it at its first request.
+            var connection = new DbConnectionStringBuilder { ConnectionString = ConfigurationManager.ConnectionStrings["EvneNo"].ConnectionString };
+            string database = connection["Database"] + "_site";
+            Process.Start(new ProcessStartInfo("bash", "005_EvneNoServerData/Database/apply.sh " + database + " --fresh")
+                { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
+            var start = new ProcessStartInfo("bash", "web/start.sh " + Port) { WorkingDirectory = root, UseShellExecute = false };
+            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site");
+            start.EnvironmentVariables["DB"] = database;
+            start.EnvironmentVariables["FCGI_PORT"] = (Port + 1000).ToString();
+            server = Process.Start(start);
+
+            for (var waited = Stopwatch.StartNew(); ; System.Threading.Thread.Sleep(1000))
+            {
+                try
+                {
+                    NewClient().Get("Default.aspx");
+                    return;
+                }
+                catch (WebException)
+                {
+                    if (server.HasExited || waited.Elapsed.TotalSeconds > 180)
+                        throw;
+                }
+            }
+        }
+
+        public ConsoleClient NewClient()
+        {
+            return new ConsoleClient("http://127.0.0.1:" + Port + "/");
+        }
+
+        public void Dispose()
+        {
+            // The script's trap stops nginx and the ASP.NET host.
+            Process.Start("kill", "-TERM " + server.Id).WaitForExit();
+            server.WaitForExit(30000);
+        }
+    }
+
+    [CollectionDefinition("Console")]
+    public class ConsoleCollection : ICollectionFixture<ConsoleSite>
+    {
+    }
+
+    /// <summary>
+    /// A browser session: GETs pages and sends the Coolite stand-in's AJAX requests (stubs/Coolite.Ext.Web/PROTOCOL.md).
+    /// </summary>
+    public class ConsoleClient
+    {
+        private readonly string baseUrl;
+        private readonly CookieContainer cookies = new CookieContainer();
+
+        public ConsoleClient(string baseUrl)
+        {
+            this.baseUrl = baseUrl;
+        }
+
+        public string Get(string path)
+        {
+            return Send(WebRequest.CreateHttp(baseUrl + "Console/" + path));
+        }
+
+        /// <summary>
+        /// An AjaxEvent, store refresh/save or node load: the target control's UniqueID and the event, with fields
+        /// as name/value pairs.
+        /// </summary>
+        public JObject Ajax(string path, string target, string argument, object extraParams = null, params string[] fields)
+        {
+            var form = new List<string> { "__EVENTTARGET", target, "__EVENTARGUMENT", argument };
+            if (extraParams != null)
+                form.AddRange(new[] { "extraParams", JsonConvert.SerializeObject(extraParams) });
+            form.AddRange(fields);
+            return Post(path, form);
+        }
+
+        public JObject AjaxMethod(string path, string method, object args)
+        {
+            return Post(path, new List<string> { "__EVENTTARGET", string.Empty, "__AjaxMethod", method, "args", JsonConvert.SerializeObject(args) });
+        }
+
+        public ConsoleClient Login(string user, string password)
+        {
+            JObject answer = Ajax("Default.aspx", "login$okButton", "Click", null,
+                "login$userNameTextField", user, "login$passwordTextField", password);
+            Assert.True((bool)answer["success"], (string)answer["errorMessage"]);
+            return this;
+        }
+
+        private JObject Post(string path, IList<string> form)
+        {
+            var body = new StringBuilder();
+            for (int i = 0; i < form.Count; i += 2)
+                body.Append(i == 0 ? string.Empty : "&").Append(HttpUtility.UrlEncode(form[i])).Append('=').Append(HttpUtility.UrlEncode(form[i + 1]));
+
+            HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
+            request.Method = "POST";
+            request.ContentType = "application/x-www-form-urlencoded";
+            byte[] data = Encoding.UTF8.GetBytes(body.ToString());
+            using (Stream stream = request.GetRequestStream())
+                stream.Write(data, 0, data.Length);
+            string location;
+            string answer = Send(request, out location);
+            // A redirect that ends the response before the page answers (e.g. the sign-out) is answered as its script.
+            return location == null ? JObject.Parse(answer) : new JObject { { "success", true }, { "scripts", new JArray("window.location=\"" + location + "\";") } };
+        }
+
+        private string Send(HttpWebRequest request)
+        {
+            string location;
+            return Send(request, out location);
+        }
+
+        private string Send(HttpWebRequest request, out string location)
+        {
+            request.CookieContainer = cookies;
+            request.AllowAutoRedirect = false;
+            using (var response = (HttpWebResponse)request.GetResponse())
+            using (var reader = new StreamReader(response.GetResponseStream()))
+            {
+                location = response.StatusCode == HttpStatusCode.Found ? response.Headers["Location"] : null;
+                return reader.ReadToEnd();
+            }
+        }
+    }
+}
