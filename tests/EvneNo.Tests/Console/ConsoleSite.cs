@@ -19,7 +19,7 @@ namespace EvneNo.Tests.Console
     /// </summary>
     public class ConsoleSite : IDisposable
     {
-        private const int Port = 18080;
+        private readonly int Port = int.Parse(Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080");
         private readonly Process server;
 
         public ConsoleSite()
@@ -34,7 +34,7 @@ namespace EvneNo.Tests.Console
             Process.Start(new ProcessStartInfo("bash", "005_EvneNoServerData/Database/apply.sh " + database + " --fresh")
                 { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
             var start = new ProcessStartInfo("bash", "web/start.sh " + Port) { WorkingDirectory = root, UseShellExecute = false };
-            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site");
+            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
             start.EnvironmentVariables["DB"] = database;
             start.EnvironmentVariables["FCGI_PORT"] = (Port + 1000).ToString();
             server = Process.Start(start);
