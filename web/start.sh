@@ -12,7 +12,7 @@ FCGI_PORT=${FCGI_PORT:-9000}
 SITE=${SITE:-$ROOT/site}
 
 dotnet build 006_EvneNoServices/EvneNo.Services.csproj -nologo -v q -clp:ErrorsOnly
-mkdir -p "$SITE/Services/bin" "$SITE/Uploads" "$SITE/nginx/temp"
+mkdir -p "$SITE/Services/bin" "$SITE/nginx/temp" /var/lib/evneno/uploads /var/lib/evneno/mail
 cp 006_EvneNoServices/site/* "$SITE/Services/"
 cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
 web/console.sh

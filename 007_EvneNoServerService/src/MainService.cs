@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.ServiceProcess;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.ServerService.Properties;
-using EvneNo.Services.WindowsServices;
 
 namespace EvneNo.ServerService
 {

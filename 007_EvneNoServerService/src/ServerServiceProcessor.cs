@@ -8,7 +8,6 @@ using EvneNo.Scheduling;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Server.Data.SqlBuilder;
-using EvneNo.Server.Data.SqlBuilder.Extensions;
 
 using EvneNo.ServerService.Properties;
 using EvneNo.Services.Processing;
@@ -181,6 +180,9 @@ namespace EvneNo.ServerService
                 lock (methodLocker)
                 {
                     executeAfterUnlock = true;
+
+                    // the jobs queued once in ServiceJobs (purges, endpoint removals) run on the next tick
+                    EnqueueJobs(JobTypes.DataPurging | JobTypes.RemoveEndpoints | JobTypes.ExportReport);
 
                     if (schedules == null)
                         return;

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Reflection;
 
 namespace EvneNo
 {
@@ -8,19 +9,32 @@ namespace EvneNo
     /// </summary>
     public static class EnumUtility
     {
+        /// <summary>
+        /// The name first declared for the value (a later name of the same value is an alias).
+        /// </summary>
         public static string GetNameFromValue<T>(T value)
         {
-            return Enum.GetName(typeof(T), value) ?? value.ToString();
+            foreach (FieldInfo field in typeof(T).GetFields(BindingFlags.Public | BindingFlags.Static))
+            {
+                if (field.GetValue(null).Equals(value))
+                    return field.Name;
+            }
+
+            return value.ToString();
         }
 
         /// <summary>
-        /// Lists the values of the enumeration with their names.
+        /// Lists the values of the enumeration, each once, with their names, in the order declared.
         /// </summary>
         public static List<IntStringPair> GetValuesAsList<T>()
         {
             var result = new List<IntStringPair>();
-            foreach (T value in Enum.GetValues(typeof(T)))
-                result.Add(new IntStringPair(Convert.ToInt32(value), GetNameFromValue(value)));
+            foreach (FieldInfo field in typeof(T).GetFields(BindingFlags.Public | BindingFlags.Static))
+            {
+                int value = Convert.ToInt32(field.GetValue(null));
+                if (!result.Exists(pair => pair.First == value))
+                    result.Add(new IntStringPair(value, field.Name));
+            }
 
             return result;
         }

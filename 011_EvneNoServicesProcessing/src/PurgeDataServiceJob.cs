@@ -11,7 +11,7 @@ namespace EvneNo.Services.Processing
 	/// <summary>
 	/// Purges match or log data selected by the job filter.
 	/// </summary>
-	[DataContract]
+	[DataContract(Name = "PurgeData", Namespace = "http://www.evneno.com")]
 	class PurgeDataServiceJob : PurgeDataContract
 	{
 		const uint DeleteCount = 1000u;

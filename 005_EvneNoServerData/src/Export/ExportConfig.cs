@@ -5,6 +5,7 @@ using System.Net.Mail;
 using System.Runtime.Serialization;
 using System.Text;
 using System.Configuration;
+using System.Net.Configuration;
 using EvneNo.Server.Data.Matches;
 using EvneNo.Server.Data.Processing;
 
@@ -146,6 +147,14 @@ namespace EvneNo.Server.Data.Export
 		public void SendByEmail(IExporter exporter, Stream stream, string recipients, string body)
 		{			
 			var smtpClient = new SmtpClient();
+
+			// Mono's SmtpClient leaves the delivery method of <system.net><mailSettings><smtp> unread
+			var smtpSection = ConfigurationManager.GetSection("system.net/mailSettings/smtp") as SmtpSection;
+			if (smtpSection != null && smtpSection.DeliveryMethod == SmtpDeliveryMethod.SpecifiedPickupDirectory)
+			{
+				smtpClient.DeliveryMethod = smtpSection.DeliveryMethod;
+				smtpClient.PickupDirectoryLocation = smtpSection.SpecifiedPickupDirectory.PickupDirectoryLocation;
+			}
 
 			bool enableSsl;
 			if (bool.TryParse(ConfigurationManager.AppSettings["SmtpEnableSSL"], out enableSsl))

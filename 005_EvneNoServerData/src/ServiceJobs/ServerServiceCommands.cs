@@ -12,7 +12,6 @@ namespace EvneNo.Server.Data.ServiceJobs
             {
                 var jobType = (JobTypes)pair.First;
                 if (jobType == JobTypes.ExportReport) continue;
-                if (result.Exists(item => item.Second == jobType)) continue; // an alias of a listed job
                 result.Add(new Pair<int, JobTypes>(i++, jobType));
             }
 

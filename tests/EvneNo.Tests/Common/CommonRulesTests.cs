@@ -17,7 +17,8 @@ namespace EvneNo.Tests.Common
             Read = 1,
             Write = 2,
             Delete = 4,
-            All = 7
+            All = 7,
+            Everything = All
         }
 
         [DataContract]
@@ -73,6 +74,7 @@ namespace EvneNo.Tests.Common
             List<IntStringPair> values = EnumUtility.GetValuesAsList<Rights>(3);
             Assert.Equal(new[] { "None", "Read", "Write" }, values.ConvertAll(p => p.Second).ToArray());
             Assert.Equal(5, EnumUtility.GetValuesAsList<Rights>().Count);
+            Assert.Equal("All", EnumUtility.GetNameFromValue(Rights.Everything));
         }
 
         [Fact]
