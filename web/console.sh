@@ -12,6 +12,9 @@ layout() {
 	rm -rf "$SITE/Console/bin"
 	mkdir -p "$SITE/Console/bin" "$SITE/Content"
 	cp -r 004_EvneNoConsoleDialogs/site/. "$SITE/Console/"
+	# The console reads App_Data/Definitions.xml and serves it as Content/Definitions.xml (DefinitionsUpdateUrl).
+	mkdir -p "$SITE/Console/Content"
+	cp 004_EvneNoConsoleDialogs/site/App_Data/Definitions.xml "$SITE/Console/Content/"
 	mv "$SITE/Console/precompiled/"*.compiled "$SITE/Console/bin/"
 	rmdir "$SITE/Console/precompiled"
 	cp -r 004_EvneNoConsoleDialogs/src/bin/Debug/. "$SITE/Console/bin/"

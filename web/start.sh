@@ -18,6 +18,8 @@ cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
 web/console.sh
 APPLICATIONS="/Services:$SITE/Services/,/Console:$SITE/Console/"
 sed -i "s/Database=evneno;/Database=${DB:-evneno};/" "$SITE/Services/web.config" "$SITE/Console/web.config"
+# the console's update URLs point at this site
+sed -i "s#http://127.0.0.1:8080/#http://127.0.0.1:$PORT/#" "$SITE/Console/web.config"
 
 cat > "$SITE/nginx/nginx.conf" <<CONF
 daemon off;

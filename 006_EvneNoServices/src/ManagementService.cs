@@ -23,6 +23,7 @@ namespace EvneNo.Services
 		private const string SpGetPolicies = "Management_GetPolicies";
 		private const string SpConfirmPolicies = "Management_ConfirmPolicies";
 		private const string SpReportTaskState = "Management_ReportTaskState";
+		private const string SpGetTasks = "Management_GetTasks";
 
 		/// <summary>
 		/// Get the ID of the endpoint registered with the GUID
@@ -88,21 +89,40 @@ namespace EvneNo.Services
 		}
 
 		/// <summary>
-		/// Get client policies: the policies that apply to the client, merged by priority
+		/// Get client policies: the policies that apply to the client, merged by priority, with their tasks
 		/// </summary>
 		public string[] GetPolicies(Guid id)
 		{
 			var policies = new List<Policy>();
+			var tasks = new Policy();
 			using(var db = new DataHelper())
-			using(var reader = new RowReader(SpGetPolicies, CommandBehavior.Default, db, GetEndpointId(db, id)))
 			{
-				while(reader.Read())
+				int endpointId = GetEndpointId(db, id);
+				using(var reader = new RowReader(SpGetPolicies, CommandBehavior.Default, db, endpointId))
 				{
-					Policy policy = Policy.FromXmlString(reader.GetString(0));
-					policy.Priority = reader.GetInt(1);
-					policies.Add(policy);
+					while(reader.Read())
+					{
+						Policy policy = Policy.FromXmlString(reader.GetString(0));
+						policy.Priority = reader.GetInt(1);
+						policies.Add(policy);
+					}
+				}
+				// the tasks are kept beside the policies' definitions
+				using(var reader = new RowReader(SpGetTasks, CommandBehavior.Default, db, endpointId))
+				{
+					while(reader.Read())
+					{
+						Task task = Task.FromXmlString(reader.GetString(2));
+						if(task == null)
+							continue;
+						task.ID = reader.GetGuid(0);
+						task.Name = reader.GetString(1);
+						tasks.Tasks.Add(task);
+					}
 				}
 			}
+			if(tasks.Tasks.Count > 0)
+				policies.Add(tasks);
 
 			string merged = Policy.MergePolicies(policies);
 			return merged == null ? new string[0] : new[] { merged };

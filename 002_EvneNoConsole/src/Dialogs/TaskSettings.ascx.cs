@@ -33,7 +33,7 @@ namespace EvneNo.Console.Dialogs
 				{
 					items.Add(new
 					{
-						Text = texts[i],
+						Name = texts[i],
 						Value = (int) values[i]
 					});
 				}
