@@ -20,7 +20,7 @@ test_all() {
     local test_db=${TEST_DB:-evneno_test}
     build
     db "$test_db" --fresh
-    sed -i "s/Database=evneno_test;/Database=$test_db;/" tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll.config
+    sed -i "s/Database=[^;]*;/Database=$test_db;/" tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll.config
     local total=0 failed=0 skipped=0 status=0
     for dll in tests/EvneNo.Tests/bin/Debug/EvneNo.Tests.dll tests/EvneNoConsoleDialogs.Tests/bin/Debug/EvneNoConsoleDialogs.Tests.dll; do
         [ -f "$dll" ] || continue
