@@ -33,8 +33,12 @@ namespace EvneNo.Tests.Console
             string database = connection["Database"] + "_site";
             Process.Start(new ProcessStartInfo("bash", "005_EvneNoServerData/Database/apply.sh " + database + " --fresh")
                 { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
-            var start = new ProcessStartInfo("bash", "web/start.sh " + Port) { WorkingDirectory = root, UseShellExecute = false };
-            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
+            string folder = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
+            Directory.CreateDirectory(folder);
+            // Its output goes to a file of its own, so that it holds no pipe of the test runner's.
+            var start = new ProcessStartInfo("bash", string.Format("-c \"exec web/start.sh {0} > '{1}/start.log' 2>&1\"", Port, folder))
+                { WorkingDirectory = root, UseShellExecute = false };
+            start.EnvironmentVariables["SITE"] = folder;
             start.EnvironmentVariables["DB"] = database;
             start.EnvironmentVariables["FCGI_PORT"] = (Port + 1000).ToString();
             server = Process.Start(start);
@@ -49,7 +53,10 @@ namespace EvneNo.Tests.Console
                 catch (WebException)
                 {
                     if (server.HasExited || waited.Elapsed.TotalSeconds > 180)
+                    {
+                        Dispose();
                         throw;
+                    }
                 }
             }
         }
