@@ -16,6 +16,8 @@ mkdir -p "$SITE/Services/bin" "$SITE/Uploads" "$SITE/nginx/temp"
 cp 006_EvneNoServices/site/* "$SITE/Services/"
 cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
 web/console.sh
+# the client update files that the console downloads are served by this site (ClientVersionInfoUrl, LatestVersion.ini)
+sed -i "s#http://127.0.0.1:8080/#http://127.0.0.1:$PORT/#" "$SITE/Console/web.config" "$SITE/Console/Content/LatestVersion.ini"
 APPLICATIONS="/Services:$SITE/Services/,/Console:$SITE/Console/"
 sed -i "s/Database=evneno;/Database=${DB:-evneno};/" "$SITE/Services/web.config" "$SITE/Console/web.config"
 
