@@ -22,6 +22,11 @@ namespace EvneNo.Tests.Console
         private readonly int Port = int.Parse(Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080");
         private readonly Process server;
 
+        /// <summary>
+        /// The folder the site is laid out in (SITE): Console/web.config, Mail/.
+        /// </summary>
+        public readonly string Folder;
+
         public ConsoleSite()
         {
             string root = AppDomain.CurrentDomain.BaseDirectory;
@@ -34,7 +39,7 @@ namespace EvneNo.Tests.Console
             Process.Start(new ProcessStartInfo("bash", "005_EvneNoServerData/Database/apply.sh " + database + " --fresh")
                 { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
             var start = new ProcessStartInfo("bash", "web/start.sh " + Port) { WorkingDirectory = root, UseShellExecute = false };
-            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
+            start.EnvironmentVariables["SITE"] = Folder = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
             start.EnvironmentVariables["DB"] = database;
             start.EnvironmentVariables["FCGI_PORT"] = (Port + 1000).ToString();
             server = Process.Start(start);
@@ -106,6 +111,30 @@ namespace EvneNo.Tests.Console
         public JObject AjaxMethod(string path, string method, object args)
         {
             return Post(path, new List<string> { "__EVENTTARGET", string.Empty, "__AjaxMethod", method, "args", JsonConvert.SerializeObject(args) });
+        }
+
+        /// <summary>
+        /// A postback of the page's ASP.NET controls (fields as name/value pairs, __EVENTTARGET first): the page's HTML,
+        /// or with an UpdatePanel's UniqueID, the panel's partial answer to the async postback its script sends.
+        /// </summary>
+        public string PostBack(string path, string updatePanel, params string[] fields)
+        {
+            var form = new List<string>(fields);
+            if (updatePanel != null)
+                form.AddRange(new[] { "scriptManager", updatePanel + "|" + fields[1], "__ASYNCPOST", "true" });
+            var body = new StringBuilder();
+            for (int i = 0; i < form.Count; i += 2)
+                body.Append(i == 0 ? string.Empty : "&").Append(HttpUtility.UrlEncode(form[i])).Append('=').Append(HttpUtility.UrlEncode(form[i + 1]));
+
+            HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
+            request.Method = "POST";
+            request.ContentType = "application/x-www-form-urlencoded";
+            if (updatePanel != null)
+                request.Headers["X-MicrosoftAjax"] = "Delta=true";
+            byte[] data = Encoding.UTF8.GetBytes(body.ToString());
+            using (Stream stream = request.GetRequestStream())
+                stream.Write(data, 0, data.Length);
+            return Send(request);
         }
 
         public ConsoleClient Login(string user, string password)
