@@ -3,7 +3,7 @@
 # FastCGI to Debian's fastcgi-mono-server4 (the ASP.NET host). Debian's xsp4 (mono-xsp4 4.2) does not start under
 # Mono 6.8. Applications: /Services (006: ImportService.svc, ManagementService.svc) and /Console (002 + 004).
 # Usage: web/start.sh [PORT]   (stops with Ctrl-C; FCGI_PORT, default 9000, is the FastCGI port; SITE, default site/,
-# the folder it is laid out in; DB, default evneno, the database)
+# the folder it is laid out in, e-mail in SITE/Mail; DB, default evneno, the database)
 set -euo pipefail
 cd "$(dirname "$0")/.."
 ROOT=$(pwd)
@@ -18,6 +18,8 @@ cp -r 006_EvneNoServices/bin/Debug/. "$SITE/Services/bin/"
 web/console.sh
 APPLICATIONS="/Services:$SITE/Services/,/Console:$SITE/Console/"
 sed -i "s/Database=evneno;/Database=${DB:-evneno};/" "$SITE/Services/web.config" "$SITE/Console/web.config"
+mkdir -p "$SITE/Mail"
+sed -i "s|pickupDirectoryLocation=\"[^\"]*\"|pickupDirectoryLocation=\"$SITE/Mail\"|" "$SITE/Console/web.config"
 
 cat > "$SITE/nginx/nginx.conf" <<CONF
 daemon off;

@@ -389,9 +389,36 @@ namespace Coolite.Ext.Web
     {
     }
 
-    public class FieldSet : PanelBase
+    /// <summary>With CheckboxToggle, its check box posts under its UniqueID: checked ("true"/"on") expands it, else it collapses.</summary>
+    public class FieldSet : PanelBase, IPostBackDataHandler
     {
         public bool CheckboxToggle { get; set; }
+
+        public bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
+        {
+            string value = postCollection[postDataKey];
+            this.Collapsed = !(value == "on" || String.Equals(value, "true", StringComparison.OrdinalIgnoreCase));
+            return false;
+        }
+
+        public void RaisePostDataChangedEvent()
+        {
+        }
+
+        protected override void RenderContents(HtmlTextWriter writer)
+        {
+            if (this.CheckboxToggle)
+            {
+                writer.AddAttribute(HtmlTextWriterAttribute.Type, "checkbox");
+                writer.AddAttribute(HtmlTextWriterAttribute.Name, this.UniqueID);
+                writer.AddAttribute(HtmlTextWriterAttribute.Value, "true");
+                if (!this.Collapsed)
+                    writer.AddAttribute(HtmlTextWriterAttribute.Checked, "checked");
+                writer.RenderBeginTag(HtmlTextWriterTag.Input);
+                writer.RenderEndTag();
+            }
+            base.RenderContents(writer);
+        }
     }
 
     public class Tab : PanelBase

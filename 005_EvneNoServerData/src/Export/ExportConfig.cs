@@ -157,6 +157,14 @@ namespace EvneNo.Server.Data.Export
 			
 			smtpClient.Timeout = timeoutInSeconds * 1000;
 
+			// Mono's SmtpClient takes the host and sender from the config file, but not the pickup folder delivery
+			var smtp = ConfigurationManager.GetSection("system.net/mailSettings/smtp") as System.Net.Configuration.SmtpSection;
+			if (smtp != null && smtp.DeliveryMethod == SmtpDeliveryMethod.SpecifiedPickupDirectory)
+			{
+				smtpClient.DeliveryMethod = smtp.DeliveryMethod;
+				smtpClient.PickupDirectoryLocation = smtp.SpecifiedPickupDirectory.PickupDirectoryLocation;
+			}
+
 			var mail = new MailMessage();
 			
 			mail.Subject = Title;

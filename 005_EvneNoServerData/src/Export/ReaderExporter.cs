@@ -47,8 +47,8 @@ namespace EvneNo.Server.Data.Export
 
                     while (reader.Read())
                     {
-                        for (int i = 0; i < length; ++i)
-                            dictionary.Values[keys[i]] = reader.GetNValue(config.ColumnsOrder[i]);
+                        for (int i = 0; i < reader.Reader.FieldCount; ++i) // all columns: the processors read those not exported too
+                            dictionary.Values[reader.Reader.GetName(i)] = reader.GetNValue(i);
 
                         if (processors != null)
                             foreach (var processor in processors)

@@ -22,6 +22,11 @@ namespace EvneNo.Tests.Console
         private readonly int Port = int.Parse(Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080");
         private readonly Process server;
 
+        /// <summary>
+        /// The folder the site is laid out in (SITE): Console/web.config, Mail/.
+        /// </summary>
+        public readonly string Folder;
+
         public ConsoleSite()
         {
             string root = AppDomain.CurrentDomain.BaseDirectory;
@@ -34,7 +39,7 @@ namespace EvneNo.Tests.Console
             Process.Start(new ProcessStartInfo("bash", "005_EvneNoServerData/Database/apply.sh " + database + " --fresh")
                 { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
             var start = new ProcessStartInfo("bash", "web/start.sh " + Port) { WorkingDirectory = root, UseShellExecute = false };
-            start.EnvironmentVariables["SITE"] = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
+            start.EnvironmentVariables["SITE"] = Folder = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + Port);
             start.EnvironmentVariables["DB"] = database;
             start.EnvironmentVariables["FCGI_PORT"] = (Port + 1000).ToString();
             server = Process.Start(start);
@@ -116,7 +121,26 @@ namespace EvneNo.Tests.Console
             return this;
         }
 
-        private JObject Post(string path, IList<string> form)
+        /// <summary>
+        /// A form POST that answers a file (e.g. an AjaxEvent with IsUpload): its bytes and the name that
+        /// Content-Disposition gives; an answer without one fails with its text.
+        /// </summary>
+        public byte[] Download(string path, out string fileName, params string[] form)
+        {
+            HttpWebRequest request = CreatePost(path, form);
+            request.CookieContainer = cookies;
+            using (var response = (HttpWebResponse)request.GetResponse())
+            using (var data = new MemoryStream())
+            {
+                response.GetResponseStream().CopyTo(data);
+                fileName = response.Headers["Content-Disposition"];
+                Assert.True(fileName != null, Encoding.UTF8.GetString(data.ToArray()));
+                fileName = fileName.Substring(fileName.IndexOf("filename=") + 9);
+                return data.ToArray();
+            }
+        }
+
+        private HttpWebRequest CreatePost(string path, IList<string> form)
         {
             var body = new StringBuilder();
             for (int i = 0; i < form.Count; i += 2)
@@ -128,6 +152,12 @@ namespace EvneNo.Tests.Console
             byte[] data = Encoding.UTF8.GetBytes(body.ToString());
             using (Stream stream = request.GetRequestStream())
                 stream.Write(data, 0, data.Length);
+            return request;
+        }
+
+        private JObject Post(string path, IList<string> form)
+        {
+            HttpWebRequest request = CreatePost(path, form);
             string location;
             string answer = Send(request, out location);
             // A redirect that ends the response before the page answers (e.g. the sign-out) is answered as its script.

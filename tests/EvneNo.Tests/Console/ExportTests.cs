@@ -1,0 +1,245 @@
+using System;
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Security.Cryptography;
+using System.Text;
+using EvneNo.Server.Data;
+using EvneNo.Server.Data.ServiceJobs;
+using EvneNo.Services.Processing;
+using EvneNo.Services.Processing.LogDataImport;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+using Xunit;
+
+namespace EvneNo.Tests.Console
+{
+    [Collection("Console")]
+    public class ExportTests
+    {
+        private class UploadConfig : IUploadConfig
+        {
+            public Guid Id { get; set; }
+
+            public string FilePath
+            {
+                get { return Path.Combine(Path.GetTempPath(), Id.ToString()); }
+            }
+        }
+
+        private class Running : IServiceProcessor
+        {
+            public bool IsStop
+            {
+                get { return false; }
+            }
+        }
+
+        private const string ReportId = "8f8e5d1c-0b7a-4c1e-9d4a-3e2f1a0b9c01";
+
+        private static AppDomain siteDomain;
+
+        private readonly ConsoleSite site;
+        private readonly ConsoleClient client;
+        private readonly string endpointNode;
+
+        public ExportTests(ConsoleSite site)
+        {
+            this.site = site;
+            client = site.NewClient().Login("admin", "admin");
+            endpointNode = InSite(site.Folder, ImportOnce);
+        }
+
+        /// <summary>
+        /// The export dialog's Export button: the grid's export request (WebExportParams) and the dialog's fields.
+        /// </summary>
+        private byte[] Download(object request, out string fileName, params string[] fields)
+        {
+            return client.Download("Default.aspx", out fileName, new[] { "__EVENTTARGET", "export$okButton", "__EVENTARGUMENT", "Click",
+                "extraParams", JsonConvert.SerializeObject(new { data = JsonConvert.SerializeObject(request), schedule = false }) }.Concat(fields).ToArray());
+        }
+
+        [Fact]
+        public void MatchGridExportsToCsv()
+        {
+            string fileName;
+            var csv = Encoding.UTF8.GetString(Download(new { ExportId = "matchDataControl_grid", Format = "CSV", Range = "All", Data = new[] { endpointNode },
+                ColumnsOrder = new[] { 5, 1, 6 }, Sort = new { Field = "Count", Direction = "DESC" } }, out fileName));
+
+            Assert.Equal("MatchData.csv", fileName);
+            Assert.Equal(new[] { "\"123-45-6789\",\"EXPORT-1\",\"3\"", "\"987-65-4321\",\"EXPORT-1\",\"2\"", "\"4111111111111111\",\"EXPORT-1\",\"1\"" },
+                csv.Split(new[] { "\r\n", "\n" }, StringSplitOptions.RemoveEmptyEntries));
+        }
+
+        [Fact]
+        public void LogGridExportsToPdf()
+        {
+            string fileName;
+            var pdf = new iTextSharp.text.pdf.PdfReader(Download(new { ExportId = "logDataControl_grid", Format = "PDF", Range = "Visible", Offset = 0, PageSize = 2,
+                Data = new[] { "0" }, ColumnsOrder = new[] { 4, 0, 1 } }, out fileName));
+
+            Assert.Equal("LogData.pdf", fileName);
+            Assert.Equal(1, pdf.NumberOfPages);
+            Assert.Equal("Log Data Export", pdf.Info["Title"]);
+        }
+
+        [Fact]
+        public void ReportExportsChartAndGridToPdf()
+        {
+            InSite(site.Folder, AddReport);
+            string fileName;
+            var pdf = new iTextSharp.text.pdf.PdfReader(Download(new { ExportId = "reportsControl_grid", Format = "PDF", Range = "All",
+                Data = new[] { ReportId, "True", "True" }, ColumnsOrder = new[] { 1, 0 } }, out fileName));
+
+            Assert.Equal("Report.pdf", fileName);
+            Assert.Equal(2, pdf.NumberOfPages); // the chart, then the grid
+            Assert.Equal("Matches by type", pdf.Info["Title"]);
+        }
+
+        [Fact]
+        public void ExportIsSentByEmail()
+        {
+            var answer = Ajax(new { ExportId = "logDataControl_grid", Format = "CSV", Range = "All", Data = new[] { "0" }, ColumnsOrder = new[] { 3, 4 } }, false,
+                "export$emailFieldSet", "true", "export$recipientsTextField", "boss@example.com", "export$bodyTextArea", "The logs.");
+            Assert.True((bool)answer["success"], (string)answer["errorMessage"]);
+
+            var mail = ReadMail(site.Folder, "boss@example.com");
+            Assert.Contains("Subject: Log Data Export", mail);
+            Assert.Contains("LogData.csv", mail);
+        }
+
+        [Fact]
+        public void ScheduledExportIsMailedWhenTheServiceRunsIt()
+        {
+            Assert.True((bool)client.Ajax("Default.aspx", "exportSchedule$dialog", "BeforeShow", new { clear = true })["success"]);
+            var schedule = client.Ajax("Default.aspx", "exportSchedule$okButton", "Click", null, "exportSchedule$schedule$monthlyRadio", "true",
+                "exportSchedule$schedule$daysTriggerField", "1,Last", "exportSchedule$schedule$monthsTriggerField", "Jan,Jul",
+                "exportSchedule$schedule$startDateField", "2024-01-01", "exportSchedule$schedule$startTimeField", "02:00");
+            Assert.True((bool)schedule["success"], (string)schedule["errorMessage"]);
+
+            var answer = Ajax(new { ExportId = "matchDataControl_grid", Format = "PDF", Range = "All", Data = new[] { "0" }, ColumnsOrder = Enumerable.Range(0, 10) }, true,
+                "export$emailFieldSet", "true", "export$recipientsTextField", "audit@example.com");
+            Assert.Equal("1", (string)answer["extraParamsResponse"]["Schedule"]);
+
+            Assert.Equal((string)schedule["extraParamsResponse"]["Info"], InSite(site.Folder, RunScheduledExport));
+            var mail = ReadMail(site.Folder, "audit@example.com");
+            Assert.Contains("MatchData.pdf", mail);
+        }
+
+        [Fact]
+        public void ChartExportPageAnswersTheImageItIsSent()
+        {
+            string fileName;
+            using (var image = new System.Drawing.Bitmap(new MemoryStream(client.Download("flash/charts/export.aspx", out fileName,
+                "width", "3", "height", "2", "r0", "ff0000:2,0000ff", "r1", "00ff00:3"))))
+            {
+                Assert.Equal("chart.png", fileName);
+                Assert.Equal(new[] { 0xff0000, 0xff0000, 0x0000ff, 0x00ff00 },
+                    new[] { image.GetPixel(0, 0), image.GetPixel(1, 0), image.GetPixel(2, 0), image.GetPixel(2, 1) }.Select(c => c.ToArgb() & 0xffffff));
+            }
+        }
+
+        private JObject Ajax(object request, bool schedule, params string[] fields)
+        {
+            return client.Ajax("Default.aspx", "export$okButton", "Click", new { data = JsonConvert.SerializeObject(request), schedule }, fields);
+        }
+
+        private static string ReadMail(string siteFolder, string recipient)
+        {
+            return Directory.GetFiles(Path.Combine(siteFolder, "Mail")).Select(File.ReadAllText).Single(mail => mail.Contains("To: " + recipient));
+        }
+
+        /// <summary>
+        /// Runs code as the server service does, with the console's configuration (its database, keys and mail folder).
+        /// </summary>
+        private static string InSite(string siteFolder, CrossAppDomainDelegate action)
+        {
+            // one domain for all: Mono aborts when Npgsql loads again in a domain made after another was unloaded
+            siteDomain = siteDomain ?? AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
+                ConfigurationFile = Path.Combine(siteFolder, "Console", "web.config") });
+            siteDomain.DoCallBack(action);
+            return (string)siteDomain.GetData("result");
+        }
+
+        private static object Scalar(string sql)
+        {
+            var db = DataHelper.CreateDatabase();
+            return db.ExecuteScalar(db.GetSqlStringCommand(sql));
+        }
+
+        /// <summary>
+        /// A report of matches by type (pie chart) over a grid of matches by endpoint, with the widths of its PDF columns.
+        /// </summary>
+        private static void AddReport()
+        {
+            Scalar(@"INSERT INTO ReportsColumnSets (Id) VALUES ('" + ReportId + @"');
+INSERT INTO ReportsColumns (SetId, Title, Field, Align, ExportConfig) SELECT Id, 'Endpoint', 'Endpoint', 1, '""PDF"": {""Width"": 30}' FROM ReportsColumnSets WHERE Id = '" + ReportId + @"'
+  UNION ALL SELECT Id, 'Matches', 'Matches', 0, NULL FROM ReportsColumnSets WHERE Id = '" + ReportId + @"';
+INSERT INTO Reports (Id, Title, Style, Sql, Flags, DataSql, ColumnSetId) VALUES ('" + ReportId + @"', 'Matches by type', 2,
+  'SELECT t.Name, COUNT(*) FROM MatchData m JOIN MatchTypes t ON t.Id = m.MatchTypeId GROUP BY t.Name', 3,
+  'SELECT e.Name AS Endpoint, COUNT(*) AS Matches FROM MatchData m JOIN Endpoints e ON e.Id = m.EndpointId GROUP BY e.Name', '" + ReportId + @"')");
+        }
+
+        /// <summary>
+        /// What the server service does for the export job of a schedule when its time comes.
+        /// </summary>
+        private static void RunScheduledExport()
+        {
+            using (var db = new DataHelper())
+            using (var reader = new RowReader(new EvneNo.Server.Data.SqlBuilder.SqlSimpleClause("SELECT j.Definition, s.Definition FROM ServiceJobs j JOIN ServiceSchedules s ON s.ServiceJobId = j.Id WHERE j.Type = 8"), db))
+            {
+                Assert.True(reader.Read());
+                MultipleJobItem.CreateJob(JobTypes.ExportReport, reader.GetBytes(0)).Process(new Running());
+                AppDomain.CurrentDomain.SetData("result", ServiceSchedule.FromXmlString(reader.GetString(1)).ToString());
+            }
+        }
+
+        /// <summary>
+        /// Uploads and imports a match file of endpoint EXPORT-1 (3 matches) and a log file of EXPORT-2 (3 lines), once a site;
+        /// answers the tree node of EXPORT-1.
+        /// </summary>
+        private static void ImportOnce()
+        {
+            Func<object> endpoint = () => Scalar("SELECT Id FROM Endpoints WHERE Name = 'EXPORT-1'");
+            AppDomain.CurrentDomain.SetData("result", "e" + endpoint() + "#0");
+            if (endpoint() != null)
+                return;
+
+            const string passPhrase = "export tests";
+            var config = new UploadConfig { Id = Guid.NewGuid() };
+            using (var connection = new SQLiteConnection("Data Source=" + config.FilePath + ";Password=" + passPhrase))
+            {
+                connection.Open();
+                var command = connection.CreateCommand();
+                command.CommandText = @"
+CREATE TABLE dataver (Version integer); INSERT INTO dataver VALUES (5);
+CREATE TABLE searchdetails (name text, value text); INSERT INTO searchdetails VALUES ('searchusername', 'carol'), ('searchstart', '2024-03-01 09:00:00');
+CREATE TABLE endpoints (endpointid integer, endpointname text, ipaddress text, macaddress text, version text, platform text);
+INSERT INTO endpoints VALUES (1, 'EXPORT-1', '10.0.0.1', NULL, '5.0', 'Windows');
+CREATE TABLE locations (locationid integer, endpointid integer, location text, createdate integer, modifydate integer, accessdate integer,
+  filesize integer, fileowner text, fileattributes integer, internaltype integer, filetype text, locationdistinctid text);
+INSERT INTO locations VALUES (1, 1, 'C:\a.txt', NULL, NULL, NULL, 1, 'carol', NULL, 9, 'Text', 'XL1'), (2, 1, 'C:\b.doc', NULL, NULL, NULL, 1, NULL, NULL, 9, 'Word', 'XL2');
+CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
+INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 3, 'XM1'), (2, 1, '4111111111111111', 2, 1, 'XM2'), (3, 2, '987-65-4321', 1, 2, 'XM3');
+CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);";
+                command.ExecuteNonQuery();
+            }
+            var rsa = new RSACryptoServiceProvider();
+            rsa.FromXmlString(Encoding.UTF8.GetString(Convert.FromBase64String(DataHelper.RSAPrivateKey)));
+            var key = rsa.Encrypt(Encoding.Unicode.GetBytes(passPhrase), false);
+            Array.Reverse(key);
+            var data = File.ReadAllBytes(config.FilePath);
+            File.Delete(config.FilePath);
+            config.Id = UploadProcessor.RegisterMatchDataFile(false, key, null);
+            UploadProcessor.UploadFile(config, data, 0, null, true);
+
+            var log = new UploadConfig { Id = UploadProcessor.RegisterLogDataFile(false, new LogDataInfo { User = "dave", Endpoint = "EXPORT-2", Flags = 1 | 4, Format = LogDataFileFormat.Comma }, null) };
+            UploadProcessor.UploadFile(log, Encoding.UTF32.GetPreamble().Concat(Encoding.UTF32.GetBytes(
+                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-02 10:01:00,Info,started\r\n2024-01-02 10:02:00,Error,quota exceeded\r\n")).ToArray(), 0, null, true);
+
+            foreach (var job in new ImportJobItem(new UploadConfig()).GenerateJobs())
+                job.Process(new Running());
+            AppDomain.CurrentDomain.SetData("result", "e" + endpoint() + "#0");
+        }
+    }
+}
