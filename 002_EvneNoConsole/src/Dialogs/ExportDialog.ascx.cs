@@ -109,7 +109,7 @@ namespace EvneNo.Console.Dialogs
                 if ( !config.Create( param, sourceName, state ) )
                     return false;
 
-                if ( state != null && config.Format == OutputFormat.Csv )
+                if ( state != null && config.Format == OutputFormat.PDF )
                     state.UpdateExportConfig( db, config );
             }
 

@@ -35,7 +35,7 @@ namespace EvneNo.Console.Web
                         break;
                     case DataRange.Filtered:
                         state.Offset = state.PageSize = 0;
-                        if (state.IgnoreFilter)
+                        if (!state.IgnoreFilter)
                             state.Filter = FiltersCache.GetFilter(param.Filter);
                         break;
                     default:

@@ -7,8 +7,7 @@ namespace EvneNo.Server.Data.Export
 		CSV = 2,
 		PDF = 3,
 
-		// Names the console uses
-		Csv = CSV,
+		// The name the console uses
 		Text = CSV
 	}
 }

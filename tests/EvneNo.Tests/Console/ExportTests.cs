@@ -75,11 +75,12 @@ namespace EvneNo.Tests.Console
         public void LogGridExportsToPdf()
         {
             string fileName;
-            var pdf = new iTextSharp.text.pdf.PdfReader(Download(new { ExportId = "logDataControl_grid", Format = "PDF", Range = "Visible", Offset = 0, PageSize = 2,
+            var pdf = new iTextSharp.text.pdf.PdfReader(Download(new { ExportId = "logDataControl_grid", Format = "PDF", Range = "Visible", Offset = 1, PageSize = 1,
                 Data = new[] { "0" }, ColumnsOrder = new[] { 4, 0, 1 } }, out fileName));
 
             Assert.Equal("LogData.pdf", fileName);
             Assert.Equal(1, pdf.NumberOfPages);
+            Assert.Equal(5 + 3 + 3, TextCount(pdf, 1)); // the second row's three columns
             Assert.Equal("Log Data Export", pdf.Info["Title"]);
         }
 
@@ -92,7 +93,8 @@ namespace EvneNo.Tests.Console
                 Data = new[] { ReportId, "True", "True" }, ColumnsOrder = new[] { 1, 0 } }, out fileName));
 
             Assert.Equal("Report.pdf", fileName);
-            Assert.Equal(2, pdf.NumberOfPages); // the chart, then the grid
+            Assert.Equal(2, pdf.NumberOfPages); // the chart, then the grid of one endpoint's row
+            Assert.Equal(new[] { 5, 5 + 2 + 2 }, new[] { TextCount(pdf, 1), TextCount(pdf, 2) });
             Assert.Equal("Matches by type", pdf.Info["Title"]);
         }
 
@@ -139,6 +141,14 @@ namespace EvneNo.Tests.Console
             }
         }
 
+        /// <summary>
+        /// The texts a page shows (its text-showing operators): the header's and footer's five, then the table's cells.
+        /// </summary>
+        private static int TextCount(iTextSharp.text.pdf.PdfReader pdf, int page)
+        {
+            return System.Text.RegularExpressions.Regex.Matches(Encoding.ASCII.GetString(pdf.GetPageContent(page)), @"\bT[jJ]\b").Count;
+        }
+
         private JObject Ajax(object request, bool schedule, params string[] fields)
         {
             return client.Ajax("Default.aspx", "export$okButton", "Click", new { data = JsonConvert.SerializeObject(request), schedule }, fields);
@@ -146,7 +156,8 @@ namespace EvneNo.Tests.Console
 
         private static string ReadMail(string siteFolder, string recipient)
         {
-            return Directory.GetFiles(Path.Combine(siteFolder, "Mail")).Select(File.ReadAllText).Single(mail => mail.Contains("To: " + recipient));
+            return new DirectoryInfo(Path.Combine(siteFolder, "Mail")).GetFiles().OrderBy(file => file.LastWriteTimeUtc)
+                .Select(file => File.ReadAllText(file.FullName)).Last(mail => mail.Contains("To: " + recipient));
         }
 
         /// <summary>
