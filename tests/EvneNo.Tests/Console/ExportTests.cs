@@ -197,7 +197,7 @@ INSERT INTO Reports (Id, Title, Style, Sql, Flags, DataSql, ColumnSetId) VALUES 
         private static void RunScheduledExport()
         {
             using (var db = new DataHelper())
-            using (var reader = new RowReader(new EvneNo.Server.Data.SqlBuilder.SqlSimpleClause("SELECT j.Definition, s.Definition FROM ServiceJobs j JOIN ServiceSchedules s ON s.ServiceJobId = j.Id WHERE j.Type = 8"), db))
+            using (var reader = new RowReader(new EvneNo.Server.Data.SqlBuilder.SqlSimpleClause("SELECT j.Definition, s.Definition FROM ServiceJobs j JOIN ServiceSchedules s ON s.ServiceJobId = j.Id WHERE j.Type = 8 ORDER BY j.Id DESC"), db))
             {
                 Assert.True(reader.Read());
                 MultipleJobItem.CreateJob(JobTypes.ExportReport, reader.GetBytes(0)).Process(new Running());
