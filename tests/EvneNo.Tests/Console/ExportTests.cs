@@ -114,10 +114,12 @@ namespace EvneNo.Tests.Console
         public void ScheduledExportIsMailedWhenTheServiceRunsIt()
         {
             Assert.True((bool)client.Ajax("Default.aspx", "exportSchedule$dialog", "BeforeShow", new { clear = true })["success"]);
-            var schedule = client.Ajax("Default.aspx", "exportSchedule$okButton", "Click", null, "exportSchedule$schedule$monthlyRadio", "true",
+            var schedule = client.Ajax("Default.aspx", "exportSchedule$okButton", "Click", null,
+                "exportSchedule$schedule$onceRadio", "false", "exportSchedule$schedule$monthlyRadio", "true",
                 "exportSchedule$schedule$daysTriggerField", "1,Last", "exportSchedule$schedule$monthsTriggerField", "Jan,Jul",
                 "exportSchedule$schedule$startDateField", "2024-01-01", "exportSchedule$schedule$startTimeField", "02:00");
             Assert.True((bool)schedule["success"], (string)schedule["errorMessage"]);
+            Assert.Equal("Monthly on day(s) 1,Last of Jan,Jul, from 01/01/2024 02:00", (string)schedule["extraParamsResponse"]["Info"]);
 
             var answer = Ajax(new { ExportId = "matchDataControl_grid", Format = "PDF", Range = "All", Data = new[] { "0" }, ColumnsOrder = Enumerable.Range(0, 10) }, true,
                 "export$emailFieldSet", "true", "export$recipientsTextField", "audit@example.com");
