@@ -8,8 +8,9 @@ namespace EvneNo.Server.Data.SqlBuilder
         GroupBy,
         Having,
         OrderBy,
-        Order = OrderBy,
-        // TOP, DISTINCT and the selected columns all stand in the SELECT clause that the parser splits off
+        // The selected columns with their TOP, DISTINCT and totals stand in the SELECT clause that the parser splits
+        // off; a count or a summary over a report's SQL empties it (Order)
+        Order = Select,
         Top = Select,
         Distinct = Select,
         Totals = Select,

@@ -38,6 +38,8 @@ namespace EvneNo
 
         public T Deserialize(byte[] data)
         {
+            if (data.Length == 0)
+                return null;
             using (var ms = new MemoryStream(data))
                 return (T)Serializer.ReadObject(ms);
         }
