@@ -116,7 +116,16 @@ namespace EvneNo.Tests.Console
             return this;
         }
 
-        private JObject Post(string path, IList<string> form)
+        /// <summary>
+        /// An ASP.NET AJAX partial postback (of the controls in an UpdatePanel, as the page's ScriptManager takes it):
+        /// the answer is the delta text.
+        /// </summary>
+        public string AsyncPostBack(string path, IList<string> form)
+        {
+            return Send(CreatePost(path, form, true));
+        }
+
+        private HttpWebRequest CreatePost(string path, IList<string> form, bool delta)
         {
             var body = new StringBuilder();
             for (int i = 0; i < form.Count; i += 2)
@@ -125,11 +134,18 @@ namespace EvneNo.Tests.Console
             HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
             request.Method = "POST";
             request.ContentType = "application/x-www-form-urlencoded";
+            if (delta)
+                request.Headers["X-MicrosoftAjax"] = "Delta=true";
             byte[] data = Encoding.UTF8.GetBytes(body.ToString());
             using (Stream stream = request.GetRequestStream())
                 stream.Write(data, 0, data.Length);
+            return request;
+        }
+
+        private JObject Post(string path, IList<string> form)
+        {
             string location;
-            string answer = Send(request, out location);
+            string answer = Send(CreatePost(path, form, false), out location);
             // A redirect that ends the response before the page answers (e.g. the sign-out) is answered as its script.
             return location == null ? JObject.Parse(answer) : new JObject { { "success", true }, { "scripts", new JArray("window.location=\"" + location + "\";") } };
         }
