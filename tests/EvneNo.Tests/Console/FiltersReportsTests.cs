@@ -56,7 +56,7 @@ namespace EvneNo.Tests.Console
         /// </summary>
         public static void Import(string servicesConfig, string tag)
         {
-            // one domain for the run: under Mono, Npgsql fails to start in a second domain
+            // one domain for the run, kept: under Mono, Npgsql crashes starting in a domain made after one was unloaded
             if (importDomain == null)
                 importDomain = AppDomain.CreateDomain("import", null,
                     new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, ConfigurationFile = servicesConfig });
