@@ -108,6 +108,30 @@ namespace EvneNo.Tests.Console
             return Post(path, new List<string> { "__EVENTTARGET", string.Empty, "__AjaxMethod", method, "args", JsonConvert.SerializeObject(args) });
         }
 
+        /// <summary>
+        /// A postback of the page's ASP.NET controls (fields as name/value pairs, __EVENTTARGET first): the page's HTML,
+        /// or with an UpdatePanel's UniqueID, the panel's partial answer to the async postback its script sends.
+        /// </summary>
+        public string PostBack(string path, string updatePanel, params string[] fields)
+        {
+            var form = new List<string>(fields);
+            if (updatePanel != null)
+                form.AddRange(new[] { "scriptManager", updatePanel + "|" + fields[1], "__ASYNCPOST", "true" });
+            var body = new StringBuilder();
+            for (int i = 0; i < form.Count; i += 2)
+                body.Append(i == 0 ? string.Empty : "&").Append(HttpUtility.UrlEncode(form[i])).Append('=').Append(HttpUtility.UrlEncode(form[i + 1]));
+
+            HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
+            request.Method = "POST";
+            request.ContentType = "application/x-www-form-urlencoded";
+            if (updatePanel != null)
+                request.Headers["X-MicrosoftAjax"] = "Delta=true";
+            byte[] data = Encoding.UTF8.GetBytes(body.ToString());
+            using (Stream stream = request.GetRequestStream())
+                stream.Write(data, 0, data.Length);
+            return Send(request);
+        }
+
         public ConsoleClient Login(string user, string password)
         {
             JObject answer = Ajax("Default.aspx", "login$okButton", "Click", null,
@@ -116,16 +140,7 @@ namespace EvneNo.Tests.Console
             return this;
         }
 
-        /// <summary>
-        /// An ASP.NET AJAX partial postback (of the controls in an UpdatePanel, as the page's ScriptManager takes it):
-        /// the answer is the delta text.
-        /// </summary>
-        public string AsyncPostBack(string path, IList<string> form)
-        {
-            return Send(CreatePost(path, form, true));
-        }
-
-        private HttpWebRequest CreatePost(string path, IList<string> form, bool delta)
+        private JObject Post(string path, IList<string> form)
         {
             var body = new StringBuilder();
             for (int i = 0; i < form.Count; i += 2)
@@ -134,18 +149,11 @@ namespace EvneNo.Tests.Console
             HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
             request.Method = "POST";
             request.ContentType = "application/x-www-form-urlencoded";
-            if (delta)
-                request.Headers["X-MicrosoftAjax"] = "Delta=true";
             byte[] data = Encoding.UTF8.GetBytes(body.ToString());
             using (Stream stream = request.GetRequestStream())
                 stream.Write(data, 0, data.Length);
-            return request;
-        }
-
-        private JObject Post(string path, IList<string> form)
-        {
             string location;
-            string answer = Send(CreatePost(path, form, false), out location);
+            string answer = Send(request, out location);
             // A redirect that ends the response before the page answers (e.g. the sign-out) is answered as its script.
             return location == null ? JObject.Parse(answer) : new JObject { { "success", true }, { "scripts", new JArray("window.location=\"" + location + "\";") } };
         }

@@ -166,15 +166,14 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
 
             private string Send(string panel, string control, params string[] fields)
             {
-                var form = new List<string> { "scriptManager", prefix + panel + "|" + prefix + control, "__EVENTTARGET", prefix + control,
-                    "__EVENTARGUMENT", string.Empty };
+                var form = new List<string> { "__EVENTTARGET", prefix + control, "__EVENTARGUMENT", string.Empty };
                 foreach (var field in state.Where(f => !fields.Where((name, i) => i % 2 == 0).Any(name => prefix + name == f.Key)))
                     form.AddRange(new[] { field.Key, field.Value });
                 for (int i = 0; i < fields.Length; i += 2)
                     form.AddRange(new[] { prefix + fields[i], fields[i + 1] });
 
                 // the delta: length|type|id|content| for each part
-                string answer = client.AsyncPostBack("Default.aspx", form), html = string.Empty;
+                string answer = client.PostBack("Default.aspx", prefix + panel, form.ToArray()), html = string.Empty;
                 for (int at = 0; at < answer.Length;)
                 {
                     string[] head = answer.Substring(at).Split(new[] { '|' }, 4);
