@@ -636,8 +636,8 @@ namespace EvneNo.Console.Controls
 
         public class RemoveFromTagInfo
         {
-            public string Id { get; private set; }
-            public string ParentId { get; private set; }
+            public string Id { get; set; }
+            public string ParentId { get; set; }
         }
 
         public class DropNodeInfo

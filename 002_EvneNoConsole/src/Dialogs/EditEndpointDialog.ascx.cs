@@ -201,7 +201,7 @@ namespace EvneNo.Console.Dialogs
                     List<object> dataSource = new List<object>();
 
                     for( int i = 0; i < list.Count; i++ )
-                        dataSource.Add( new { address = list[i].Second, index = i } );
+                        dataSource.Add( new { Name = list[i].Second, Value = i } );
 
                     store.DataSource = dataSource;
                     store.DataBind();

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using Coolite.Ext.Web;
 using EvneNo.Console.Processing.EndpointsData;
 using EvneNo.Console.Web;
@@ -38,7 +39,7 @@ namespace EvneNo.Console.Dialogs
 
         private object CreateItemObject(int type)
         {
-            return new { Value = type, Text = TypeTitles[type] };
+            return new { Value = type, Name = TypeTitles[type] };
         }
 
         private TagType? BuildTypesStore(Authorization auth)
@@ -47,7 +48,7 @@ namespace EvneNo.Console.Dialogs
             TagType? first = null;
             Permission p;
 
-            foreach (TagType type in Enum.GetValues(typeof(TagType)))
+            foreach (TagType type in Enum.GetValues(typeof(TagType)).Cast<TagType>().Distinct())
             {
                 switch (type)
                 {
@@ -122,20 +123,21 @@ namespace EvneNo.Console.Dialogs
             {
                 db.BeginTransaction(System.Data.IsolationLevel.Snapshot);
 
+                TagDataNode result;
                 using (RowReader r = new RowReader(query, System.Data.CommandBehavior.SingleRow, db))
                 {
                     if(!r.Read())
                         return null;
                     
-                    TagDataNode result = new TagDataNode(id, r.GetString(0), (TagType)r.GetByte(1));
+                    result = new TagDataNode(id, r.GetString(0), (TagType)r.GetByte(1));
 
                     if (result.Type != TagType.Simple)
                         result.Query = r.GetNString(2);
-
-                    db.CommitTransaction();
-
-                    return result;
                 }
+
+                db.CommitTransaction();
+
+                return result;
             }
         }
 

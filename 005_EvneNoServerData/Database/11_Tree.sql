@@ -1,0 +1,117 @@
+-- Functions of the console's endpoints tree and its dialogs (002: EndpointsTree, EditTagDialog, SearchNowDialog).
+-- Called as SELECT * FROM name(values...), each value untyped, in the callers' order.
+
+-- func_Console_GetEndpoints(tag id or NULL for all the endpoints, LIKE pattern on the name or NULL, policy mode):
+-- the endpoints in the tag (all of them without a tag, those whose name matches with a pattern); in policy mode
+-- (1) only the endpoints with an agent, to which policies go
+CREATE OR REPLACE FUNCTION func_Console_GetEndpoints(p_tagId integer, p_filter text, p_policy integer)
+RETURNS TABLE (Id integer, Name citext, IsRegistered integer, State integer)
+LANGUAGE sql STABLE AS $$
+	SELECT Endpoints.Id, Endpoints.Name, CASE WHEN Endpoints.RegisteredId IS NULL THEN 0 ELSE 1 END, Endpoints.State
+	FROM Endpoints
+	WHERE (p_tagId IS NULL OR Endpoints.Id IN (SELECT EndpointId FROM TagsEndpoints WHERE TagId = p_tagId))
+		AND (p_filter IS NULL OR Endpoints.Name LIKE p_filter::citext)
+		AND (p_policy = 0 OR Endpoints.RegisteredId IS NOT NULL);
+$$;
+
+-- Console_MoveTag(tag id, new parent tag id or NULL for the top, PermissionType of tags): tag permissions stand on
+-- the top tags and the tags under them inherit them, so a tag moved to the top keeps those of its former top tag,
+-- and a tag moved under another loses its own
+CREATE OR REPLACE FUNCTION Console_MoveTag(p_tagId integer, p_parentId integer, p_permissionType integer) RETURNS integer
+LANGUAGE plpgsql AS $$
+DECLARE
+	v_topId integer;
+BEGIN
+	IF p_parentId IS NULL THEN
+		SELECT Parents.TagId INTO v_topId FROM func_Data_GetParentTags(p_tagId) Parents
+		JOIN Tags ON Tags.Id = Parents.TagId WHERE Tags.ParentId IS NULL;
+		IF v_topId <> p_tagId THEN
+			INSERT INTO Permissions (RoleId, PermissionId, Type, Value)
+			SELECT RoleId, p_tagId, Type, Value FROM Permissions WHERE PermissionId = v_topId AND Type = p_permissionType
+			ON CONFLICT (RoleId, PermissionId, Type) DO UPDATE SET Value = EXCLUDED.Value;
+		END IF;
+	ELSE
+		DELETE FROM Permissions WHERE PermissionId = p_tagId AND Type = p_permissionType;
+	END IF;
+	UPDATE Tags SET ParentId = p_parentId WHERE Id = p_tagId;
+	RETURN 0;
+END;
+$$;
+
+-- Console_EditTag(tag id, name, TagType or NULL to keep it, query): renames the tag and sets its type and query;
+-- returns -1 when there is no such tag, 1 when the type or the query changed (its endpoints are to be found again),
+-- else 0
+CREATE OR REPLACE FUNCTION Console_EditTag(p_tagId integer, p_name text, p_type integer, p_query text) RETURNS integer
+LANGUAGE plpgsql AS $$
+DECLARE
+	v_count integer;
+BEGIN
+	UPDATE Tags SET Name = p_name WHERE Id = p_tagId;
+	GET DIAGNOSTICS v_count = ROW_COUNT;
+	IF v_count = 0 THEN
+		RETURN -1;
+	END IF;
+	IF p_type IS NULL THEN
+		RETURN 0;
+	END IF;
+	UPDATE Tags SET Type = p_type, Query = p_query
+	WHERE Id = p_tagId AND (Type <> p_type OR Query IS DISTINCT FROM p_query::citext);
+	GET DIAGNOSTICS v_count = ROW_COUNT;
+	RETURN v_count;
+END;
+$$;
+
+-- Console_GetSearchNowTasks(endpoint id, DataGatheringStatus.Scheduled, TaskHistoryState.Active): the endpoint's
+-- immediate search tasks (TaskType.SearchNow, 2) with the state of their last run, and the private policies that
+-- carry them; a task not yet run is scheduled, and so as active as a running one
+CREATE OR REPLACE FUNCTION Console_GetSearchNowTasks(p_endpointId integer, p_scheduled integer, p_active integer)
+RETURNS TABLE (TaskId uuid, LastState integer, PolicyId uuid)
+LANGUAGE sql STABLE AS $$
+	SELECT ClientTasks.Id, COALESCE(EndpointsTasks.LastRunState, p_active), ClientTasksAssociations.PolicyId
+	FROM ClientTasks
+	JOIN ClientTasksAssociations ON ClientTasksAssociations.ClientTaskId = ClientTasks.Id AND ClientTasksAssociations.Type = 1
+	JOIN PolicyAssociations ON PolicyAssociations.PolicyId = ClientTasksAssociations.PolicyId
+		AND PolicyAssociations.Type = 0 AND PolicyAssociations.ElementId = p_endpointId
+	LEFT JOIN EndpointsTasks ON EndpointsTasks.TaskId = ClientTasks.Id AND EndpointsTasks.EndpointId = p_endpointId
+	WHERE ClientTasks.Type = 2;
+$$;
+
+-- Console_CreateClientTask(name, definition, TaskType): the new task's id
+CREATE OR REPLACE FUNCTION Console_CreateClientTask(p_name text, p_definition text, p_type integer) RETURNS uuid
+LANGUAGE sql AS $$
+	INSERT INTO ClientTasks (Name, Definition, Type) VALUES (p_name, p_definition, p_type) RETURNING Id;
+$$;
+
+-- Console_CreatePolicy(name, version, definition, priority, ContainerType): the new policy's id
+CREATE OR REPLACE FUNCTION Console_CreatePolicy(p_name text, p_version bigint, p_definition text, p_priority integer,
+	p_type integer) RETURNS uuid
+LANGUAGE sql AS $$
+	INSERT INTO Policies (Name, Version, Definition, Priority, Type) VALUES (p_name, p_version, p_definition, p_priority, p_type)
+	RETURNING Id;
+$$;
+
+-- Console_RemovePolicy(policy id): removes the policy and the private tasks it carries; 1 when removed
+CREATE OR REPLACE FUNCTION Console_RemovePolicy(p_policyId uuid) RETURNS integer
+LANGUAGE plpgsql AS $$
+DECLARE
+	v_count integer;
+BEGIN
+	DELETE FROM ClientTasks WHERE Id IN (SELECT ClientTaskId FROM ClientTasksAssociations
+		WHERE PolicyId = p_policyId AND Type = 1);
+	DELETE FROM Policies WHERE Id = p_policyId;
+	GET DIAGNOSTICS v_count = ROW_COUNT;
+	RETURN v_count;
+END;
+$$;
+
+-- Console_AddPolicyAssociation(policy id, endpoint or tag id, DataAssociationType): 1 when added, 0 when it was there
+CREATE OR REPLACE FUNCTION Console_AddPolicyAssociation(p_policyId uuid, p_elementId integer, p_type integer) RETURNS integer
+LANGUAGE plpgsql AS $$
+DECLARE
+	v_count integer;
+BEGIN
+	INSERT INTO PolicyAssociations (PolicyId, ElementId, Type) VALUES (p_policyId, p_elementId, p_type) ON CONFLICT DO NOTHING;
+	GET DIAGNOSTICS v_count = ROW_COUNT;
+	RETURN v_count;
+END;
+$$;
