@@ -107,9 +107,9 @@ namespace EvneNo.Tests.Console
 
             Drop("t" + second, "root", "t" + first, false);
             Assert.Equal(first, (int)Sql("SELECT ParentId FROM Tags WHERE Id = " + second));
-            Assert.Equal(0, Count("Permissions WHERE PermissionId = " + second));
+            Assert.Equal(0, Count("Permissions WHERE Type = 1 AND PermissionId = " + second));
             Drop("t" + second, "t" + first, "root", false);
-            Assert.Equal(1, Count("Permissions WHERE Value = 7 AND PermissionId = " + second));
+            Assert.Equal(1, Count("Permissions WHERE Type = 1 AND Value = 7 AND PermissionId = " + second));
 
             Assert.True((bool)client.AjaxMethod(Page, "Endpoints.AddToTag", new object[] { "e" + other + "#0", new[] { "t" + first } })["data"]);
             Assert.Equal(1, Count("TagsEndpoints WHERE EndpointId = " + other + " AND TagId = " + first));
@@ -129,7 +129,7 @@ namespace EvneNo.Tests.Console
             Assert.Equal("An element cannot be dropped to the node in which it has greater permissions.",
                 (string)Drop("t" + viewOnly, "root", "t" + all, false)["errorMessage"]);
             Assert.True((bool)Drop("t" + all, "root", "t" + viewOnly, false)["success"]);
-            Assert.Null(Drop("e" + endpoint + "#0", "0", "i" + all, true)["data"]);
+            Assert.Equal(JTokenType.Null, Drop("e" + endpoint + "#0", "0", "i" + all, true)["data"].Type);
         }
 
         [Fact]
@@ -158,7 +158,7 @@ namespace EvneNo.Tests.Console
 
             Assert.True((bool)ok("0", "", "simple-" + name, "0", "")["success"]);
             int simple = (int)Sql("SELECT Id FROM Tags WHERE Name = 'simple-" + name + "'");
-            Assert.Equal(1, Count("Permissions WHERE Value = 7 AND PermissionId = " + simple));
+            Assert.Equal(1, Count("Permissions WHERE Type = 1 AND Value = 7 AND PermissionId = " + simple));
             Assert.Equal("The operation was not successful.", (string)ok("0", "", "", "0", "")["errorMessage"]);
             Assert.Equal("The IP Range syntax is invalid.", (string)ok("0", "", "bad-" + name, "1", "10.77.0.x")["errorMessage"]);
             Assert.True((bool)ok("1", "t" + simple, "nested-" + name, "0", "")["success"]);
@@ -220,7 +220,7 @@ namespace EvneNo.Tests.Console
             Assert.Equal(NodeType.DynamicTag, NodesIdsHelper.ParseNodeId("l4", out id));
             Assert.Equal(NodeType.AllEndpoints, NodesIdsHelper.ParseNodeId("0", out id));
             Assert.Equal(NodeType.Root, NodesIdsHelper.ParseNodeId("root", out id));
-            Assert.Equal(new[] { NodeType.Invalid, NodeType.Invalid, NodeType.Invalid }, new[] { "e#3", "e12", "x1" }.Select(value => NodesIdsHelper.ParseNodeId(value, out id)));
+            Assert.All(new[] { "e#3", "e12", "x1" }, value => Assert.Equal(NodeType.Invalid, NodesIdsHelper.ParseNodeId(value, out id)));
             Assert.False(NodesIdsHelper.BuildNodesState("e1#0,t2").IsValid);
             Assert.Equal(new[] { 1, 2 }, NodesIdsHelper.BuildNodesState("e1#0,e2#5").Nodes);
         }
