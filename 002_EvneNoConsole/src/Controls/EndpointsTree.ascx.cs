@@ -825,8 +825,8 @@ namespace EvneNo.Console.Controls
                             searchedParentId = parentId.ToString();
 
                         select.From.Add(
-                            string.Format("{0}({1},{2},{3})",
-                            FuncGetEndpoints, searchedParentId, searchedFilter, mode == EndpointsData.LoadNodesMode.Policy ? 1 : 0));
+                            string.Format("{0}({1},{2},{3}) {4}",
+                            FuncGetEndpoints, searchedParentId, searchedFilter, mode == EndpointsData.LoadNodesMode.Policy ? 1 : 0, DbSchema.Endpoints.TableName));
                         using (var reader = new RowReader(select, ctx))
                             while (reader.Read())
                                 ret.Add(new EndpointsData.EndpointTreeDataNode(reader.GetInt(0), reader.GetNString(1), reader.GetInt(2) == 1, (EndpointState)reader.GetInt(3)));

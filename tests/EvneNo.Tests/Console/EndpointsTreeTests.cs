@@ -19,11 +19,13 @@ namespace EvneNo.Tests.Console
     public class EndpointsTreeTests
     {
         private const string Page = "Default.aspx";
+        private readonly ConsoleSite site;
         private readonly ConsoleClient client;
         private readonly string name = Guid.NewGuid().ToString("N").Substring(0, 8);
 
         public EndpointsTreeTests(ConsoleSite site)
         {
+            this.site = site;
             client = site.NewClient().Login("admin", "admin");
         }
 
@@ -55,9 +57,9 @@ namespace EvneNo.Tests.Console
             return id;
         }
 
-        private JArray Nodes(string node, string filter = "")
+        private JArray Nodes(string node, string filter = "", ConsoleClient user = null)
         {
-            JObject answer = client.Ajax(Page, "endpointsTreeControl$tree", "NodeLoad", new { filter }, "node", node);
+            JObject answer = (user ?? client).Ajax(Page, "endpointsTreeControl$tree", "NodeLoad", new { filter }, "node", node);
             Assert.True((bool)answer["success"], (string)answer["errorMessage"]);
             return (JArray)answer["data"];
         }
@@ -76,8 +78,14 @@ namespace EvneNo.Tests.Console
         public void TreeShowsTagsAndEndpointsAndSearches()
         {
             int removed = Endpoint("srch-" + name, state: 4);
+            Endpoint("out-srch-" + name);
             int tag = Tag("ip-" + name, TagType.IPRange);
             Sql(string.Format("INSERT INTO TagsEndpoints VALUES ({0}, {1})", tag, removed));
+            // a user whose role may view that tag alone
+            Sql("INSERT INTO Memberships (ApplicationName, UserName, PasswordHash, PasswordSalt) SELECT ApplicationName, 'v" + name
+                + "', PasswordHash, PasswordSalt FROM Memberships WHERE UserName = 'admin'");
+            Sql("WITH r AS (INSERT INTO Roles (ApplicationName, RoleName) VALUES ('/', 'r" + name + "') RETURNING RoleId), p AS (INSERT INTO Permissions"
+                + " SELECT RoleId, " + tag + ", 1, 1 FROM r) INSERT INTO UsersInRoles SELECT Id::text, RoleId FROM Memberships, r WHERE UserName = 'v" + name + "'");
 
             JArray top = Nodes("root");
             Assert.Contains(top, n => (string)n["id"] == "0" && (string)n["text"] == "All Endpoints");
@@ -87,9 +95,12 @@ namespace EvneNo.Tests.Console
             Assert.Equal("iconEndpointRemove", (string)inTag["iconCls"]);
             Assert.Contains(Nodes("0"), n => (string)n["text"] == "srch-" + name);
 
-            JArray found = Nodes("root", "RCH-" + name);
-            Assert.Equal("e" + removed + "#0", (string)found.Single()["id"]);
-            Assert.False((bool)found.Single()["allowDrag"]);
+            Assert.Equal(2, Nodes("root", "RCH-" + name).Count);
+            ConsoleClient viewer = site.NewClient().Login("v" + name, "admin");
+            Assert.Equal("i" + tag, (string)Nodes("root", user: viewer).Single()["id"]);
+            JToken found = Nodes("root", "RCH-" + name, viewer).Single();
+            Assert.Equal("e" + removed + "#0", (string)found["id"]);
+            Assert.False((bool)found["allowDrag"]);
         }
 
         [Fact]
