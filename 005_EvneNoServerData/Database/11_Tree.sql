@@ -1,19 +1,6 @@
 -- Functions of the console's endpoints tree and its dialogs (002: EndpointsTree, EditTagDialog, SearchNowDialog).
 -- Called as SELECT * FROM name(values...), each value untyped, in the callers' order.
 
--- func_Console_GetEndpoints(tag id or NULL for all the endpoints, LIKE pattern on the name or NULL, policy mode):
--- the endpoints in the tag (all of them without a tag, those whose name matches with a pattern); in policy mode
--- (1) only the endpoints with an agent, to which policies go
-CREATE OR REPLACE FUNCTION func_Console_GetEndpoints(p_tagId integer, p_filter text, p_policy integer)
-RETURNS TABLE (Id integer, Name citext, IsRegistered integer, State integer)
-LANGUAGE sql STABLE AS $$
-	SELECT Endpoints.Id, Endpoints.Name, CASE WHEN Endpoints.RegisteredId IS NULL THEN 0 ELSE 1 END, Endpoints.State
-	FROM Endpoints
-	WHERE (p_tagId IS NULL OR Endpoints.Id IN (SELECT EndpointId FROM TagsEndpoints WHERE TagId = p_tagId))
-		AND (p_filter IS NULL OR Endpoints.Name LIKE p_filter::citext)
-		AND (p_policy = 0 OR Endpoints.RegisteredId IS NOT NULL);
-$$;
-
 -- Console_MoveTag(tag id, new parent tag id or NULL for the top, PermissionType of tags): tag permissions stand on
 -- the top tags and the tags under them inherit them, so a tag moved to the top keeps those of its former top tag,
 -- and a tag moved under another loses its own
@@ -76,31 +63,50 @@ LANGUAGE sql STABLE AS $$
 	WHERE ClientTasks.Type = 2;
 $$;
 
--- Console_CreateClientTask(name, definition, TaskType): the new task's id
-CREATE OR REPLACE FUNCTION Console_CreateClientTask(p_name text, p_definition text, p_type integer) RETURNS uuid
-LANGUAGE sql AS $$
-	INSERT INTO ClientTasks (Name, Definition, Type) VALUES (p_name, p_definition, p_type) RETURNING Id;
+-- The functions below stand the same in main's 17_Users.sql and 15_Policies.sql (issues 15 and 13), which replace
+-- them; copies here so that this branch runs on its own: drop them at the merge.
+
+-- func_Console_GetEndpoints(tag id, name filter, policy mode): the endpoints of the endpoints tree and the data selector
+-- (EndpointsTree.LoadNodes): those in the tag, else those whose name is like the filter, else all; in policy mode
+-- only the registered endpoints, which fetch policies.
+CREATE OR REPLACE FUNCTION func_Console_GetEndpoints(p_tagId integer, p_filter text, p_policyMode integer)
+RETURNS TABLE (Id integer, Name text, IsRegistered integer, State integer)
+LANGUAGE sql STABLE AS $$
+	SELECT Endpoints.Id, Endpoints.Name::text, CASE WHEN Endpoints.RegisteredId IS NULL THEN 0 ELSE 1 END, Endpoints.State
+	FROM Endpoints
+	WHERE (p_tagId IS NULL OR Endpoints.Id IN (SELECT EndpointId FROM TagsEndpoints WHERE TagId = p_tagId))
+		AND (p_filter IS NULL OR Endpoints.Name LIKE p_filter::citext)
+		AND (p_policyMode = 0 OR Endpoints.RegisteredId IS NOT NULL);
 $$;
 
--- Console_CreatePolicy(name, version, definition, priority, ContainerType): the new policy's id
-CREATE OR REPLACE FUNCTION Console_CreatePolicy(p_name text, p_version bigint, p_definition text, p_priority integer,
-	p_type integer) RETURNS uuid
+-- Console_CreatePolicy(name, version, definition, priority, ContainerType): the new policy's Id
+CREATE OR REPLACE FUNCTION Console_CreatePolicy(p_name text, p_version bigint, p_definition text, p_priority integer, p_type integer)
+RETURNS uuid
 LANGUAGE sql AS $$
-	INSERT INTO Policies (Name, Version, Definition, Priority, Type) VALUES (p_name, p_version, p_definition, p_priority, p_type)
+	INSERT INTO Policies (Name, Version, Definition, Priority, Type)
+	VALUES (p_name, p_version, p_definition, p_priority, p_type)
 	RETURNING Id;
 $$;
 
--- Console_RemovePolicy(policy id): removes the policy and the private tasks it carries; 1 when removed
-CREATE OR REPLACE FUNCTION Console_RemovePolicy(p_policyId uuid) RETURNS integer
+-- Console_RemovePolicy(id): removes the policy with its draft, associations and the tasks no other policy holds; the
+-- policies below it move up one. Removing a draft leaves its policy out of draft mode. 1 when removed, else 0.
+CREATE OR REPLACE FUNCTION Console_RemovePolicy(p_id uuid) RETURNS integer
 LANGUAGE plpgsql AS $$
 DECLARE
-	v_count integer;
+	v_priority integer;
+	v_draftId uuid;
 BEGIN
-	DELETE FROM ClientTasks WHERE Id IN (SELECT ClientTaskId FROM ClientTasksAssociations
-		WHERE PolicyId = p_policyId AND Type = 1);
-	DELETE FROM Policies WHERE Id = p_policyId;
-	GET DIAGNOSTICS v_count = ROW_COUNT;
-	RETURN v_count;
+	DELETE FROM Policies WHERE Id = p_id RETURNING Priority, DraftId INTO v_priority, v_draftId;
+	IF NOT FOUND THEN
+		RETURN 0;
+	END IF;
+	DELETE FROM Policies WHERE Id = v_draftId;
+	DELETE FROM ClientTasks WHERE NOT EXISTS (SELECT 1 FROM ClientTasksAssociations WHERE ClientTaskId = ClientTasks.Id);
+	UPDATE Policies SET DraftId = NULL WHERE DraftId = p_id;
+	IF NOT FOUND AND v_priority > 0 THEN
+		UPDATE Policies SET Priority = Priority - 1 WHERE Priority > v_priority;
+	END IF;
+	RETURN 1;
 END;
 $$;
 
@@ -110,8 +116,16 @@ LANGUAGE plpgsql AS $$
 DECLARE
 	v_count integer;
 BEGIN
-	INSERT INTO PolicyAssociations (PolicyId, ElementId, Type) VALUES (p_policyId, p_elementId, p_type) ON CONFLICT DO NOTHING;
+	INSERT INTO PolicyAssociations (PolicyId, ElementId, Type) VALUES (p_policyId, p_elementId, p_type)
+	ON CONFLICT DO NOTHING;
 	GET DIAGNOSTICS v_count = ROW_COUNT;
 	RETURN v_count;
 END;
+$$;
+
+-- Console_CreateClientTask(name, definition, TaskType): the new task's Id
+CREATE OR REPLACE FUNCTION Console_CreateClientTask(p_name text, p_definition text, p_type integer) RETURNS uuid
+LANGUAGE sql AS $$
+	INSERT INTO ClientTasks (Name, Definition, Type) VALUES (p_name, p_definition, p_type)
+	RETURNING Id;
 $$;
