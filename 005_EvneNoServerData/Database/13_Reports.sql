@@ -131,7 +131,7 @@ VALUES
 		'SELECT Endpoints.Name AS Endpoint, COUNT(MatchData.Id) AS Matches FROM MatchData JOIN Endpoints ON Endpoints.Id = MatchData.EndpointId GROUP BY Endpoints.Name',
 		1, NULL, NULL, '8d0f3a52-3c1e-4b6e-9a51-000000000021', '8d0f3a52-3c1e-4b6e-9a51-000000000023'),
 	('8d0f3a52-3c1e-4b6e-9a51-000000000034', NULL, '8d0f3a52-3c1e-4b6e-9a51-000000000001', 3, 'Log Messages by Day', 3,
-		'SELECT Day, COUNT(*) AS Messages FROM ({QUERY}SELECT CAST(LogData.Timestamp AS date) AS Day FROM LogData{/QUERY}) AS Days GROUP BY Day ORDER BY Day',
+		'SELECT Day, COUNT(*) AS Messages FROM ({QUERY}SELECT CAST(LogData.Timestamp AS date) AS Day FROM LogData{/QUERY}) AS Days WHERE Day IS NOT NULL GROUP BY Day ORDER BY Day',
 		3, NULL,
 		'SELECT LogData.Id, LogData.Timestamp, Endpoints.Name AS Endpoint, LogTypes.Name AS Type, LogData.Message FROM LogData JOIN Endpoints ON Endpoints.Id = LogData.EndpointId JOIN LogTypes ON LogTypes.Id = LogData.LogTypeId{ENDPOINTS}LogData.EndpointId{/ENDPOINTS}',
 		'8d0f3a52-3c1e-4b6e-9a51-000000000022', '8d0f3a52-3c1e-4b6e-9a51-000000000024')

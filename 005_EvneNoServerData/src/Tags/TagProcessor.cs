@@ -131,16 +131,25 @@ namespace EvneNo.Server.Data.Tags
 			var config = ADConfiguration.Current;
 			var nameAttr = config.SyncConfig.ComputerNameAttr;
 			var names = new List<string>();
-			using (var root = new DirectoryEntry(config.Path, NullIfEmpty(config.User), NullIfEmpty(config.Password), config.SyncConfig.Authentication))
-			using (var searcher = new DirectorySearcher(root, query, new[] { nameAttr }))
-			using (var results = searcher.FindAll())
+			bool searched = false;
+			try
 			{
-				foreach (SearchResult result in results)
+				using (var root = new DirectoryEntry(config.Path, NullIfEmpty(config.User), NullIfEmpty(config.Password), config.SyncConfig.Authentication))
+				using (var searcher = new DirectorySearcher(root, query, new[] { nameAttr }))
+				using (var results = searcher.FindAll())
 				{
-					var values = result.Properties[nameAttr];
-					if (values != null && values.Count > 0)
-						names.Add(values[0].ToString());
+					foreach (SearchResult result in results)
+					{
+						var values = result.Properties[nameAttr];
+						if (values != null && values.Count > 0)
+							names.Add(values[0].ToString());
+					}
+					searched = true;
 				}
+			}
+			catch (NullReferenceException) when (searched)
+			{
+				// Mono's LDAP client can fail to close a connection whose reader has already ended: the search is done.
 			}
 
 			var endpoints = new HashSet<int>();

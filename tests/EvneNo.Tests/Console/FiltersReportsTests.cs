@@ -204,7 +204,7 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
         private static string Chart(ConsoleClient client, string report, string filter)
         {
             JObject answer = client.AjaxMethod("Default.aspx", "Reports.GetChartData", new object[] { report, filter, 300 });
-            Assert.True((bool)answer["data"]["HasData"]);
+            Assert.True(answer["data"].HasValues && (bool)answer["data"]["HasData"], answer.ToString());
             return HttpUtility.UrlDecode((string)answer["data"]["FlashVars"]["chart_data"]);
         }
 
