@@ -67,9 +67,10 @@ namespace Coolite.Ext.Web
 
         public bool SourceFormatting { get; set; }
 
+        /// <summary>A script as written, or formatted with the arguments given.</summary>
         public void AddScript(string format, params object[] args)
         {
-            base.AddScript(String.Format(format, args));
+            base.AddScript(args.Length == 0 ? format : String.Format(format, args));
         }
 
         public void RegisterIcon(Icon icon)

@@ -337,14 +337,15 @@ namespace EvneNo.Console.Controls
                                     {
                                         int? lastState = reader.GetNInt(5);
 
+                                        // an endpoint without tasks has one row of NULLs (OUTER APPLY)
                                         tasks.Add(new
                                         {
-                                            Id = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
-                                            EndpointName = reader.GetString(1),
-                                            TaskName = reader.GetString(2),
-                                            TaskType = EnumUtility.GetNameFromValue((TaskType)reader.GetByte(3)),
-                                            LastTime = reader.GetNDateTime(4),
-                                            LastState = EnumUtility.GetNameFromValue((TaskHistoryState)(lastState != null ? lastState.Value : 0))
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            Name = reader.GetString(1),
+                                            TaskName = reader.GetNString(2),
+                                            TaskType = reader.IsNull(3) ? null : EnumUtility.GetNameFromValue((TaskType)reader.GetByte(3)),
+                                            LastRunTime = reader.GetNDateTime(4),
+                                            LastRunState = EnumUtility.GetNameFromValue((TaskHistoryState)(lastState != null ? lastState.Value : 0))
                                         });
                                     }
                                 }
@@ -426,12 +427,13 @@ namespace EvneNo.Console.Controls
                                 {
                                     while (reader.Read())
                                     {
+                                        // an endpoint without policies has one row of NULLs (OUTER APPLY)
                                         policies.Add(new
                                         {
-                                            Id = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
-                                            EndpointName = reader.GetString(1),
-                                            PolicyName = reader.GetString(2),
-                                            State = PoliciesDataHandler.GetState(reader.GetLong(3), reader.GetNLong(4))
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            Name = reader.GetString(1),
+                                            PolicyName = reader.GetNString(2),
+                                            State = reader.IsNull(3) ? null : PoliciesDataHandler.GetState(reader.GetLong(3), reader.GetNLong(4))
                                         });
                                     }
                                 }
@@ -514,9 +516,9 @@ namespace EvneNo.Console.Controls
                                     {
                                         endpoints.Add(new
                                         {
-                                            Id = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
                                             Name = reader.GetString(1),
-                                            LastSeen = reader.GetNDateTime(2)
+                                            LastPoll = reader.GetNDateTime(2)
                                         });
                                     }
                                 }

@@ -40,13 +40,13 @@ namespace EvneNo.Console.Dialogs
 
 					matchTypesStore.DataSource = tables.MatchTypes.Map.OrderBy(
 						pair => pair.Key.ToLower()).Select(pair => new {
-							Text = pair.Key,
+							Name = pair.Key,
 							Value = pair.Value
 						});
 
 					locationFileTypesStore.DataSource = tables.LocationFileTypes.Map.OrderBy(
 						pair => pair.Key.ToLower()).Select(pair => new {
-							Text = pair.Key,
+							Name = pair.Key,
 							Value = pair.Value
 						});
 

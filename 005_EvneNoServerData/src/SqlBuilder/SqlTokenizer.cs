@@ -37,7 +37,8 @@ namespace EvneNo.Server.Data.SqlBuilder
         /// </summary>
         public ISqlClause MergeSql(SqlSelect mainSql)
         {
-            return new SqlSimpleClause(ReplaceRange(Sql, RangeToken, mainSql == null ? MainSql : mainSql.ToString()));
+            string main = mainSql == null ? MainSql : mainSql.ToString();
+            return new SqlSimpleClause(HasRangeToken(Sql, RangeToken) ? ReplaceRange(Sql, RangeToken, main) : main);
         }
 
         public static bool HasToken(string text, string token)
