@@ -150,7 +150,7 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
     }
 
     [Collection("Console")]
-    public class DataTabsTests
+    public class DataTabsTests : IDisposable
     {
         private readonly ConsoleSite site;
         private readonly string tag = Guid.NewGuid().ToString("N").Substring(0, 8);
@@ -158,6 +158,14 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
         public DataTabsTests(ConsoleSite site)
         {
             this.site = site;
+        }
+
+        // the console's tests share the site's database: the data, policies and report of a test go with it
+        public void Dispose()
+        {
+            UploadedData.Site.Execute(@"DELETE FROM MatchLocations WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}');
+DELETE FROM LogData WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}'); DELETE FROM Endpoints WHERE Name LIKE '%-{0}';
+DELETE FROM Policies WHERE Name LIKE '% {0}'; DELETE FROM ClientTasks WHERE Name LIKE '% {0}'; DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
         }
 
         private static JObject Refresh(ConsoleClient client, string store, object extraParams, int start, int limit, string sort, string dir = "ASC")
@@ -178,8 +186,8 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
         {
             string[] nodes = UploadedData.Site.Import(tag);
             Guid report = Guid.NewGuid();
-            UploadedData.Site.Execute("INSERT INTO Reports (Id, Title, Style, Sql) VALUES ('{0}', 'Matches by Type', 2, "
-                + "'SELECT MatchTypes.Name, SUM(MatchData.Count) FROM MatchData JOIN MatchTypes ON MatchTypes.Id = MatchData.MatchTypeId GROUP BY MatchTypes.Name')", report);
+            UploadedData.Site.Execute("INSERT INTO Reports (Id, Title, Style, Sql) VALUES ('{0}', 'Matches by type {1}', 2, "
+                + "'SELECT MatchTypes.Name, SUM(MatchData.Count) FROM MatchData JOIN MatchTypes ON MatchTypes.Id = MatchData.MatchTypeId GROUP BY MatchTypes.Name')", report, tag);
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             JToken counts = client.AjaxMethod("Default.aspx", "EndpointsSummary.GetData", new[] { string.Join(",", nodes) })["data"];
@@ -210,7 +218,7 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
             // sorted by the decrypted text
             Assert.Equal(new[] { "hunter-" + tag }, Column(Refresh(client, "matchDataControl$store", nodes, 3, 3, "Match"), "Match"));
 
-            // the last row's group (Quarantine) is summed over all pages
+            // the group of the page's last row (no action), summed over all pages
             page = Refresh(client, "matchDataControl$store", new { nodes.data, groupBy = "ActionName" }, 0, 2, "Count", "DESC");
             Assert.Equal(new[] { "None", "None" }, Column(page, "ActionName"));
             Assert.Contains("setSummary('[{\"Value\":0,\"Summaries\":{\"Count\":2}}]')", (string)page["scripts"][0]);
