@@ -137,6 +137,22 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
         }
 
         /// <summary>
+        /// Removes the data, policies, tasks, tags and reports of the tag: the console's tests share the site's database.
+        /// </summary>
+        public int Remove(string tag)
+        {
+            return Execute(@"DELETE FROM MatchLocations WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}');
+DELETE FROM LogData WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}'); DELETE FROM Endpoints WHERE Name LIKE '%-{0}';
+DELETE FROM Policies WHERE Name LIKE '% {0}'; DELETE FROM ClientTasks WHERE Name LIKE '% {0}'; DELETE FROM Tags WHERE Name LIKE '% {0}';
+DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
+        }
+
+        public void Run(CrossAppDomainDelegate action)
+        {
+            action();
+        }
+
+        /// <summary>
         /// The agent polls, applies its policies and reports that it ran the task, through the management service.
         /// </summary>
         public int Poll(string tag, Guid taskId)
@@ -160,12 +176,9 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
             this.site = site;
         }
 
-        // the console's tests share the site's database: the data, policies and report of a test go with it
         public void Dispose()
         {
-            UploadedData.Site.Execute(@"DELETE FROM MatchLocations WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}');
-DELETE FROM LogData WHERE EndpointId IN (SELECT Id FROM Endpoints WHERE Name LIKE '%-{0}'); DELETE FROM Endpoints WHERE Name LIKE '%-{0}';
-DELETE FROM Policies WHERE Name LIKE '% {0}'; DELETE FROM ClientTasks WHERE Name LIKE '% {0}'; DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
+            UploadedData.Site.Remove(tag);
         }
 
         private static JObject Refresh(ConsoleClient client, string store, object extraParams, int start, int limit, string sort, string dir = "ASC")
@@ -336,8 +349,10 @@ INSERT INTO ClientTasksAssociations (ClientTaskId, PolicyId) VALUES ('{6}', '{0}
         }
     }
     /// <summary>
-    /// The SQL rules of the match grid's state, through GridDataHandler on the tests' database.
+    /// The SQL rules of the match grid's state, through GridDataHandler. They run in the site's domain, on its database:
+    /// an import into the tests' database would race ImportTests' own, which takes every pending upload.
     /// </summary>
+    [Collection("Console")]
     public class MatchesGridStateTests
     {
         private static List<string> Matches(DataTable rows)
@@ -348,8 +363,25 @@ INSERT INTO ClientTasksAssociations (ClientTaskId, PolicyId) VALUES ('{6}', '{0}
         [Fact]
         public void PagesSortByMappedFieldsSumTheGroupsAroundThePageAndKeepToTheTagsAllowed()
         {
+            UploadedData.Site.Run(Rules);
+        }
+
+        private static void Rules()
+        {
             string tag = Guid.NewGuid().ToString("N").Substring(0, 8);
-            string[] nodes = new UploadedData().Import(tag);
+            var data = new UploadedData();
+            try
+            {
+                Rules(tag, data.Import(tag));
+            }
+            finally
+            {
+                data.Remove(tag);
+            }
+        }
+
+        private static void Rules(string tag, string[] nodes)
+        {
             int parent;
             using (var db = new DataHelper())
             {
