@@ -4,6 +4,7 @@ using System.IO;
 using System.Linq;
 using System.Net.Sockets;
 using System.Runtime.Serialization;
+using System.ServiceProcess;
 using System.Text;
 using System.Threading;
 using EvneNo.Config;
@@ -90,6 +91,30 @@ namespace EvneNo.Tests.ServerService
         private int Endpoint(string name, bool registered = false)
         {
             return Scalar("INSERT INTO Endpoints (Name, RegisteredId) VALUES ('{0}-{1}', {2}) RETURNING Id", name, tag, registered ? "gen_random_uuid()" : "NULL");
+        }
+
+        [Fact]
+        public void ControlToolCommandsReachTheHostedService()
+        {
+            // The service as its Main hosts it, and the commands that 010 sends it.
+            var mainService = (ServiceBase)Activator.CreateInstance(typeof(ServerServiceProcessor).Assembly.GetType("EvneNo.ServerService.MainService"), true);
+            var host = new Thread(() => ServiceBase.Run(mainService));
+            host.Start();
+            var controller = new ServiceController("EvneNo Server Service");
+            int unused = Endpoint("unused");
+            int prune = 128 + ServerServiceCommands.List.Find(p => p.Second == JobTypes.PruneEndpoints).First;
+            for (var watch = Stopwatch.StartNew(); ; Thread.Sleep(100))
+            {
+                try { controller.ExecuteCommand(prune); break; }
+                catch (InvalidOperationException) { Assert.True(watch.ElapsedMilliseconds < 10000, "The service did not start."); }
+            }
+
+            for (var watch = Stopwatch.StartNew(); Scalar("SELECT count(*) FROM Endpoints WHERE Id = {0}", unused) > 0; Thread.Sleep(100))
+                Assert.True(watch.ElapsedMilliseconds < 30000, "The queued job did not run.");
+            controller.Pause();
+            controller.Continue();
+            controller.Stop();
+            Assert.True(host.Join(30000));
         }
 
         [Fact]
