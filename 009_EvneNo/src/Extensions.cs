@@ -71,10 +71,5 @@ namespace EvneNo
         {
             return EnumUtility.IsFlagSet(value, flag);
         }
-
-        public static long ToLong(this object value)
-        {
-            return Convert.ToInt64(value);
-        }
     }
 }

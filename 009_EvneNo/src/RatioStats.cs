@@ -10,16 +10,6 @@ namespace EvneNo
         private int count;
         private int altCount;
 
-        public int Count
-        {
-            get { return count; }
-        }
-
-        public int AltCount
-        {
-            get { return altCount; }
-        }
-
         public void Reset()
         {
             Interlocked.Exchange(ref count, 0);
