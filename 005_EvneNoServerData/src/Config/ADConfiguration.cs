@@ -106,10 +106,10 @@ namespace EvneNo.Config
 
 			private static Configuration Open()
 			{
-				string file = ConfigurationManager.AppSettings[ConfigHelper.CommonConfigurationFileKey];
-				if (!string.IsNullOrEmpty(file))
+				string file = ConfigHelper.CommonConfigurationFile;
+				if (file != null)
 				{
-					var map = new ExeConfigurationFileMap { ExeConfigFilename = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file) };
+					var map = new ExeConfigurationFileMap { ExeConfigFilename = file };
 					return ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None);
 				}
 				if (HttpRuntime.AppDomainAppVirtualPath != null)

@@ -9,7 +9,7 @@ namespace EvneNo.Config
     /// </summary>
     public static class ConfigHelper
     {
-        public const string CommonConfigurationFileKey = "CommonConfigurationFile";
+        private const string CommonConfigurationFileKey = "CommonConfigurationFile";
 
         public static IConfigurationSource CommonConfiguration()
         {
@@ -20,7 +20,10 @@ namespace EvneNo.Config
             return new FileConfigurationSource(file);
         }
 
-        private static string CommonConfigurationFile
+        /// <summary>
+        /// The full path of the common configuration file; null when the program's own configuration file serves.
+        /// </summary>
+        public static string CommonConfigurationFile
         {
             get
             {
