@@ -195,6 +195,23 @@ namespace EvneNo.Server.Data
             return command;
         }
 
+        /// <summary>
+        /// A command of the sql whose parameters @p0, @p1, ... take the values in their order.
+        /// </summary>
+        public DbCommand CreateCommand(string sql, params object[] values)
+        {
+            DbCommand command = CreateCommand(sql);
+            for (int i = 0; i < values.Length; i++)
+            {
+                DbParameter parameter = command.CreateParameter();
+                parameter.ParameterName = "p" + i;
+                parameter.Value = values[i] ?? DBNull.Value;
+                command.Parameters.Add(parameter);
+            }
+
+            return command;
+        }
+
         public DbCommand CreateStoredProcedureCommand(string sp, params object[] parameters)
         {
             if (string.IsNullOrEmpty(sp))

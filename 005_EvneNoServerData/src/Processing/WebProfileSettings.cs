@@ -1,5 +1,4 @@
 using System;
-using System.Data.Common;
 using System.Runtime.Serialization;
 using EvneNo.Config;
 
@@ -22,24 +21,11 @@ namespace EvneNo.Server.Data.Processing
 		{
 		}
 
-		private static DbCommand CreateCommand(DataHelper db, string sql, params object[] values)
-		{
-			var command = db.CreateCommand(sql);
-			for (int i = 0; i < values.Length; i++)
-			{
-				var parameter = command.CreateParameter();
-				parameter.ParameterName = "p" + i;
-				parameter.Value = values[i];
-				command.Parameters.Add(parameter);
-			}
-			return command;
-		}
-
 		protected static T Read<T>(string id) where T : WebProfileSettings, new()
 		{
 			string xml;
 			using (var db = new DataHelper())
-			using (var command = CreateCommand(db, "SELECT [Settings] FROM [WebProfiles] WHERE [Id] = @p0", id))
+			using (var command = db.CreateCommand("SELECT [Settings] FROM [WebProfiles] WHERE [Id] = @p0", id))
 			{
 				xml = db.Db.ExecuteScalar(command) as string;
 			}
@@ -66,10 +52,10 @@ namespace EvneNo.Server.Data.Processing
 			using (var db = new DataHelper())
 			{
 				db.BeginTransaction();
-				using (var update = CreateCommand(db, "UPDATE [WebProfiles] SET [Settings] = @p1 WHERE [Id] = @p0", id, xml))
+				using (var update = db.CreateCommand("UPDATE [WebProfiles] SET [Settings] = @p1 WHERE [Id] = @p0", id, xml))
 				{
 					if (db.Db.ExecuteNonQuery(update, db.Transaction) == 0)
-						using (var insert = CreateCommand(db, "INSERT INTO [WebProfiles] ([Id], [Settings]) VALUES (@p0, @p1)", id, xml))
+						using (var insert = db.CreateCommand("INSERT INTO [WebProfiles] ([Id], [Settings]) VALUES (@p0, @p1)", id, xml))
 							db.Db.ExecuteNonQuery(insert, db.Transaction);
 				}
 				db.CommitTransaction();

@@ -66,16 +66,8 @@ namespace EvneNo.Server.Data.Security
 		private static T Execute<T>(string sql, Func<DbCommand, T> action, params object[] values)
 		{
 			using (var db = new DataHelper())
-			using (var command = db.CreateCommand(sql))
+			using (var command = db.CreateCommand(sql, values))
 			{
-				for (int i = 0; i < values.Length; i++)
-				{
-					var parameter = command.CreateParameter();
-					parameter.ParameterName = "p" + i;
-					parameter.Value = values[i] ?? DBNull.Value;
-					command.Parameters.Add(parameter);
-				}
-
 				db.Connection.Open();
 				return action(command);
 			}
