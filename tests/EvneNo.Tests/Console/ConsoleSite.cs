@@ -27,6 +27,12 @@ namespace EvneNo.Tests.Console
         /// </summary>
         public readonly string Folder;
 
+        /// <summary>
+        /// Uploads and runs code as the services and the server service do, with the console's configuration (its database,
+        /// keys and mail folder), in a domain kept for the run: Mono aborts in Npgsql when a domain is made after one was unloaded.
+        /// </summary>
+        public readonly UploadedData Data;
+
         public ConsoleSite()
         {
             string root = AppDomain.CurrentDomain.BaseDirectory;
@@ -53,7 +59,7 @@ namespace EvneNo.Tests.Console
                 try
                 {
                     NewClient().Get("Default.aspx");
-                    return;
+                    break;
                 }
                 catch (WebException)
                 {
@@ -64,6 +70,8 @@ namespace EvneNo.Tests.Console
                     }
                 }
             }
+            Data = (UploadedData)AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
+                ConfigurationFile = Path.Combine(folder, "Console", "web.config") }).CreateInstanceAndUnwrap(typeof(UploadedData).Assembly.FullName, typeof(UploadedData).FullName);
         }
 
         public ConsoleClient NewClient()

@@ -24,10 +24,8 @@ using Xunit;
 namespace EvneNo.Tests.Console
 {
     /// <summary>
-    /// Uploads and imports data as the services and the server service do: a match file of two endpoints (three
-    /// locations, four matches of three types, the first location's quarantined) and a log file of three lines.
-    /// In the tests' domain it works on the tests' database; Site runs it in a domain of its own with the
-    /// configuration of the console site's services, on the site's database.
+    /// Uploads and imports data as the services and the server service do, on the database of its domain's configuration
+    /// (ConsoleSite.Data: the site's).
     /// </summary>
     public class UploadedData : MarshalByRefObject
     {
@@ -49,20 +47,6 @@ namespace EvneNo.Tests.Console
             }
         }
 
-        private static readonly Lazy<UploadedData> SiteDomain = new Lazy<UploadedData>(() =>
-        {
-            string config = Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + (Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080"), "Services", "web.config");
-            // one domain for all the tests: Mono aborts in Npgsql when a domain is made again after one was unloaded
-            AppDomain domain = AppDomain.CreateDomain("site data", null,
-                new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, ConfigurationFile = config });
-            return (UploadedData)domain.CreateInstanceAndUnwrap(typeof(UploadedData).Assembly.FullName, typeof(UploadedData).FullName);
-        });
-
-        public static UploadedData Site
-        {
-            get { return SiteDomain.Value; }
-        }
-
         // lives as long as the tests
         public override object InitializeLifetimeService()
         {
@@ -76,17 +60,12 @@ namespace EvneNo.Tests.Console
         }
 
         /// <summary>
-        /// Imports the files; returns the two endpoints' tree node ids.
+        /// Imports a match file of two endpoints (three locations, four matches of three types, the first location's
+        /// quarantined) and a log file of three lines; returns the two endpoints' tree node ids.
         /// </summary>
         public string[] Import(string tag)
         {
-            const string passPhrase = "pass phrase";
-            string file = Path.Combine(Path.GetTempPath(), "evneno-" + tag + ".sqlite");
-            using (var connection = new SQLiteConnection("Data Source=" + file + ";Password=" + passPhrase))
-            {
-                connection.Open();
-                var command = connection.CreateCommand();
-                command.CommandText = string.Format(@"
+            Import(string.Format(@"
 CREATE TABLE dataver (Version integer); INSERT INTO dataver VALUES (5);
 CREATE TABLE searchdetails (name text, value text);
 INSERT INTO searchdetails VALUES ('searchusername', 'alice'), ('searchstart', '2024-03-01 09:00:00'), ('searchcompleted', '2024-03-01 09:30:00');
@@ -101,7 +80,24 @@ CREATE TABLE matches (matchid integer, locationid integer, match text, identityt
 INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'), (3, 2, 'hunter-{0}', 3, 1, 'M3'),
   (4, 3, '987-65-4321', 1, 3, 'M4');
 CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);
-INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, new DateTime(2024, 2, 1).ToFileTimeUtc());
+INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, new DateTime(2024, 2, 1).ToFileTimeUtc()), AgentGuid(tag),
+                "bob", "AGENT-" + tag, 7, "2024-01-02 10:00:00,Error,disk full\r\n2024-01-02 10:01:00,Info,started " + tag + "\r\n2024-01-02 10:02:00,Debug,step 1\r\n");
+            return Nodes("AGENT-" + tag, "HOST-" + tag);
+        }
+
+        /// <summary>
+        /// Uploads a match file of the tables that the SQL makes, of the agent, and a log file of the lines (comma separated,
+        /// in UTF-32) of the endpoint, as the endpoints send them; imports the uploads.
+        /// </summary>
+        public void Import(string tables, Guid? agent, string logUser, string logEndpoint, uint logFlags, string logLines)
+        {
+            const string passPhrase = "pass phrase";
+            string file = Path.Combine(Path.GetTempPath(), "evneno-" + Guid.NewGuid() + ".sqlite");
+            using (var connection = new SQLiteConnection("Data Source=" + file + ";Password=" + passPhrase))
+            {
+                connection.Open();
+                var command = connection.CreateCommand();
+                command.CommandText = tables;
                 command.ExecuteNonQuery();
             }
 
@@ -113,21 +109,25 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 2);", tag, ne
             var data = File.ReadAllBytes(file);
             File.Delete(file);
             var config = new UploadConfig();
-            config.Id = UploadProcessor.RegisterMatchDataFile(false, key, AgentGuid(tag));
+            config.Id = UploadProcessor.RegisterMatchDataFile(false, key, agent);
             UploadProcessor.UploadFile(config, data, 0, null, true);
 
-            var info = new LogDataInfo { User = "bob", Endpoint = "AGENT-" + tag, Flags = 7, Format = LogDataFileFormat.Comma };
+            var info = new LogDataInfo { User = logUser, Endpoint = logEndpoint, Flags = logFlags, Format = LogDataFileFormat.Comma };
             config.Id = UploadProcessor.RegisterLogDataFile(false, info, null);
-            data = Encoding.UTF32.GetPreamble().Concat(Encoding.UTF32.GetBytes(
-                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-02 10:01:00,Info,started " + tag + "\r\n2024-01-02 10:02:00,Debug,step 1\r\n")).ToArray();
-            UploadProcessor.UploadFile(config, data, 0, null, true);
+            UploadProcessor.UploadFile(config, Encoding.UTF32.GetPreamble().Concat(Encoding.UTF32.GetBytes(logLines)).ToArray(), 0, null, true);
 
             foreach (var job in new ImportJobItem(config).GenerateJobs())
                 job.Process(new Running());
+        }
 
+        /// <summary>
+        /// The endpoints' tree node ids.
+        /// </summary>
+        public string[] Nodes(params string[] endpoints)
+        {
             using (var db = new DataHelper())
-                return new[] { "AGENT-", "HOST-" }.Select(name => "e" + db.ExecuteIntScalar(new SqlSimpleClause(
-                    string.Format("SELECT Id FROM Endpoints WHERE Name = '{0}{1}'", name, tag))) + "#0").ToArray();
+                return endpoints.Select(name => "e" + db.ExecuteIntScalar(new SqlSimpleClause(
+                    string.Format("SELECT Id FROM Endpoints WHERE Name = '{0}'", name))) + "#0").ToArray();
         }
 
         public int Execute(string sql, params object[] args)
@@ -147,9 +147,13 @@ DELETE FROM Policies WHERE Name LIKE '% {0}'; DELETE FROM ClientTasks WHERE Name
 DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
         }
 
-        public void Run(CrossAppDomainDelegate action)
+        /// <summary>
+        /// Runs the action in this domain; answers the "result" that it sets in the domain's data.
+        /// </summary>
+        public object Run(CrossAppDomainDelegate action)
         {
             action();
+            return AppDomain.CurrentDomain.GetData("result");
         }
 
         /// <summary>
@@ -178,7 +182,7 @@ DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
 
         public void Dispose()
         {
-            UploadedData.Site.Remove(tag);
+            site.Data.Remove(tag);
         }
 
         private static JObject Refresh(ConsoleClient client, string store, object extraParams, int start, int limit, string sort, string dir = "ASC")
@@ -197,9 +201,9 @@ DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
         [Fact]
         public void SummaryCountsLastSearchesAndChartOfTheSelectedEndpoints()
         {
-            string[] nodes = UploadedData.Site.Import(tag);
+            string[] nodes = site.Data.Import(tag);
             Guid report = Guid.NewGuid();
-            UploadedData.Site.Execute("INSERT INTO Reports (Id, Title, Style, Sql) VALUES ('{0}', 'Matches by type {1}', 2, "
+            site.Data.Execute("INSERT INTO Reports (Id, Title, Style, Sql) VALUES ('{0}', 'Matches by type {1}', 2, "
                 + "'SELECT MatchTypes.Name, SUM(MatchData.Count) FROM MatchData JOIN MatchTypes ON MatchTypes.Id = MatchData.MatchTypeId GROUP BY MatchTypes.Name')", report, tag);
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
@@ -219,7 +223,7 @@ DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
         [Fact]
         public void MatchGridPagesSortsGroupsColoursAndDeletesRows()
         {
-            var nodes = new { data = string.Join(",", UploadedData.Site.Import(tag)) };
+            var nodes = new { data = string.Join(",", site.Data.Import(tag)) };
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             JObject page = Refresh(client, "matchDataControl$store", nodes, 0, 3, "Count", "DESC");
@@ -244,9 +248,9 @@ DELETE FROM Reports WHERE Title LIKE '% {0}';", tag);
         [Fact]
         public void MatchTextIsMaskedWithoutTheUnmaskPermission()
         {
-            var nodes = new { data = UploadedData.Site.Import(tag)[1] };
+            var nodes = new { data = site.Data.Import(tag)[1] };
             // a user with the admin's password whose role may view the data of all endpoints (0), no more
-            UploadedData.Site.Execute(@"INSERT INTO Memberships (ApplicationName, UserName, PasswordHash, PasswordSalt)
+            site.Data.Execute(@"INSERT INTO Memberships (ApplicationName, UserName, PasswordHash, PasswordSalt)
 SELECT ApplicationName, 'viewer-{0}', PasswordHash, PasswordSalt FROM Memberships WHERE UserName = 'admin';
 INSERT INTO Roles (ApplicationName, RoleName) VALUES ('/', 'Viewers-{0}');
 INSERT INTO UsersInRoles (UserId, RoleId) SELECT CAST(Memberships.Id AS text), RoleId FROM Memberships, Roles WHERE UserName = 'viewer-{0}' AND RoleName = 'Viewers-{0}';
@@ -261,7 +265,7 @@ INSERT INTO Permissions (RoleId, PermissionId, Type, Value) SELECT RoleId, 0, 1,
         [Fact]
         public void MatchHistoryAndLocationPropertiesOfAMatch()
         {
-            var nodes = new { data = UploadedData.Site.Import(tag)[0] };
+            var nodes = new { data = site.Data.Import(tag)[0] };
             ConsoleClient client = site.NewClient().Login("admin", "admin");
             JArray rows = (JArray)Refresh(client, "matchDataControl$store", nodes, 0, 10, "Match")["data"];
 
@@ -280,7 +284,7 @@ INSERT INTO Permissions (RoleId, PermissionId, Type, Value) SELECT RoleId, 0, 1,
         [Fact]
         public void ExcludedMatchAndLogMessageAreDeletedAndLaterImportsSkipThem()
         {
-            var nodes = new { data = UploadedData.Site.Import(tag)[0] };
+            var nodes = new { data = site.Data.Import(tag)[0] };
             ConsoleClient client = site.NewClient().Login("admin", "admin");
             string match = (string)Refresh(client, "matchDataControl$store", nodes, 0, 10, "Match")["data"].Single(row => (string)row["Match"] == "hunter-" + tag)["Id"];
             string log = (string)Refresh(client, "logDataControl$store", nodes, 0, 10, "Message")["data"].Single(row => (string)row["Message"] == "started " + tag)["Id"];
@@ -294,7 +298,7 @@ INSERT INTO Permissions (RoleId, PermissionId, Type, Value) SELECT RoleId, 0, 1,
             Assert.Equal("1", (string)client.Ajax("Default.aspx", "logDataExclude$okButton", "Click", new { data = log, isNew = "1" },
                 "logDataExclude$messageTextField", "started " + tag, "logDataExclude$removeCheckbox", "true")["extraParamsResponse"]["delete"]);
 
-            UploadedData.Site.Import(tag);
+            site.Data.Import(tag);
             Assert.Equal(new[] { "123-45-6789", "4111111111111111" }, Column(Refresh(client, "matchDataControl$store", nodes, 0, 10, "Match"), "Match"));
             Assert.Equal(new[] { "disk full", "disk full", "step 1", "step 1" }, Column(Refresh(client, "logDataControl$store", nodes, 0, 10, "Message"), "Message"));
         }
@@ -302,7 +306,7 @@ INSERT INTO Permissions (RoleId, PermissionId, Type, Value) SELECT RoleId, 0, 1,
         [Fact]
         public void LogGridPagesSortsAndDeletesRows()
         {
-            var nodes = new { data = string.Join(",", UploadedData.Site.Import(tag)) };
+            var nodes = new { data = string.Join(",", site.Data.Import(tag)) };
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             JObject page = Refresh(client, "logDataControl$store", nodes, 0, 2, "Message");
@@ -321,16 +325,16 @@ INSERT INTO Permissions (RoleId, PermissionId, Type, Value) SELECT RoleId, 0, 1,
         [Fact]
         public void EndpointStatusShowsDetailsTasksPoliciesAndLastPoll()
         {
-            string[] nodes = UploadedData.Site.Import(tag);
+            string[] nodes = site.Data.Import(tag);
             Guid applied = Guid.NewGuid(), outdated = Guid.NewGuid(), added = Guid.NewGuid(), task = Guid.NewGuid();
             string policies = @"INSERT INTO Policies (Id, Name, Version) VALUES ('{0}', '{1} {2}', 1);
 INSERT INTO PolicyAssociations (PolicyId, ElementId, Type) VALUES ('{0}', {3}, 0);";
             string agent = nodes[0].Substring(1, nodes[0].IndexOf('#') - 1);
-            UploadedData.Site.Execute(policies + policies.Replace("{0}", "{4}").Replace("{1}", "{5}") + @"
+            site.Data.Execute(policies + policies.Replace("{0}", "{4}").Replace("{1}", "{5}") + @"
 INSERT INTO ClientTasks (Id, Name, Type) VALUES ('{6}', 'Search {2}', 1);
 INSERT INTO ClientTasksAssociations (ClientTaskId, PolicyId) VALUES ('{6}', '{0}');", applied, "Applied", tag, agent, outdated, "Outdated", task);
-            UploadedData.Site.Poll(tag, task);
-            UploadedData.Site.Execute("UPDATE Policies SET Version = 2 WHERE Id = '{4}';" + policies, added, "New", tag, agent, outdated);
+            site.Data.Poll(tag, task);
+            site.Data.Execute("UPDATE Policies SET Version = 2 WHERE Id = '{4}';" + policies, added, "New", tag, agent, outdated);
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             JObject details = Refresh(client, "endpointsStatusControl$detailsStore", new { id = nodes[0] }, 0, 10, null);
@@ -355,6 +359,13 @@ INSERT INTO ClientTasksAssociations (ClientTaskId, PolicyId) VALUES ('{6}', '{0}
     [Collection("Console")]
     public class MatchesGridStateTests
     {
+        private readonly ConsoleSite site;
+
+        public MatchesGridStateTests(ConsoleSite site)
+        {
+            this.site = site;
+        }
+
         private static List<string> Matches(DataTable rows)
         {
             return rows.Rows.Cast<DataRow>().Select(row => (string)row["Match"]).ToList();
@@ -363,7 +374,7 @@ INSERT INTO ClientTasksAssociations (ClientTaskId, PolicyId) VALUES ('{6}', '{0}
         [Fact]
         public void PagesSortByMappedFieldsSumTheGroupsAroundThePageAndKeepToTheTagsAllowed()
         {
-            UploadedData.Site.Run(Rules);
+            site.Data.Run(Rules);
         }
 
         private static void Rules()

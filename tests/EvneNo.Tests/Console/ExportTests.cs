@@ -1,13 +1,10 @@
 using System;
-using System.Data.SQLite;
 using System.IO;
 using System.Linq;
-using System.Security.Cryptography;
 using System.Text;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Services.Processing;
-using EvneNo.Services.Processing.LogDataImport;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using Xunit;
@@ -17,16 +14,6 @@ namespace EvneNo.Tests.Console
     [Collection("Console")]
     public class ExportTests
     {
-        private class UploadConfig : IUploadConfig
-        {
-            public Guid Id { get; set; }
-
-            public string FilePath
-            {
-                get { return Path.Combine(Path.GetTempPath(), Id.ToString()); }
-            }
-        }
-
         private class Running : IServiceProcessor
         {
             public bool IsStop
@@ -37,17 +24,16 @@ namespace EvneNo.Tests.Console
 
         private const string ReportId = "8f8e5d1c-0b7a-4c1e-9d4a-3e2f1a0b9c01";
 
-        private static AppDomain siteDomain;
+        private static string endpointNode;
 
         private readonly ConsoleSite site;
         private readonly ConsoleClient client;
-        private readonly string endpointNode;
 
         public ExportTests(ConsoleSite site)
         {
             this.site = site;
             client = site.NewClient().Login("admin", "admin");
-            endpointNode = InSite(site.Folder, ImportOnce);
+            endpointNode = endpointNode ?? Import(site.Data);
         }
 
         /// <summary>
@@ -87,7 +73,7 @@ namespace EvneNo.Tests.Console
         [Fact]
         public void ReportExportsChartAndGridToPdf()
         {
-            InSite(site.Folder, AddReport);
+            AddReport();
             string fileName;
             var pdf = new iTextSharp.text.pdf.PdfReader(Download(new { ExportId = "reportsControl_grid", Format = "PDF", Range = "All",
                 Data = new[] { ReportId, "True", "True" }, ColumnsOrder = new[] { 1, 0 } }, out fileName));
@@ -125,7 +111,7 @@ namespace EvneNo.Tests.Console
                 "export$emailFieldSet", "true", "export$recipientsTextField", "audit@example.com");
             Assert.Equal("1", (string)answer["extraParamsResponse"]["Schedule"]);
 
-            Assert.Equal((string)schedule["extraParamsResponse"]["Info"], InSite(site.Folder, RunScheduledExport));
+            Assert.Equal((string)schedule["extraParamsResponse"]["Info"], site.Data.Run(RunScheduledExport));
             var mail = ReadMail(site.Folder, "audit@example.com");
             Assert.Contains("MatchData.pdf", mail);
         }
@@ -163,34 +149,16 @@ namespace EvneNo.Tests.Console
         }
 
         /// <summary>
-        /// Runs code as the server service does, with the console's configuration (its database, keys and mail folder).
-        /// </summary>
-        private static string InSite(string siteFolder, CrossAppDomainDelegate action)
-        {
-            // one domain for all: Mono aborts when Npgsql loads again in a domain made after another was unloaded
-            siteDomain = siteDomain ?? AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
-                ConfigurationFile = Path.Combine(siteFolder, "Console", "web.config") });
-            siteDomain.DoCallBack(action);
-            return (string)siteDomain.GetData("result");
-        }
-
-        private static object Scalar(string sql)
-        {
-            var db = DataHelper.CreateDatabase();
-            return db.ExecuteScalar(db.GetSqlStringCommand(sql));
-        }
-
-        /// <summary>
         /// A report of matches by type (pie chart) over a grid of matches by endpoint, with the widths of its PDF columns.
         /// </summary>
-        private static void AddReport()
+        private void AddReport()
         {
-            Scalar(@"INSERT INTO ReportsColumnSets (Id) VALUES ('" + ReportId + @"');
-INSERT INTO ReportsColumns (SetId, Title, Field, Align, ExportConfig) SELECT Id, 'Endpoint', 'Endpoint', 1, '""PDF"": {""Width"": 30}' FROM ReportsColumnSets WHERE Id = '" + ReportId + @"'
-  UNION ALL SELECT Id, 'Matches', 'Matches', 0, NULL FROM ReportsColumnSets WHERE Id = '" + ReportId + @"';
-INSERT INTO Reports (Id, Title, Style, Sql, Flags, DataSql, ColumnSetId) VALUES ('" + ReportId + @"', 'Matches by type', 2,
+            site.Data.Execute(@"INSERT INTO ReportsColumnSets (Id) VALUES ('{0}');
+INSERT INTO ReportsColumns (SetId, Title, Field, Align, ExportConfig) SELECT Id, 'Endpoint', 'Endpoint', 1, '""PDF"": {{""Width"": 30}}' FROM ReportsColumnSets WHERE Id = '{0}'
+  UNION ALL SELECT Id, 'Matches', 'Matches', 0, NULL FROM ReportsColumnSets WHERE Id = '{0}';
+INSERT INTO Reports (Id, Title, Style, Sql, Flags, DataSql, ColumnSetId) VALUES ('{0}', 'Matches by type', 2,
   'SELECT t.Name, COUNT(*) FROM MatchData m JOIN MatchTypes t ON t.Id = m.MatchTypeId GROUP BY t.Name', 3,
-  'SELECT e.Name AS Endpoint, COUNT(*) AS Matches FROM MatchData m JOIN Endpoints e ON e.Id = m.EndpointId GROUP BY e.Name', '" + ReportId + @"')");
+  'SELECT e.Name AS Endpoint, COUNT(*) AS Matches FROM MatchData m JOIN Endpoints e ON e.Id = m.EndpointId GROUP BY e.Name', '{0}')", ReportId);
         }
 
         /// <summary>
@@ -208,23 +176,12 @@ INSERT INTO Reports (Id, Title, Style, Sql, Flags, DataSql, ColumnSetId) VALUES 
         }
 
         /// <summary>
-        /// Uploads and imports a match file of endpoint EXPORT-1 (3 matches) and a log file of EXPORT-2 (3 lines), once a site;
-        /// answers the tree node of EXPORT-1.
+        /// Uploads and imports a match file of endpoint EXPORT-1 (3 matches) and a log file of EXPORT-2 (3 lines), once a run
+        /// (the site's database is made afresh for each); answers the tree node of EXPORT-1.
         /// </summary>
-        private static void ImportOnce()
+        private static string Import(UploadedData data)
         {
-            Func<object> endpoint = () => Scalar("SELECT Id FROM Endpoints WHERE Name = 'EXPORT-1'");
-            AppDomain.CurrentDomain.SetData("result", "e" + endpoint() + "#0");
-            if (endpoint() != null)
-                return;
-
-            const string passPhrase = "export tests";
-            var config = new UploadConfig { Id = Guid.NewGuid() };
-            using (var connection = new SQLiteConnection("Data Source=" + config.FilePath + ";Password=" + passPhrase))
-            {
-                connection.Open();
-                var command = connection.CreateCommand();
-                command.CommandText = @"
+            data.Import(@"
 CREATE TABLE dataver (Version integer); INSERT INTO dataver VALUES (5);
 CREATE TABLE searchdetails (name text, value text); INSERT INTO searchdetails VALUES ('searchusername', 'carol'), ('searchstart', '2024-03-01 09:00:00');
 CREATE TABLE endpoints (endpointid integer, endpointname text, ipaddress text, macaddress text, version text, platform text);
@@ -234,25 +191,9 @@ CREATE TABLE locations (locationid integer, endpointid integer, location text, c
 INSERT INTO locations VALUES (1, 1, 'C:\a.txt', NULL, NULL, NULL, 1, 'carol', NULL, 9, 'Text', 'XL1'), (2, 1, 'C:\b.doc', NULL, NULL, NULL, 1, NULL, NULL, 9, 'Word', 'XL2');
 CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
 INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 3, 'XM1'), (2, 1, '4111111111111111', 2, 1, 'XM2'), (3, 2, '987-65-4321', 1, 2, 'XM3');
-CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);";
-                command.ExecuteNonQuery();
-            }
-            var rsa = new RSACryptoServiceProvider();
-            rsa.FromXmlString(Encoding.UTF8.GetString(Convert.FromBase64String(DataHelper.RSAPrivateKey)));
-            var key = rsa.Encrypt(Encoding.Unicode.GetBytes(passPhrase), false);
-            Array.Reverse(key);
-            var data = File.ReadAllBytes(config.FilePath);
-            File.Delete(config.FilePath);
-            config.Id = UploadProcessor.RegisterMatchDataFile(false, key, null);
-            UploadProcessor.UploadFile(config, data, 0, null, true);
-
-            var log = new UploadConfig { Id = UploadProcessor.RegisterLogDataFile(false, new LogDataInfo { User = "dave", Endpoint = "EXPORT-2", Flags = 1 | 4, Format = LogDataFileFormat.Comma }, null) };
-            UploadProcessor.UploadFile(log, Encoding.UTF32.GetPreamble().Concat(Encoding.UTF32.GetBytes(
-                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-02 10:01:00,Info,started\r\n2024-01-02 10:02:00,Error,quota exceeded\r\n")).ToArray(), 0, null, true);
-
-            foreach (var job in new ImportJobItem(new UploadConfig()).GenerateJobs())
-                job.Process(new Running());
-            AppDomain.CurrentDomain.SetData("result", "e" + endpoint() + "#0");
+CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);", null, "dave", "EXPORT-2", 1 | 4,
+                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-02 10:01:00,Info,started\r\n2024-01-02 10:02:00,Error,quota exceeded\r\n");
+            return data.Nodes("EXPORT-1")[0];
         }
     }
 }

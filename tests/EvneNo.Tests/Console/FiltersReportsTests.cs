@@ -1,18 +1,10 @@
 using System;
 using System.Collections.Generic;
-using System.Data.SQLite;
-using System.IO;
 using System.Linq;
-using System.Security.Cryptography;
-using System.Text;
 using System.Text.RegularExpressions;
 using System.Web;
 using EvneNo.Console.Processing.Filtering;
-using EvneNo.Server.Data;
-using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Server.Data.SqlBuilder;
-using EvneNo.Services.Processing;
-using EvneNo.Services.Processing.LogDataImport;
 using Newtonsoft.Json.Linq;
 using Xunit;
 
@@ -21,25 +13,6 @@ namespace EvneNo.Tests.Console
     [Collection("Console")]
     public class FiltersReportsTests
     {
-        private class UploadConfig : IUploadConfig
-        {
-            public Guid Id { get; set; }
-
-            public string FilePath
-            {
-                get { return Path.Combine(Path.GetTempPath(), "evneno-filters-" + Id); }
-            }
-        }
-
-        private class Running : IServiceProcessor
-        {
-            public bool IsStop
-            {
-                get { return false; }
-            }
-        }
-
-        private static AppDomain importDomain;
         private readonly ConsoleSite site;
         private readonly string tag = Guid.NewGuid().ToString("N").Substring(0, 8);
 
@@ -49,31 +22,14 @@ namespace EvneNo.Tests.Console
         }
 
         /// <summary>
-        /// Imports, as the services do, into the database of the services' config: endpoints AGENT-tag and HOST-tag,
+        /// Imports, as the services do, into the site's database: endpoints AGENT-tag and HOST-tag,
         /// four matches (Social Security Numbers counted 2 in C:\tag\a.txt and 3 in C:\tag\b.txt on AGENT, 1 in
         /// D:\tag\x.doc on HOST; a Credit Card Number counted 1 in C:\tag\a.txt) and three log lines of AGENT (Error
         /// 2024-01-02, Error 2024-01-05, Debug 2024-01-06).
         /// </summary>
-        public static void Import(string servicesConfig, string tag)
+        private void Import()
         {
-            // one domain for the run, kept: under Mono, Npgsql crashes starting in a domain made after one was unloaded
-            if (importDomain == null)
-                importDomain = AppDomain.CreateDomain("import", null,
-                    new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, ConfigurationFile = servicesConfig });
-            importDomain.SetData("tag", tag);
-            importDomain.DoCallBack(ImportUploads);
-        }
-
-        private static void ImportUploads()
-        {
-            string tag = (string)AppDomain.CurrentDomain.GetData("tag");
-            const string passPhrase = "pass phrase";
-            string file = Path.Combine(Path.GetTempPath(), "evneno-filters-" + tag + ".sqlite");
-            using (var connection = new SQLiteConnection("Data Source=" + file + ";Password=" + passPhrase))
-            {
-                connection.Open();
-                var command = connection.CreateCommand();
-                command.CommandText = string.Format(@"
+            site.Data.Import(string.Format(@"
 CREATE TABLE dataver (Version integer); INSERT INTO dataver VALUES (5);
 CREATE TABLE searchdetails (name text, value text); INSERT INTO searchdetails VALUES ('searchusername', 'alice');
 CREATE TABLE endpoints (endpointid integer, endpointname text, ipaddress text, macaddress text, version text, platform text);
@@ -85,39 +41,12 @@ INSERT INTO locations VALUES (1, 1, 'C:\{0}\a.txt', NULL, NULL, NULL, 1, NULL, N
 CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
 INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'), (3, 2, '987-65-4320', 1, 3, 'M3'),
   (4, 3, '987-65-4321', 1, 1, 'M4');
-CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);", tag);
-                command.ExecuteNonQuery();
-            }
-
-            // the key as the endpoint sends it: encrypted with the server's public key, in CryptoAPI byte order
-            var rsa = new RSACryptoServiceProvider();
-            rsa.FromXmlString(Encoding.UTF8.GetString(Convert.FromBase64String(DataHelper.RSAPrivateKey)));
-            var key = rsa.Encrypt(Encoding.Unicode.GetBytes(passPhrase), false);
-            Array.Reverse(key);
-            var config = new UploadConfig { Id = UploadProcessor.RegisterMatchDataFile(false, key, Guid.NewGuid()) };
-            UploadProcessor.UploadFile(config, File.ReadAllBytes(file), 0, null, true);
-
-            var info = new LogDataInfo { User = "bob", Endpoint = "AGENT-" + tag, Flags = 7, Format = LogDataFileFormat.Comma };
-            config.Id = UploadProcessor.RegisterLogDataFile(false, info, null);
-            var data = Encoding.UTF32.GetPreamble().Concat(Encoding.UTF32.GetBytes(
-                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-05 10:00:00,Error,disk error\r\n2024-01-06 10:00:00,Debug,step 1\r\n")).ToArray();
-            UploadProcessor.UploadFile(config, data, 0, null, true);
-
-            foreach (var job in new ImportJobItem(config).GenerateJobs())
-                job.Process(new Running());
+CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);", tag), Guid.NewGuid(), "bob", "AGENT-" + tag, 7,
+                "2024-01-02 10:00:00,Error,disk full\r\n2024-01-05 10:00:00,Error,disk error\r\n2024-01-06 10:00:00,Debug,step 1\r\n");
         }
 
         private const string ByType = "8d0f3a52-3c1e-4b6e-9a51-000000000031", ByEndpoint = "8d0f3a52-3c1e-4b6e-9a51-000000000033",
             LogByDay = "8d0f3a52-3c1e-4b6e-9a51-000000000034", TypeDrillDown = "8d0f3a52-3c1e-4b6e-9a51-000000000032";
-
-        private static string ServicesConfig
-        {
-            get
-            {
-                return Path.Combine(Path.GetTempPath(), "evneno-tests-site-" + (Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080"),
-                    "Services", "web.config");
-            }
-        }
 
         /// <summary>
         /// A filter panel (Controls/FilterPanel) as the browser drives it: partial postbacks of its update panels that
@@ -216,7 +145,7 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
         [Fact]
         public void FilterOfEachConditionTypeNarrowsTheMatchAndLogGrids()
         {
-            Import(ServicesConfig, tag);
+            Import();
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             var panel = new FilterPanelForm(client, "matchDataControl$filterPanel$", "0");
@@ -245,7 +174,7 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
         [Fact]
         public void FilterIsSavedAsAReportReloadedFromTheTreeAndDeleted()
         {
-            Import(ServicesConfig, tag);
+            Import();
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             var panel = new FilterPanelForm(client, "reportsControl$filterPanel$", ByType);
@@ -269,7 +198,7 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
         [Fact]
         public void SeededReportsShowTheirGridsChartsAndDrillDown()
         {
-            Import(ServicesConfig, tag);
+            Import();
             ConsoleClient client = site.NewClient().Login("admin", "admin");
 
             JToken folder = ReportsTree(client).Single(f => (string)f["text"] == "Reports");
