@@ -137,19 +137,7 @@ namespace EvneNo.Tests.Console
             var form = new List<string>(fields);
             if (updatePanel != null)
                 form.AddRange(new[] { "scriptManager", updatePanel + "|" + fields[1], "__ASYNCPOST", "true" });
-            var body = new StringBuilder();
-            for (int i = 0; i < form.Count; i += 2)
-                body.Append(i == 0 ? string.Empty : "&").Append(HttpUtility.UrlEncode(form[i])).Append('=').Append(HttpUtility.UrlEncode(form[i + 1]));
-
-            HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
-            request.Method = "POST";
-            request.ContentType = "application/x-www-form-urlencoded";
-            if (updatePanel != null)
-                request.Headers["X-MicrosoftAjax"] = "Delta=true";
-            byte[] data = Encoding.UTF8.GetBytes(body.ToString());
-            using (Stream stream = request.GetRequestStream())
-                stream.Write(data, 0, data.Length);
-            return Send(request);
+            return Send(CreatePost(path, form, updatePanel != null));
         }
 
         public ConsoleClient Login(string user, string password)
@@ -179,7 +167,7 @@ namespace EvneNo.Tests.Console
             }
         }
 
-        private HttpWebRequest CreatePost(string path, IList<string> form)
+        private HttpWebRequest CreatePost(string path, IList<string> form, bool asyncPostBack = false)
         {
             var body = new StringBuilder();
             for (int i = 0; i < form.Count; i += 2)
@@ -188,6 +176,8 @@ namespace EvneNo.Tests.Console
             HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
             request.Method = "POST";
             request.ContentType = "application/x-www-form-urlencoded";
+            if (asyncPostBack)
+                request.Headers["X-MicrosoftAjax"] = "Delta=true";
             byte[] data = Encoding.UTF8.GetBytes(body.ToString());
             using (Stream stream = request.GetRequestStream())
                 stream.Write(data, 0, data.Length);
