@@ -55,13 +55,8 @@ namespace EvneNo.Web
 
         public static void HandleException(Exception ex, NodeLoadEventArgs e)
         {
-            HandleException(ex, e, null);
-        }
-
-        public static void HandleException(Exception ex, NodeLoadEventArgs e, string message)
-        {
             e.Success = false;
-            e.ErrorMessage = GetErrorMessage(ex, message);
+            e.ErrorMessage = GetErrorMessage(ex, null);
         }
 
         /// <summary>
