@@ -27,6 +27,12 @@ namespace EvneNo.Tests.Console
         /// </summary>
         public readonly string Folder;
 
+        /// <summary>
+        /// Uploads and runs code as the services and the server service do, with the console's configuration (its database,
+        /// keys and mail folder), in a domain kept for the run: Mono aborts in Npgsql when a domain is made after one was unloaded.
+        /// </summary>
+        public readonly UploadedData Data;
+
         public ConsoleSite()
         {
             string root = AppDomain.CurrentDomain.BaseDirectory;
@@ -53,7 +59,7 @@ namespace EvneNo.Tests.Console
                 try
                 {
                     NewClient().Get("Default.aspx");
-                    return;
+                    break;
                 }
                 catch (WebException)
                 {
@@ -64,6 +70,8 @@ namespace EvneNo.Tests.Console
                     }
                 }
             }
+            Data = (UploadedData)AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory,
+                ConfigurationFile = Path.Combine(folder, "Console", "web.config") }).CreateInstanceAndUnwrap(typeof(UploadedData).Assembly.FullName, typeof(UploadedData).FullName);
         }
 
         public ConsoleClient NewClient()
@@ -129,19 +137,7 @@ namespace EvneNo.Tests.Console
             var form = new List<string>(fields);
             if (updatePanel != null)
                 form.AddRange(new[] { "scriptManager", updatePanel + "|" + fields[1], "__ASYNCPOST", "true" });
-            var body = new StringBuilder();
-            for (int i = 0; i < form.Count; i += 2)
-                body.Append(i == 0 ? string.Empty : "&").Append(HttpUtility.UrlEncode(form[i])).Append('=').Append(HttpUtility.UrlEncode(form[i + 1]));
-
-            HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
-            request.Method = "POST";
-            request.ContentType = "application/x-www-form-urlencoded";
-            if (updatePanel != null)
-                request.Headers["X-MicrosoftAjax"] = "Delta=true";
-            byte[] data = Encoding.UTF8.GetBytes(body.ToString());
-            using (Stream stream = request.GetRequestStream())
-                stream.Write(data, 0, data.Length);
-            return Send(request);
+            return Send(CreatePost(path, form, updatePanel != null));
         }
 
         public ConsoleClient Login(string user, string password)
@@ -171,7 +167,7 @@ namespace EvneNo.Tests.Console
             }
         }
 
-        private HttpWebRequest CreatePost(string path, IList<string> form)
+        private HttpWebRequest CreatePost(string path, IList<string> form, bool asyncPostBack = false)
         {
             var body = new StringBuilder();
             for (int i = 0; i < form.Count; i += 2)
@@ -180,6 +176,8 @@ namespace EvneNo.Tests.Console
             HttpWebRequest request = WebRequest.CreateHttp(baseUrl + "Console/" + path);
             request.Method = "POST";
             request.ContentType = "application/x-www-form-urlencoded";
+            if (asyncPostBack)
+                request.Headers["X-MicrosoftAjax"] = "Delta=true";
             byte[] data = Encoding.UTF8.GetBytes(body.ToString());
             using (Stream stream = request.GetRequestStream())
                 stream.Write(data, 0, data.Length);
