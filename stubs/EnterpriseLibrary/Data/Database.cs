@@ -93,26 +93,6 @@ namespace Microsoft.Practices.EnterpriseLibrary.Data
             return Fill(command);
         }
 
-        public IDataReader ExecuteReader(DbCommand command)
-        {
-            DbConnection connection = OpenConnection(command);
-            try
-            {
-                return command.ExecuteReader(CommandBehavior.CloseConnection);
-            }
-            catch
-            {
-                connection.Dispose();
-                throw;
-            }
-        }
-
-        public IDataReader ExecuteReader(DbCommand command, DbTransaction transaction)
-        {
-            PrepareCommand(command, transaction);
-            return command.ExecuteReader();
-        }
-
         private DbConnection OpenConnection(DbCommand command)
         {
             DbConnection connection = CreateConnection();
