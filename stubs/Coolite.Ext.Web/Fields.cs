@@ -370,12 +370,6 @@ namespace Coolite.Ext.Web
 
     public class Hidden : TextFieldBase
     {
-        public string Value
-        {
-            get { return this.Text; }
-            set { this.Text = value; }
-        }
-
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
             base.AddAttributesToRender(writer);
@@ -679,7 +673,6 @@ namespace Coolite.Ext.Web
 
     public class Button : ButtonBase
     {
-        public bool UseSubmitBehavior { get; set; }
     }
 
     public class ToolbarButton : ButtonBase

@@ -130,8 +130,6 @@ namespace Coolite.Ext.Web
     public class LoadMask
     {
         public bool ShowMask { get; set; }
-
-        public string Msg { get; set; }
     }
 
     public class SaveMask : LoadMask

@@ -310,12 +310,6 @@ namespace Coolite.Ext.Web
             this.Call("setDefaultSort", field, direction.ToString());
         }
 
-        /// <summary>The records as bound last.</summary>
-        internal JArray Records
-        {
-            get { return this.records; }
-        }
-
         public override void DataBind()
         {
             this.OnDataBinding(EventArgs.Empty);

@@ -243,14 +243,12 @@ namespace Coolite.Ext.Web
 
         public EventMask EventMask { get; private set; }
 
-        internal bool Raise(object sender, NodeLoadEventArgs e)
+        internal void Raise(object sender, NodeLoadEventArgs e)
         {
-            if (this.NodeLoad == null)
+            if (this.NodeLoad != null)
             {
-                return false;
+                this.NodeLoad(sender, e);
             }
-            this.NodeLoad(sender, e);
-            return true;
         }
     }
 
