@@ -215,7 +215,7 @@ namespace Coolite.Ext.Web
         public TriggerFieldListeners Listeners { get; private set; }
     }
 
-    /// <summary>Dates are posted and scripted as yyyy-MM-dd (or in Format).</summary>
+    /// <summary>Dates are posted and scripted as yyyy-MM-dd.</summary>
     public class DateField : TextFieldBase
     {
         public DateField()
@@ -224,8 +224,6 @@ namespace Coolite.Ext.Web
         }
 
         public DateFieldListeners Listeners { get; private set; }
-
-        public string Format { get; set; }
 
         public bool IsNull
         {
@@ -244,7 +242,7 @@ namespace Coolite.Ext.Web
                 DateTime date;
                 return DateTime.TryParse(this.Text, CultureInfo.InvariantCulture, DateTimeStyles.None, out date) ? date : DateTime.MinValue;
             }
-            set { this.Text = value.ToString(this.Format ?? "yyyy-MM-dd", CultureInfo.InvariantCulture); }
+            set { this.Text = value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture); }
         }
     }
 
