@@ -38,9 +38,7 @@ namespace AjaxControlToolkit
     public enum FilterTypes
     {
         Custom = 1,
-        Numbers = 2,
-        UppercaseLetters = 4,
-        LowercaseLetters = 8
+        Numbers = 2
     }
 
     public class FilteredTextBoxExtender : ExtenderControlBase
