@@ -91,14 +91,12 @@ namespace am.Charts
     public enum PieGradientTypes
     {
         None,
-        Linear,
         Radiant
     }
 
     public enum PieAnimationEffects
     {
         Bounce,
-        Regular,
         Strong
     }
 
@@ -166,7 +164,7 @@ namespace am.Charts
             Add(settings, "pie/angle", this.PieAngle);
             Add(settings, "pie/height", this.PieHeight);
             Add(settings, "pie/alpha", this.SliceAlpha);
-            Add(settings, "pie/gradient", this.SliceGradient == PieGradientTypes.None ? null : this.SliceGradient == PieGradientTypes.Linear ? "linear" : "radial");
+            Add(settings, "pie/gradient", this.SliceGradient == PieGradientTypes.None ? null : "radial");
             Add(settings, "pie/gradient_ratio", this.SliceGradientRatio);
             Add(settings, "animation/start_effect", this.StartAnimationEffect.ToString().ToLowerInvariant());
             Add(settings, "animation/start_radius", this.StartAnimationRadius);
@@ -181,10 +179,7 @@ namespace am.Charts
     public enum LineChartBulletTypes
     {
         None,
-        Round,
-        Square,
-        RoundOutlined,
-        SquareOutlined
+        Round
     }
 
     public class LineChartSeriesDataItem
