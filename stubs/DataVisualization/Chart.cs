@@ -12,7 +12,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 {
     public enum ChartImageFormat
     {
-        Png,
         Bmp
     }
 
@@ -101,7 +100,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
                             DrawLine(graphics, series, area);
                     }
                 }
-                bitmap.Save(imageStream, format == ChartImageFormat.Bmp ? ImageFormat.Bmp : ImageFormat.Png);
+                bitmap.Save(imageStream, ImageFormat.Bmp);
             }
         }
 
