@@ -64,8 +64,7 @@ namespace Coolite.Ext.Web
     public enum InputType
     {
         Text,
-        Password,
-        File
+        Password
     }
 
     public class TextFieldListeners
@@ -180,10 +179,7 @@ namespace Coolite.Ext.Web
 
     public enum TemplateTriggerIcon
     {
-        Combo,
-        Clear,
-        Date,
-        Search
+        Combo
     }
 
     public class FieldTrigger

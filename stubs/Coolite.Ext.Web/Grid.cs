@@ -53,11 +53,8 @@ namespace Coolite.Ext.Web
     public enum SummaryType
     {
         None,
-        Count,
         Sum,
-        Min,
-        Max,
-        Average
+        Max
     }
 
     public class GroupingSummaryColumn : ColumnBase

@@ -158,8 +158,7 @@ namespace Coolite.Ext.Web
     public enum HideMode
     {
         Display,
-        Visibility,
-        Offsets
+        Visibility
     }
 
     public class Plugin : Observable
@@ -592,8 +591,7 @@ namespace Coolite.Ext.Web
     public enum LabelAlign
     {
         Left,
-        Top,
-        Right
+        Top
     }
 
     public class AnchorLayout : ContainerLayout

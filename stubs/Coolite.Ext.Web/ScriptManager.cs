@@ -36,7 +36,6 @@ namespace Coolite.Ext.Web
     public enum ScriptMode
     {
         Release,
-        Debug,
         Development
     }
 
