@@ -13,11 +13,6 @@ namespace Microsoft.Deployment.WindowsInstaller
             Array.Copy(fields, 0, this.fields, 1, fields.Length);
         }
 
-        public int FieldCount
-        {
-            get { return fields.Length - 1; }
-        }
-
         public object this[int field]
         {
             get { return field < fields.Length ? fields[field] : null; }
