@@ -465,7 +465,12 @@ namespace Coolite.Ext.Web
 
         protected override void LoadValue(string value)
         {
-            this.isChecked = value == "on" || String.Equals(value, "true", StringComparison.OrdinalIgnoreCase);
+            this.isChecked = IsChecked(value);
+        }
+
+        internal static bool IsChecked(string posted)
+        {
+            return posted == "on" || String.Equals(posted, "true", StringComparison.OrdinalIgnoreCase);
         }
 
         protected override void AddAttributesToRender(HtmlTextWriter writer)

@@ -395,8 +395,7 @@ namespace Coolite.Ext.Web
 
         public bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
         {
-            string value = postCollection[postDataKey];
-            this.Collapsed = !(value == "on" || String.Equals(value, "true", StringComparison.OrdinalIgnoreCase));
+            this.Collapsed = !Checkbox.IsChecked(postCollection[postDataKey]);
             return false;
         }
 
