@@ -64,8 +64,7 @@ namespace Coolite.Ext.Web
     public enum InputType
     {
         Text,
-        Password,
-        File
+        Password
     }
 
     public class TextFieldListeners
@@ -180,10 +179,7 @@ namespace Coolite.Ext.Web
 
     public enum TemplateTriggerIcon
     {
-        Combo,
-        Clear,
-        Date,
-        Search
+        Combo
     }
 
     public class FieldTrigger
@@ -215,7 +211,7 @@ namespace Coolite.Ext.Web
         public TriggerFieldListeners Listeners { get; private set; }
     }
 
-    /// <summary>Dates are posted and scripted as yyyy-MM-dd (or in Format).</summary>
+    /// <summary>Dates are posted and scripted as yyyy-MM-dd.</summary>
     public class DateField : TextFieldBase
     {
         public DateField()
@@ -224,8 +220,6 @@ namespace Coolite.Ext.Web
         }
 
         public DateFieldListeners Listeners { get; private set; }
-
-        public string Format { get; set; }
 
         public bool IsNull
         {
@@ -244,7 +238,7 @@ namespace Coolite.Ext.Web
                 DateTime date;
                 return DateTime.TryParse(this.Text, CultureInfo.InvariantCulture, DateTimeStyles.None, out date) ? date : DateTime.MinValue;
             }
-            set { this.Text = value.ToString(this.Format ?? "yyyy-MM-dd", CultureInfo.InvariantCulture); }
+            set { this.Text = value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture); }
         }
     }
 
@@ -370,12 +364,6 @@ namespace Coolite.Ext.Web
 
     public class Hidden : TextFieldBase
     {
-        public string Value
-        {
-            get { return this.Text; }
-            set { this.Text = value; }
-        }
-
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
             base.AddAttributesToRender(writer);
@@ -477,7 +465,12 @@ namespace Coolite.Ext.Web
 
         protected override void LoadValue(string value)
         {
-            this.isChecked = value == "on" || String.Equals(value, "true", StringComparison.OrdinalIgnoreCase);
+            this.isChecked = IsChecked(value);
+        }
+
+        internal static bool IsChecked(string posted)
+        {
+            return posted == "on" || String.Equals(posted, "true", StringComparison.OrdinalIgnoreCase);
         }
 
         protected override void AddAttributesToRender(HtmlTextWriter writer)
@@ -679,7 +672,6 @@ namespace Coolite.Ext.Web
 
     public class Button : ButtonBase
     {
-        public bool UseSubmitBehavior { get; set; }
     }
 
     public class ToolbarButton : ButtonBase

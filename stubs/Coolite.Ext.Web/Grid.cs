@@ -53,11 +53,8 @@ namespace Coolite.Ext.Web
     public enum SummaryType
     {
         None,
-        Count,
         Sum,
-        Min,
-        Max,
-        Average
+        Max
     }
 
     public class GroupingSummaryColumn : ColumnBase
@@ -130,8 +127,6 @@ namespace Coolite.Ext.Web
     public class LoadMask
     {
         public bool ShowMask { get; set; }
-
-        public string Msg { get; set; }
     }
 
     public class SaveMask : LoadMask

@@ -158,8 +158,7 @@ namespace Coolite.Ext.Web
     public enum HideMode
     {
         Display,
-        Visibility,
-        Offsets
+        Visibility
     }
 
     public class Plugin : Observable
@@ -396,8 +395,7 @@ namespace Coolite.Ext.Web
 
         public bool LoadPostData(string postDataKey, System.Collections.Specialized.NameValueCollection postCollection)
         {
-            string value = postCollection[postDataKey];
-            this.Collapsed = !(value == "on" || String.Equals(value, "true", StringComparison.OrdinalIgnoreCase));
+            this.Collapsed = !Checkbox.IsChecked(postCollection[postDataKey]);
             return false;
         }
 
@@ -592,8 +590,7 @@ namespace Coolite.Ext.Web
     public enum LabelAlign
     {
         Left,
-        Top,
-        Right
+        Top
     }
 
     public class AnchorLayout : ContainerLayout
