@@ -46,6 +46,9 @@ http {
 			fastcgi_param PATH_INFO "";
 			fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
 		}
+		# the client files that the console's client update keeps in site/Content, where GetVersions points endpoints
+		location /Content/ {
+		}
 	}
 }
 CONF
