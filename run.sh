@@ -2,7 +2,6 @@
 # One entry point for building, testing and starting the product (see README.md).
 set -euo pipefail
 cd "$(dirname "$0")"
-ROOT=$(pwd)
 XUNIT=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 
 build() {
