@@ -107,6 +107,11 @@ namespace Coolite.Ext.Web
             {
                 handler();
             }
+            catch (System.Threading.ThreadAbortException) when (HttpContext.Current.Response.RedirectLocation != null)
+            {
+                // A redirect that ends the response (e.g. to the login page) is answered as its script.
+                System.Threading.Thread.ResetAbort();
+            }
             catch (Exception ex)
             {
                 this.Fail(ex);

@@ -186,29 +186,16 @@ namespace EvneNo.Tests.Console
 
         private JObject Post(string path, IList<string> form)
         {
-            HttpWebRequest request = CreatePost(path, form);
-            string location;
-            string answer = Send(request, out location);
-            // A redirect that ends the response before the page answers (e.g. the sign-out) is answered as its script.
-            return location == null ? JObject.Parse(answer) : new JObject { { "success", true }, { "scripts", new JArray("window.location=\"" + location + "\";") } };
+            return JObject.Parse(Send(CreatePost(path, form)));
         }
 
         private string Send(HttpWebRequest request)
-        {
-            string location;
-            return Send(request, out location);
-        }
-
-        private string Send(HttpWebRequest request, out string location)
         {
             request.CookieContainer = cookies;
             request.AllowAutoRedirect = false;
             using (var response = (HttpWebResponse)request.GetResponse())
             using (var reader = new StreamReader(response.GetResponseStream()))
-            {
-                location = response.StatusCode == HttpStatusCode.Found ? response.Headers["Location"] : null;
                 return reader.ReadToEnd();
-            }
         }
     }
 }

@@ -25,7 +25,7 @@ namespace EvneNo.Tests.Console
             Assert.Contains("logoutButton", page);
             Assert.Contains("\"ManagePolicies\":", page);
 
-            client.Ajax("Default.aspx", "logoutButton", "Click");
+            Assert.Equal("window.location=\"/Console/Default.aspx\";", (string)client.Ajax("Default.aspx", "logoutButton", "Click")["scripts"].Last);
             Assert.Contains("login$userNameTextField", client.Get("Default.aspx"));
             Assert.DoesNotContain("id=\"logoutButton\"", client.Get("Default.aspx"));
         }
