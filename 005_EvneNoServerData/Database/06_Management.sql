@@ -3,7 +3,7 @@
 
 -- Management_RequestGuid(host name, platform, tag name): the endpoint of that name (a registered one first), added when
 -- missing, keeps its GUID or gets a new one, takes the platform, and joins the tag of that name (a new simple tag at the
--- top when missing). Returns the endpoint's Id and GUID.
+-- top when missing, which the Administrator role may see, as a tag made in the console). Returns the endpoint's Id and GUID.
 CREATE OR REPLACE FUNCTION Management_RequestGuid(p_name text, p_platform text, p_tagName text)
 RETURNS TABLE (Id integer, RegisteredId uuid)
 LANGUAGE plpgsql AS $$
@@ -24,6 +24,7 @@ BEGIN
 		SELECT Tags.Id INTO v_tagId FROM Tags WHERE Name = p_tagName::citext ORDER BY Tags.Id LIMIT 1;
 		IF v_tagId IS NULL THEN
 			INSERT INTO Tags (Name) VALUES (p_tagName) RETURNING Tags.Id INTO v_tagId;
+			PERFORM Sec_SetPermissionByRoleName(NULL, 'Administrator', v_tagId, 1, 7);
 		END IF;
 		INSERT INTO TagsEndpoints (TagId, EndpointId) VALUES (v_tagId, v_id) ON CONFLICT DO NOTHING;
 	END IF;

@@ -2,6 +2,7 @@ using System;
 using System.Linq;
 using System.Net;
 using System.Net.NetworkInformation;
+using System.Net.Sockets;
 
 namespace EvneNo
 {
@@ -16,7 +17,7 @@ namespace EvneNo
         public static byte[] ParseIPAddress(string address)
         {
             IPAddress ip;
-            if (string.IsNullOrEmpty(address) || !IPAddress.TryParse(address.Trim(), out ip))
+            if (string.IsNullOrEmpty(address) || !IPAddress.TryParse(address.Trim(), out ip) || ip.AddressFamily != AddressFamily.InterNetwork)
                 return null;
 
             return ip.GetAddressBytes();

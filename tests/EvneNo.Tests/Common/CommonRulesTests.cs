@@ -93,6 +93,7 @@ namespace EvneNo.Tests.Common
         {
             Assert.Equal(new byte[] { 10, 0, 0, 1 }, ConversionHelper.ParseIPAddress("10.0.0.1"));
             Assert.Null(ConversionHelper.ParseIPAddress("10.0.0.x"));
+            Assert.Null(ConversionHelper.ParseIPAddress("fe80::12"));
             Assert.Equal("192.168.1.20", ConversionHelper.IPAddressToString(new byte[] { 192, 168, 1, 20 }));
 
             byte[] mac = ConversionHelper.ParseMacAddress("00:1a:2B-3c4d5e");

@@ -126,8 +126,19 @@ namespace EvneNo.Tests.Console
             Assert.Equal(1, Count("TagsEndpoints WHERE EndpointId = " + other + " AND TagId = " + first));
             Assert.True((bool)client.AjaxMethod(Page, "Endpoints.RemoveFromTag", new object[] { new[] { new { Id = "e" + endpoint + "#" + second, ParentId = "t" + second } } })["data"]);
             Assert.Equal(0, Count(tagsOf + second));
+            int nested = (int)Sql("INSERT INTO Tags (Name, ParentId) VALUES ('nested-" + name + "', " + first + ") RETURNING Id");
+            Sql(string.Format("INSERT INTO TagsEndpoints VALUES ({0}, {1})", nested, other));
             Assert.True((bool)client.AjaxMethod(Page, "Endpoints.RemoveTag", new[] { "t" + first })["data"]);
-            Assert.Equal(0, Count("TagsEndpoints WHERE TagId = " + first));
+            Assert.Equal(0, Count("TagsEndpoints WHERE TagId IN (" + first + ", " + nested + ")"));
+            Assert.Equal(0, Count("Tags WHERE Id = " + nested));
+        }
+
+        [Fact]
+        public void TagThatAnEndpointRegistersWithIsShownToTheAdministrators()
+        {
+            PoliciesTests.Service().RequestGuid("reg-" + name, null, null, null, "regtag-" + name);
+
+            Assert.Contains(Nodes("root"), n => (string)n["text"] == "regtag-" + name);
         }
 
         [Fact]

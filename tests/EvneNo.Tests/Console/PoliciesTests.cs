@@ -41,7 +41,7 @@ namespace EvneNo.Tests.Console
         }
 
         // The site's management service, as an endpoint calls it
-        private static IManagementService Service()
+        internal static IManagementService Service()
         {
             string address = "http://127.0.0.1:" + (Environment.GetEnvironmentVariable("CONSOLE_TEST_PORT") ?? "18080") + "/Services/ManagementService.svc";
             return new ChannelFactory<IManagementService>(new BasicHttpBinding(), address).CreateChannel();
