@@ -1,4 +1,5 @@
 using System;
+using System.Configuration;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
@@ -7,6 +8,7 @@ using System.Runtime.Serialization;
 using System.ServiceProcess;
 using System.Text;
 using System.Threading;
+using System.Xml.Linq;
 using EvneNo.Config;
 using EvneNo.Scheduling;
 using EvneNo.Server.Data;
@@ -62,9 +64,9 @@ namespace EvneNo.Tests.ServerService
         [DataContract(Name = "ExportConfig", Namespace = "http://www.evneno.com/Services/Console")]
         private class Report : ExportConfig
         {
-            public Report(string title)
+            public Report(string title, OutputFormat format = OutputFormat.CSV)
             {
-                Format = OutputFormat.CSV;
+                Format = format;
                 OutputName = "report";
                 Title = title;
                 Sql = "SELECT N'mailed' AS [Match]";
@@ -166,8 +168,33 @@ namespace EvneNo.Tests.ServerService
             }
         }
 
+        // The service's program, run as its Main hosts it, with its own configuration file pointed at the tests' database,
+        // keys, control port, directory and mail folder, its timer ticking every second.
+        private static Process StartServiceProgram(string folder)
+        {
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "run.sh")))
+                root = Path.GetDirectoryName(root);
+            foreach (var file in Directory.GetFiles(Path.Combine(root, "007_EvneNoServerService", "bin", "Debug")))
+                File.Copy(file, Path.Combine(folder, Path.GetFileName(file)));
+
+            var configFile = Path.Combine(folder, "EvneNo.ServerService.exe.config");
+            var config = XDocument.Load(configFile);
+            var tests = XElement.Parse(File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile));
+            config.Descendants("connectionStrings").Elements("add").Single().SetAttributeValue("connectionString", ConfigurationManager.ConnectionStrings["EvneNo"].ConnectionString);
+            foreach (var setting in config.Root.Element("appSettings").Elements("add").Where(e => ConfigurationManager.AppSettings[(string)e.Attribute("key")] != null))
+                setting.SetAttributeValue("value", ConfigurationManager.AppSettings[(string)setting.Attribute("key")]);
+            foreach (var setting in config.Descendants("setting").Where(e => (string)e.Attribute("name") == "TimerInterval" || (string)e.Attribute("name") == "SchedulesRefresh"))
+                setting.Element("value").Value = "1";
+            config.Root.Element("adConfiguration").ReplaceWith(tests.Element("adConfiguration"));
+            config.Descendants("specifiedPickupDirectory").Single().SetAttributeValue("pickupDirectoryLocation", Directory.CreateDirectory("/tmp/evneno-tests-mail").FullName);
+            config.Save(configFile);
+
+            return Process.Start(new ProcessStartInfo("mono", "EvneNo.ServerService.exe") { WorkingDirectory = folder, UseShellExecute = false });
+        }
+
         [Fact]
-        public void LdapTagsJobTagsTheComputersTheDirectoryFinds()
+        public void HostedServiceSyncsTheLdapTagsThenMailsAScheduledPdfExport()
         {
             var folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "evneno-slapd-" + tag));
             Directory.CreateDirectory(Path.Combine(folder.FullName, "db"));
@@ -183,24 +210,35 @@ namespace EvneNo.Tests.ServerService
             ADConfiguration.Handler.Refresh();
             var port = new Uri(ADConfiguration.Current.Path).Port;
             var slapd = Process.Start(new ProcessStartInfo("/usr/sbin/slapd", "-d 0 -f " + conf + " -h ldap://127.0.0.1:" + port + "/") { UseShellExecute = false, RedirectStandardError = true });
+            var program = StartServiceProgram(Directory.CreateDirectory(Path.Combine(folder.FullName, "service")).FullName);
             try
             {
-                for (int i = 0; ; i++)
-                {
-                    try { new TcpClient("127.0.0.1", port).Close(); break; }
-                    catch (SocketException) { Assert.True(i < 100, "slapd did not start."); Thread.Sleep(100); }
-                }
-
                 int listed = Endpoint("PC"), other = Endpoint("LAPTOP");
                 int tagId = Scalar("INSERT INTO Tags (Name, Type, Query) VALUES ('ldap-{0}', {1}, '(objectClass=device)') RETURNING Id", tag, (int)Server.Data.Tags.TagType.Ldap);
                 Scalar("INSERT INTO TagsEndpoints (TagId, EndpointId) VALUES ({0}, {1}) RETURNING TagId", tagId, other);
 
-                service.Run(JobTypes.LdapTags);
+                var controller = new ServiceController("EvneNo Server Service");
+                int ldap = 128 + ServerServiceCommands.List.Find(p => p.Second == JobTypes.LdapTags).First;
+                for (var watch = Stopwatch.StartNew(); ; Thread.Sleep(100))
+                {
+                    try { controller.ExecuteCommand(ldap); break; }
+                    catch (InvalidOperationException) { Assert.True(watch.ElapsedMilliseconds < 30000, "The service did not start."); }
+                }
+                for (var watch = Stopwatch.StartNew(); Scalar("SELECT count(*) FROM TagsEndpoints WHERE TagId = {0} AND EndpointId <> {1}", tagId, listed) > 0; Thread.Sleep(100))
+                    Assert.True(watch.ElapsedMilliseconds < 30000, "The LDAP tags job did not run.");
+                Assert.Equal(listed, Scalar("SELECT EndpointId FROM TagsEndpoints WHERE TagId = {0}", tagId));
 
-                Assert.Equal(listed, Scalar("SELECT min(EndpointId) FROM TagsEndpoints WHERE TagId = {0} HAVING count(*) = 1", tagId));
+                var schedule = new ServiceSchedule { StartBoundary = DateTime.Now.AddHours(-1), ScheduleByDay = new ScheduleByDay { DaysInterval = 1 } };
+                ServicesHelper.Schedule(new ExportReportContract(new Report("Report " + tag, OutputFormat.PDF)) { MailRecipients = "boss@example.com", MailBody = "Daily" }, schedule);
+                for (var watch = Stopwatch.StartNew(); !Directory.GetFiles("/tmp/evneno-tests-mail", "*.eml").Any(f => File.ReadAllText(f).Contains(tag) && File.ReadAllText(f).Contains("report.pdf")); Thread.Sleep(100))
+                    Assert.True(watch.ElapsedMilliseconds < 30000, "The scheduled export was not mailed.");
+                controller.Stop();
+                Assert.True(program.WaitForExit(30000));
             }
             finally
             {
+                if (!program.HasExited)
+                    program.Kill();
                 slapd.Kill();
                 slapd.WaitForExit();
                 folder.Delete(true);
