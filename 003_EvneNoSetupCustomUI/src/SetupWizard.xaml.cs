@@ -244,7 +244,7 @@ namespace EvneNo.Setup.CustomUI
 
         public void SetProperty(string propertyName, object value)
         {
-            limitedSession[propertyName] = value.ToString();
+            limitedSession[propertyName] = Convert.ToString(value);
         }
 
         // publish global session options to msi

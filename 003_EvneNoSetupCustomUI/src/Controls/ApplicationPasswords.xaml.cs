@@ -17,6 +17,7 @@ namespace EvneNo.Setup.CustomUI.Controls
             SessionViewModel vm = (SessionViewModel)this.DataContext;
             passwordBox1.Password = passwordBox2.Password = vm.DatabaseEncryptionPassphrase ?? string.Empty;
             passwordBox3.Password = passwordBox4.Password = vm.ConsoleAdminPassword ?? string.Empty;
+            ((WizardPage)this.Parent).CanGoNext = vm.PasswordsOkay;
         }
 
         private void passwordBox1_KeyUp(object sender, KeyEventArgs e)
@@ -42,6 +43,7 @@ namespace EvneNo.Setup.CustomUI.Controls
 
             ((SessionViewModel)this.DataContext).PasswordsOkay = ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay &&
                 ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay;
+            ((WizardPage)this.Parent).CanGoNext = ((SessionViewModel)this.DataContext).PasswordsOkay;
         }
 
         private void checkPassword3()
@@ -52,6 +54,7 @@ namespace EvneNo.Setup.CustomUI.Controls
 
             ((SessionViewModel)this.DataContext).PasswordsOkay = ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay &&
                 ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay;
+            ((WizardPage)this.Parent).CanGoNext = ((SessionViewModel)this.DataContext).PasswordsOkay;
         }
 
         private void passwordBox3_KeyUp(object sender, KeyEventArgs e)
