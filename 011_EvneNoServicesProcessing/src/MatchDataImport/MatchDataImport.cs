@@ -374,6 +374,8 @@ namespace EvneNo.Services.Processing.MatchDataImport {
 		}
 
 		NameIdPair unknownType = new NameIdPair();
+		// a location read on a row that is skipped is handed on with the next row returned
+		LocationImportData pendingLocation;
 		DataProcessorResult IDataProcessor<ImportData>.GetValues(ref ImportData data) {
 			var reader = db.Reader;
 			if (!reader.Read()) {
@@ -408,7 +410,7 @@ namespace EvneNo.Services.Processing.MatchDataImport {
 					newLocation.FileSize = locReader.GetNLong((int)LocationsColumnIndex.FileSize);
 					newLocation.FileAttributes = locReader.GetNInt((int)LocationsColumnIndex.FileAttributes);
 					newLocation.FileOwner = locReader.GetNString((int)LocationsColumnIndex.FileOwner);
-					data.Location = newLocation;
+					this.pendingLocation = newLocation;
 					this.CurrentLocation = newLocation;
 				}
 			}
@@ -442,6 +444,8 @@ namespace EvneNo.Services.Processing.MatchDataImport {
 				}
 			}
 
+			data.Location = this.pendingLocation;
+			this.pendingLocation = null;
 			return DataProcessorResult.HasData;
 		}
 

@@ -6,6 +6,7 @@ using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
 using EvneNo.Server.Data;
+using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Services.Processing;
 using EvneNo.Services.Processing.LogDataImport;
@@ -70,8 +71,8 @@ INSERT INTO locations VALUES (1, 1, 'C:\docs\a.txt', {1}, {1}, {1}, 120, 'alice'
   (2, 1, '\\FS-{0}\C$\data\b.txt', NULL, NULL, NULL, 5, NULL, NULL, 9, NULL, 'L2-{0}'),
   (3, 2, 'D:\x.doc', NULL, NULL, NULL, 7, NULL, NULL, 9, 'Word', 'L3-{0}');
 CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
-INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'), (3, 2, '4111111111111111', 2, 1, 'M3'),
-  (4, 3, '987-65-4321', 1, 1, 'M4'), (5, 3, 'virtual', -1, 1, 'M5');
+INSERT INTO matches VALUES (0, 1, 'EXCLUDED-{0}', 1, 1, 'M0'), (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'),
+  (3, 2, '4111111111111111', 2, 1, 'M3'), (4, 3, 'virtual', -1, 1, 'M4'), (5, 3, '987-65-4321', 1, 1, 'M5');
 CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);
 INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}', 'M3', '2024-03-02 11:00:00', 2);", tag, DateTime.Now.ToFileTimeUtc());
                 command.ExecuteNonQuery();
@@ -82,6 +83,8 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
         [Fact]
         public void MatchDataUploadIsCheckedInChunksAndImported()
         {
+            // the first match of the upload is excluded, the first of its third file is virtual: both skipped
+            ImportExcludesHandler.UpdateMatchDataExclude(null, "EXCLUDED-" + tag, null, null, null, false, false);
             const string passPhrase = "the file's pass phrase";
             byte[] data;
             using (var output = new MemoryStream())
@@ -122,6 +125,7 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
             Assert.Equal(1, Count("SELECT count(*) FROM MatchLocations l JOIN Endpoints e ON e.Id = l.EndpointId WHERE e.Name = 'FS-{0}' AND l.Location = 'C:\\data\\b.txt'", tag));
             Assert.Equal(3, Count("SELECT count(*) FROM MatchLocations WHERE Hash LIKE 'L_-{0}'", tag));
             Assert.Equal(4, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
+            Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L3-{0}' AND m.Hash = 'M5'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L1-{0}' AND m.Hash = 'M1' AND m.LastCount = 2 AND DecryptByPassPhrase('{1}', m.Match) = '123-45-6789'", tag, DataHelper.SqlServerPassPhrase));
             Assert.Equal(4, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L2-{0}' AND h.ActionType = 2 AND h.ActionTime = '2024-03-02 11:00:00'", tag));
