@@ -68,7 +68,8 @@ $$;
 -- the value), {QUERY}..{/QUERY} marks the select that filters and security apply to, {DRILLDOWN} the value drilled
 -- on; DataSql is the grid's: a condition on the match grid, or with Flags FullDataSql (2) a whole select whose
 -- {ENDPOINTS}..{/ENDPOINTS} names the endpoint column. Flags ShowInTree (1). Style: ChartStyle.
--- Columns: DataType RecordFieldType, Flags ReportColumnFlags (1 sortable, 2 groupable), Align FieldAlignment.
+-- Columns: DataType RecordFieldType, Flags ReportColumnFlags (1 sortable, 2 groupable), Align FieldAlignment. The titled
+-- columns of a grid's set title the columns of its export query in their order (a match grid's: the match export's).
 
 INSERT INTO ReportsFolders (Id, Title, Sort) VALUES ('8d0f3a52-3c1e-4b6e-9a51-000000000001', 'Reports', 1)
 ON CONFLICT (Id) DO NOTHING;
@@ -91,26 +92,28 @@ FROM (VALUES
 	(1, '8d0f3a52-3c1e-4b6e-9a51-000000000021', NULL, 'Id', NULL, 2, 0, 0, 0, NULL),
 	(2, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Time', 'Timestamp', NULL, 5, 1, 120, 1, NULL),
 	(3, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Endpoint', 'Endpoint', NULL, 1, 3, 100, 1, NULL),
-	(4, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'User', 'User', NULL, 1, 3, 80, 1, NULL),
-	(5, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Type', 'MatchType', NULL, 1, 3, 100, 1, NULL),
-	(6, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Match', 'Match', NULL, 1, 1, 120, 1, NULL),
-	(7, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Count', 'Count', NULL, 2, 1, 50, 0, NULL),
-	(8, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Location', 'Location', NULL, 1, 1, 200, 1, NULL),
-	(9, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Last Action', 'ActionName', NULL, 1, 3, 80, 1, NULL),
-	(10, '8d0f3a52-3c1e-4b6e-9a51-000000000021', NULL, 'ActionColor', NULL, 2, 0, 0, 0, NULL),
-	(11, '8d0f3a52-3c1e-4b6e-9a51-000000000022', NULL, 'Id', 'LogData.Id', 2, 0, 0, 0, NULL),
-	(12, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Time', 'Timestamp', 'LogData.Timestamp', 5, 1, 120, 1, NULL),
-	(13, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Endpoint', 'Endpoint', 'Endpoints.Name', 1, 3, 100, 1, NULL),
-	(14, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Type', 'Type', 'LogTypes.Name', 1, 3, 80, 1, NULL),
-	(15, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Message', 'Message', 'LogData.Message', 1, 1, 300, 1, NULL),
-	(16, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Date', 'Timestamp', 'MatchData.Timestamp', 5, 0, 0, 0, NULL),
-	(17, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Location', 'Location', 'MatchData.Location', 1, 0, 0, 0, NULL),
-	(18, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Match Types', 'MatchTypeId', 'MatchData.MatchTypeId', 2, 0, 0, 0, 'MatchTypes'),
-	(19, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Endpoints', 'EndpointId', 'MatchData.EndpointId', 2, 0, 0, 0, 'Endpoints'),
-	(20, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Date', 'Timestamp', 'LogData.Timestamp', 5, 0, 0, 0, NULL),
-	(21, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Message', 'Message', 'LogData.Message', 1, 0, 0, 0, NULL),
-	(22, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Message Type', 'LogTypeId', 'LogData.LogTypeId', 2, 0, 0, 0, 'LogTypes'),
-	(23, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Endpoints', 'EndpointId', 'LogData.EndpointId', 2, 0, 0, 0, 'Endpoints')
+	(4, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'File Owner', 'FileOwner', NULL, 1, 3, 80, 1, NULL),
+	(5, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'User', 'User', NULL, 1, 3, 80, 1, NULL),
+	(6, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Type', 'MatchType', NULL, 1, 3, 100, 1, NULL),
+	(7, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Match', 'Match', NULL, 1, 1, 120, 1, NULL),
+	(8, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Count', 'Count', NULL, 2, 1, 50, 0, NULL),
+	(9, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Location', 'Location', NULL, 1, 1, 200, 1, NULL),
+	(10, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Location Type', 'LocationType', NULL, 1, 3, 80, 1, NULL),
+	(11, '8d0f3a52-3c1e-4b6e-9a51-000000000021', 'Last Action', 'ActionName', NULL, 1, 3, 80, 1, NULL),
+	(12, '8d0f3a52-3c1e-4b6e-9a51-000000000021', NULL, 'ActionColor', NULL, 2, 0, 0, 0, NULL),
+	(13, '8d0f3a52-3c1e-4b6e-9a51-000000000022', NULL, 'Id', 'LogData.Id', 2, 0, 0, 0, NULL),
+	(14, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Time', 'Timestamp', 'LogData.Timestamp', 5, 1, 120, 1, NULL),
+	(15, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Endpoint', 'Endpoint', 'Endpoints.Name', 1, 3, 100, 1, NULL),
+	(16, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Type', 'Type', 'LogTypes.Name', 1, 3, 80, 1, NULL),
+	(17, '8d0f3a52-3c1e-4b6e-9a51-000000000022', 'Message', 'Message', 'LogData.Message', 1, 1, 300, 1, NULL),
+	(18, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Date', 'Timestamp', 'MatchData.Timestamp', 5, 0, 0, 0, NULL),
+	(19, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Location', 'Location', 'MatchData.Location', 1, 0, 0, 0, NULL),
+	(20, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Match Types', 'MatchTypeId', 'MatchData.MatchTypeId', 2, 0, 0, 0, 'MatchTypes'),
+	(21, '8d0f3a52-3c1e-4b6e-9a51-000000000023', 'Endpoints', 'EndpointId', 'MatchData.EndpointId', 2, 0, 0, 0, 'Endpoints'),
+	(22, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Date', 'Timestamp', 'LogData.Timestamp', 5, 0, 0, 0, NULL),
+	(23, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Message', 'Message', 'LogData.Message', 1, 0, 0, 0, NULL),
+	(24, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Message Type', 'LogTypeId', 'LogData.LogTypeId', 2, 0, 0, 0, 'LogTypes'),
+	(25, '8d0f3a52-3c1e-4b6e-9a51-000000000024', 'Endpoints', 'EndpointId', 'LogData.EndpointId', 2, 0, 0, 0, 'Endpoints')
 ) AS Columns (N, SetId, Title, Field, FieldDb, DataType, Flags, Width, Align, PrimaryKeyTable)
 LEFT JOIN FilterPrimaryKeys ON FilterPrimaryKeys.TableDefinition = Columns.PrimaryKeyTable
 WHERE NOT EXISTS (SELECT 1 FROM ReportsColumns WHERE ReportsColumns.SetId = Columns.SetId::uuid)
@@ -133,6 +136,6 @@ VALUES
 	('8d0f3a52-3c1e-4b6e-9a51-000000000034', NULL, '8d0f3a52-3c1e-4b6e-9a51-000000000001', 3, 'Log Messages by Day', 3,
 		'SELECT Day, COUNT(*) AS Messages FROM ({QUERY}SELECT CAST(LogData.Timestamp AS date) AS Day FROM LogData{/QUERY}) AS Days WHERE Day IS NOT NULL GROUP BY Day ORDER BY Day',
 		3, NULL,
-		'SELECT LogData.Id, LogData.Timestamp, Endpoints.Name AS Endpoint, LogTypes.Name AS Type, LogData.Message FROM LogData JOIN Endpoints ON Endpoints.Id = LogData.EndpointId JOIN LogTypes ON LogTypes.Id = LogData.LogTypeId{ENDPOINTS}LogData.EndpointId{/ENDPOINTS}',
+		'SELECT LogData.Timestamp, Endpoints.Name AS Endpoint, LogTypes.Name AS Type, LogData.Message, LogData.Id FROM LogData JOIN Endpoints ON Endpoints.Id = LogData.EndpointId JOIN LogTypes ON LogTypes.Id = LogData.LogTypeId{ENDPOINTS}LogData.EndpointId{/ENDPOINTS}',
 		'8d0f3a52-3c1e-4b6e-9a51-000000000022', '8d0f3a52-3c1e-4b6e-9a51-000000000024')
 ON CONFLICT (Id) DO NOTHING;

@@ -178,6 +178,11 @@ namespace Coolite.Ext.Web
         private void Render(HtmlTextWriter writer, Control page)
         {
             HttpResponse response = HttpContext.Current.Response;
+            // A handler that answered with a type of its own (a download that it ended) keeps its answer.
+            if (response.ContentType != "text/html")
+            {
+                return;
+            }
             if (response.RedirectLocation != null)
             {
                 this.Scripts.Add("window.location=" + JsonConvert.ToString(response.RedirectLocation) + ";");

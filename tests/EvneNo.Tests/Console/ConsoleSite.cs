@@ -162,6 +162,7 @@ namespace EvneNo.Tests.Console
                 response.GetResponseStream().CopyTo(data);
                 fileName = response.Headers["Content-Disposition"];
                 Assert.True(fileName != null, Encoding.UTF8.GetString(data.ToArray()));
+                Assert.NotEqual("application/json", response.ContentType);
                 fileName = fileName.Substring(fileName.IndexOf("filename=") + 9);
                 return data.ToArray();
             }

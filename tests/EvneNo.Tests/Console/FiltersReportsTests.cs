@@ -1,10 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Text;
 using System.Text.RegularExpressions;
 using System.Web;
 using EvneNo.Console.Processing.Filtering;
 using EvneNo.Server.Data.SqlBuilder;
+using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using Xunit;
 
@@ -226,6 +228,27 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
             JObject configured = client.Ajax("Default.aspx", "reportsControl$store", "refresh", new { data = LogByDay, configure = "true" }, "start", "0", "limit", "1");
             Assert.Contains("reportsControl_grid.reconfigure([{\"header\":\"Time\",\"dataIndex\":\"Timestamp\",\"hidden\":false},{\"header\":\"Endpoint\"",
                 string.Concat(configured["scripts"].Select(script => (string)script)));
+        }
+
+        [Fact]
+        public void SeededReportGridsExportEachValueUnderItsOwnTitle()
+        {
+            Import();
+            ConsoleClient client = site.NewClient().Login("admin", "admin");
+            // the export of the columns of those titles, as the export dialog asks for the columns of the grid that the report configures
+            Func<string, string[], string[]> export = (report, titles) =>
+            {
+                JObject configured = client.Ajax("Default.aspx", "reportsControl$store", "refresh", new { data = report, configure = "true" }, "start", "0", "limit", "1");
+                var headers = Regex.Matches(string.Concat(configured["scripts"].Select(script => (string)script)), "\"header\":\"([^\"]*)\"").Cast<Match>().Select(m => m.Groups[1].Value).ToList();
+                var request = new { ExportId = "reportsControl_grid", Format = "CSV", Range = "All", Data = new[] { report, "False", "True" }, ColumnsOrder = titles.Select(title => headers.IndexOf(title)) };
+                string fileName;
+                byte[] csv = client.Download("Default.aspx", out fileName, "__EVENTTARGET", "export$okButton", "__EVENTARGUMENT", "Click",
+                    "extraParams", JsonConvert.SerializeObject(new { data = JsonConvert.SerializeObject(request), schedule = false }));
+                return Encoding.UTF8.GetString(csv).Split(new[] { "\r\n", "\n" }, StringSplitOptions.RemoveEmptyEntries).Where(line => line.Contains(tag)).ToArray();
+            };
+
+            Assert.Contains("\"AGENT-" + tag + "\",\"alice\",\"Unknown\"", export(ByType, new[] { "Endpoint", "User", "Location Type" }));
+            Assert.Contains("\"01/02/2024 10:00:00\",\"AGENT-" + tag + "\",\"disk full\"", export(LogByDay, new[] { "Time", "Endpoint", "Message" }));
         }
     }
 
