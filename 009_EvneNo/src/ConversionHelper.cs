@@ -12,7 +12,7 @@ namespace EvneNo
     public static class ConversionHelper
     {
         /// <summary>
-        /// Parses an IP address; null when the text is not one.
+        /// Parses an IPv4 address; null when the text is not one (an IPv6 address too).
         /// </summary>
         public static byte[] ParseIPAddress(string address)
         {
