@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Net;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.SqlBuilder;
 
@@ -107,6 +108,9 @@ namespace EvneNo.Server.Data.Processing
 			foreach (var ip in ips)
 			{
 				var address = ConversionHelper.ParseIPAddress(ip);
+				IPAddress other;
+				if (address == null && IPAddress.TryParse(ip, out other))
+					continue; // an IPv6 address: only the IPv4 ones are stored, as the match import does
 				if (address == null)
 					throw new InformationException("The '{0}' address has an invalid format.", ip);
 

@@ -56,7 +56,7 @@ namespace EvneNo.Tests.Services
             }
 
             Guid id = service.RequestGuid(host, new[] { "10.1.2.3" }, new[] { "00-11-22-33-44-55" }, "Windows", tag);
-            Assert.Equal(id, service.RequestGuid(host.ToUpper(), new[] { "10.1.2.3", "10.1.2.4" }, null, null, tag));
+            Assert.Equal(id, service.RequestGuid(host.ToUpper(), new[] { "10.1.2.3", "fe80::12", "10.1.2.4" }, null, null, tag));
             int endpointId;
             using (var db = new DataHelper())
             {
