@@ -36,6 +36,8 @@ namespace EvneNo.Services.Processing.MatchDataImport
         private int searchId;
         private int userId;
         private int? currentLocationId;
+        // the location of an excluded match that a new location began with: the next match of its file comes without one
+        private LocationImportData pendingLocation;
         private ActionsDictionary actionsToApply;
         private HashUpdater hashUpdater;
         private Mappings mappings;
@@ -252,6 +254,8 @@ namespace EvneNo.Services.Processing.MatchDataImport
             var location = CurrentProcessor.CurrentLocation;
             var endpoint = importIdToEndpoints[location.EndpointId];
             ProcessLocationResult processResult = null;
+            if( data.Location == null && !currentLocationId.HasValue )
+                data.Location = pendingLocation;
 
             if( hashUpdater != null )
             {
@@ -367,7 +371,10 @@ namespace EvneNo.Services.Processing.MatchDataImport
                     }
 
                     if( CurrentProcessor.IsExcluded( data, locationName, isLocalLocation ) )
+                    {
+                        pendingLocation = data.Location;
                         return false;
+                    }
 
                     data.Location.FileType.UpdateId( locationFileTypesMap );
                     var firstAction = data.GetFirstAction();

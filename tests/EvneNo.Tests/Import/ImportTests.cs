@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data.SQLite;
 using System.IO;
 using System.IO.Compression;
@@ -6,6 +7,7 @@ using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
 using EvneNo.Server.Data;
+using EvneNo.Server.Data.Matches;
 using EvneNo.Server.Data.Processing;
 using EvneNo.Server.Data.ServiceJobs;
 using EvneNo.Services.Processing;
@@ -46,6 +48,11 @@ namespace EvneNo.Tests.Import
             return Convert.ToInt32(Db.ExecuteScalar(Db.GetSqlStringCommand(string.Format(sql, args))));
         }
 
+        private static int TypeId(string name)
+        {
+            return MatchTypeNames.GetInfos().Find(info => info.Name == name).MainId;
+        }
+
         private static void Import()
         {
             foreach (var job in new ImportJobItem(new UploadConfig()).GenerateJobs())
@@ -69,12 +76,13 @@ CREATE TABLE locations (locationid integer, endpointid integer, location text, c
   filesize integer, fileowner text, fileattributes integer, internaltype integer, filetype text, locationdistinctid text);
 INSERT INTO locations VALUES (1, 1, 'C:\docs\a.txt', {1}, {1}, {1}, 120, 'alice', 32, 9, 'Text', 'L1-{0}'),
   (2, 1, '\\FS-{0}\C$\data\b.txt', NULL, NULL, NULL, 5, NULL, NULL, 9, NULL, 'L2-{0}'),
-  (3, 2, 'D:\x.doc', NULL, NULL, NULL, 7, NULL, NULL, 9, 'Word', 'L3-{0}');
+  (3, 2, 'D:\x.doc', NULL, NULL, NULL, 7, NULL, NULL, 9, 'Word', 'L3-{0}'), (4, 1, 'C:\mail\inbox-{0}.pst', NULL, NULL, NULL, 9, NULL, NULL, 9, NULL, 'L4-{0}');
 CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
 INSERT INTO matches VALUES (0, 1, 'EXCLUDED-{0}', 1, 1, 'M0'), (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'),
-  (3, 2, '4111111111111111', 2, 1, 'M3'), (4, 3, 'virtual', -1, 1, 'M4'), (5, 3, '987-65-4321', 1, 1, 'M5');
+  (3, 2, '4111111111111111', 2, 1, 'M3'), (4, 3, 'virtual', -1, 1, 'M4'), (5, 3, '987-65-4321', 1, 1, 'M5'),
+  (6, 4, '1970-01-01', {2}, 1, 'M6'), (7, 4, '555-0100', {3}, 1, 'M7');
 CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);
-INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}', 'M3', '2024-03-02 11:00:00', 2);", tag, DateTime.Now.ToFileTimeUtc());
+INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}', 'M3', '2024-03-02 11:00:00', 2);", tag, DateTime.Now.ToFileTimeUtc(), TypeId(MatchTypeNames.DateOfBirth), TypeId(MatchTypeNames.TelephoneNumber));
                 command.ExecuteNonQuery();
             }
             return path;
@@ -83,8 +91,11 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
         [Fact]
         public void MatchDataUploadIsCheckedInChunksAndImported()
         {
-            // the first match of the upload is excluded, the first of its third file is virtual: both skipped
+            // the first match of the upload is excluded, the first of its third file is virtual: both skipped; so is the first of the fourth, by its processed location
             ImportExcludesHandler.UpdateMatchDataExclude(null, "EXCLUDED-" + tag, null, null, null, false, false);
+            using (var db = new DataHelper())
+                MatchTypeNames.GetRegenerator()(db); // as the console's start does, before its Exclude dialog lists the types
+            ImportExcludesHandler.UpdateMatchDataExclude(null, null, @"*\inbox-" + tag + ".pst", new List<int> { TypeId(MatchTypeNames.DateOfBirth) }, null, true, false);
             const string passPhrase = "the file's pass phrase";
             byte[] data;
             using (var output = new MemoryStream())
@@ -123,11 +134,12 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
             Assert.Equal(2, Count("SELECT count(*) FROM Endpoints WHERE Name IN ('HOST-{0}', 'FS-{0}')", tag));
             // the C$ share of a host is a location on that host
             Assert.Equal(1, Count("SELECT count(*) FROM MatchLocations l JOIN Endpoints e ON e.Id = l.EndpointId WHERE e.Name = 'FS-{0}' AND l.Location = 'C:\\data\\b.txt'", tag));
-            Assert.Equal(3, Count("SELECT count(*) FROM MatchLocations WHERE Hash LIKE 'L_-{0}'", tag));
-            Assert.Equal(4, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
+            Assert.Equal(4, Count("SELECT count(*) FROM MatchLocations WHERE Hash LIKE 'L_-{0}'", tag));
+            Assert.Equal(5, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L3-{0}' AND m.Hash = 'M5'", tag));
+            Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L4-{0}' AND m.Hash = 'M7'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L1-{0}' AND m.Hash = 'M1' AND m.LastCount = 2 AND DecryptByPassPhrase('{1}', m.Match) = '123-45-6789'", tag, DataHelper.SqlServerPassPhrase));
-            Assert.Equal(4, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
+            Assert.Equal(5, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L2-{0}' AND h.ActionType = 2 AND h.ActionTime = '2024-03-02 11:00:00'", tag));
             Assert.False(File.Exists(config.FilePath));
         }
