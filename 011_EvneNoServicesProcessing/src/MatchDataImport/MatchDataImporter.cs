@@ -36,8 +36,6 @@ namespace EvneNo.Services.Processing.MatchDataImport
         private int searchId;
         private int userId;
         private int? currentLocationId;
-        // the location of an excluded match that a new location began with: the next match of its file comes without one
-        private LocationImportData pendingLocation;
         private ActionsDictionary actionsToApply;
         private HashUpdater hashUpdater;
         private Mappings mappings;
@@ -254,8 +252,9 @@ namespace EvneNo.Services.Processing.MatchDataImport
             var location = CurrentProcessor.CurrentLocation;
             var endpoint = importIdToEndpoints[location.EndpointId];
             ProcessLocationResult processResult = null;
+            // after an excluded match that began a new location, the next match of its file comes without the location
             if( data.Location == null && !currentLocationId.HasValue )
-                data.Location = pendingLocation;
+                data.Location = location;
 
             if( hashUpdater != null )
             {
@@ -371,10 +370,7 @@ namespace EvneNo.Services.Processing.MatchDataImport
                     }
 
                     if( CurrentProcessor.IsExcluded( data, locationName, isLocalLocation ) )
-                    {
-                        pendingLocation = data.Location;
                         return false;
-                    }
 
                     data.Location.FileType.UpdateId( locationFileTypesMap );
                     var firstAction = data.GetFirstAction();
