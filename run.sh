@@ -26,8 +26,9 @@ test_all() {
         local out
         # Mono's System.Web (Membership) reads <system.web> of a program it does not host from "<entry assembly>.config";
         # the runner's test domain has no entry assembly, so System.Web looks for System.Web.dll.config: the tests' config.
+        # Mono's configuration system is not thread-safe where two threads first read a section: the tests run one at a time.
         out=$(cd "$(dirname "$dll")" && { [ ! -f "$(basename "$dll").config" ] || cp "$(basename "$dll").config" System.Web.dll.config; } \
-            && mono "$XUNIT" "$(basename "$dll")" -noshadow 2>&1) || status=1
+            && mono "$XUNIT" "$(basename "$dll")" -noshadow -parallel none 2>&1) || status=1
         echo "$out"
         local summary
         summary=$(echo "$out" | grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+" | tail -n 1)

@@ -2,6 +2,7 @@ using System;
 using System.Net;
 using System.Net.Sockets;
 using System.ServiceModel;
+using System.ServiceModel.Description;
 using EvneNo.ClientSettings.Core;
 using EvneNo.Server.Data;
 using EvneNo.Server.Data.Processing;
@@ -101,6 +102,8 @@ namespace EvneNo.Tests.Services
             var host = new ServiceHost(typeof(ManagementService), new Uri(address));
             host.AddServiceEndpoint(typeof(IManagementService), new BasicHttpBinding(), "");
             host.Description.Behaviors.Add(new ExceptionShieldingAttribute());
+            // Mono's help page listener leaves a completed TransactionScope on the thread that closes the host.
+            host.Description.Behaviors.Find<ServiceDebugBehavior>().HttpHelpPageEnabled = false;
             host.Open();
             try
             {
