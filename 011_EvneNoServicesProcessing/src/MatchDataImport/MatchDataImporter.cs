@@ -269,11 +269,10 @@ namespace EvneNo.Services.Processing.MatchDataImport
             }
 
             int? matchId = null;
-            int? previousLocationId = null;
 
             if( data.Location != null )
             {
-                previousLocationId = currentLocationId;
+                ApplyActions();
                 int? newType = null;
                 int? newEndpointId = null;
                 int? hostNameAsIPId = null;
@@ -414,9 +413,6 @@ namespace EvneNo.Services.Processing.MatchDataImport
                 var action = data.Actions[i];
                 CurrentDb.ExecuteStoredProcedure( SpUpdateMatch, matchId, data.Count, timeStamp, action.Timestamp, action.Type, searchId, false );
             }
-
-            if( previousLocationId.HasValue )
-                ApplyActions( previousLocationId.Value );
 
             foreach( var action in data.Actions )
                 actionsToApply.Add( action );

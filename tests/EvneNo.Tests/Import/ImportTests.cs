@@ -82,7 +82,8 @@ INSERT INTO matches VALUES (0, 1, 'EXCLUDED-{0}', 1, 1, 'M0'), (1, 1, '123-45-67
   (3, 2, '4111111111111111', 2, 1, 'M3'), (4, 3, 'virtual', -1, 1, 'M4'), (5, 3, '987-65-4321', 1, 1, 'M5'),
   (6, 4, '1970-01-01', {2}, 1, 'M6'), (7, 4, '555-0100', {3}, 1, 'M7');
 CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);
-INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}', 'M3', '2024-03-02 11:00:00', 2);", tag, DateTime.Now.ToFileTimeUtc(), TypeId(MatchTypeNames.DateOfBirth), TypeId(MatchTypeNames.TelephoneNumber));
+INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}', 'M3', '2024-03-02 11:00:00', 2),
+  ('L3-{0}', 'M5', '2024-03-02 10:25:00', 2);", tag, DateTime.Now.ToFileTimeUtc(), TypeId(MatchTypeNames.DateOfBirth), TypeId(MatchTypeNames.TelephoneNumber));
                 command.ExecuteNonQuery();
             }
             return path;
@@ -141,6 +142,8 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
             Assert.Equal(1, Count("SELECT count(*) FROM Matches m JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L1-{0}' AND m.Hash = 'M1' AND m.LastCount = 2 AND DecryptByPassPhrase('{1}', m.Match) = '123-45-6789'", tag, DataHelper.SqlServerPassPhrase));
             Assert.Equal(5, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}'", tag));
             Assert.Equal(1, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash = 'L2-{0}' AND h.ActionType = 2 AND h.ActionTime = '2024-03-02 11:00:00'", tag));
+            // the location action of the file before the excluded first match stays on that file
+            Assert.Equal(1, Count("SELECT count(*) FROM MatchDataHistory h JOIN Matches m ON m.Id = h.MatchId JOIN MatchLocations l ON l.Id = m.MatchLocationId WHERE l.Hash LIKE 'L_-{0}' AND h.ActionTime = '2024-03-02 10:25:00'", tag));
             Assert.False(File.Exists(config.FilePath));
         }
 
