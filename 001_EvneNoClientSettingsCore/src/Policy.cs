@@ -180,7 +180,7 @@ namespace EvneNo.ClientSettings.Core
                 foreach (var policyEntry in comparisonDic)
                 {
                     Policy lowPol = (policyEntry.Key.Priority > policyEntry.Value.Priority) ? policyEntry.Key : policyEntry.Value;
-                    Policy hiPol = (policyEntry.Key.Priority < policyEntry.Value.Priority) ? policyEntry.Key : policyEntry.Value;
+                    Policy hiPol = ReferenceEquals(lowPol, policyEntry.Key) ? policyEntry.Value : policyEntry.Key;
 
                     PolicyContainer lowPolCont = MergedPolicy.AddContainer(lowPol.Containers.First());
                     PolicyContainer hiPolCont = MergedPolicy.AddContainer(hiPol.Containers.First());

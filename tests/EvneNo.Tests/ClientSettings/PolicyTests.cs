@@ -85,6 +85,11 @@ namespace EvneNo.Tests.ClientSettings
             Assert.Equal("x", Value(merged, "C/OnlyThird"));
             Assert.Equal("T", merged.Tasks.Single().Name);
             Assert.Null(Policy.MergePolicies(new List<Policy>()));
+
+            // policies of the same priority each give their own settings
+            merged = Policy.FromXmlString(Policy.MergePolicies(new List<Policy> { CreatePolicy(5, "A/One", "1"), CreatePolicy(5, "A/Two", "2") }));
+            Assert.Equal("1", Value(merged, "A/One"));
+            Assert.Equal("2", Value(merged, "A/Two"));
         }
 
         [Fact]
