@@ -198,8 +198,11 @@ namespace EvneNo.Console.Controls
                 {
                     //check rights
                     TagPermissions checkedDestination;
+                    List<NodeChangeParentInfoState> initialStates = infos.Select(info => info.State).ToList();
                     foreach (int tagId in destinationTags)
                     {
+                        for (int k = 0; k < infos.Count; k++)
+                            infos[k].State = initialStates[k];
                         checkedDestination = authorization.Check(tagId);
                         if (checkedDestination == TagPermissions.None)
                             throw new InformationException("You do not have enough permissions for the target node.");
@@ -407,6 +410,8 @@ namespace EvneNo.Console.Controls
                         return false;
                     else if (type != EndpointsData.NodeType.SimpleTag)
                         throw new ApplicationException("The expected node type is not of a Tag type.");
+                    if (WebHelper.Authorization.Check(intParentId) == TagPermissions.None)
+                        throw new InformationException("You do not have enough permissions for the target node.");
 
                     dbInfos.Add(new EndpointsData.RemoveFromTagData(intId, intParentId));
                 }
@@ -662,7 +667,15 @@ namespace EvneNo.Console.Controls
                     if (type == EndpointsData.NodeType.Root)
                         parentId = null;
                     else if (NodesIdsHelper.IsTagType(type) || type == EndpointsData.NodeType.AllEndpoints)
+                    {
+                        if (WebHelper.Authorization.Check(intId) == TagPermissions.None)
+                        {
+                            e.Success = false;
+                            e.ErrorMessage = "You do not have enough permissions for the node.";
+                            return;
+                        }
                         parentId = intId;
+                    }
                     else
                     {
                         string err;

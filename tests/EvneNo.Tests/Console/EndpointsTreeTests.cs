@@ -124,6 +124,8 @@ namespace EvneNo.Tests.Console
 
             Assert.True((bool)client.AjaxMethod(Page, "Endpoints.AddToTag", new object[] { "e" + other + "#0", new[] { "t" + first } })["data"]);
             Assert.Equal(1, Count("TagsEndpoints WHERE EndpointId = " + other + " AND TagId = " + first));
+            Assert.True((bool)client.AjaxMethod(Page, "Endpoints.AddToTag", new object[] { "e" + other + "#0", new[] { "t" + first, "t" + second } })["data"]);
+            Assert.Equal(1, Count("TagsEndpoints WHERE EndpointId = " + other + " AND TagId = " + second)); // though it was in the first one already
             Assert.True((bool)client.AjaxMethod(Page, "Endpoints.RemoveFromTag", new object[] { new[] { new { Id = "e" + endpoint + "#" + second, ParentId = "t" + second } } })["data"]);
             Assert.Equal(0, Count(tagsOf + second));
             int nested = (int)Sql("INSERT INTO Tags (Name, ParentId) VALUES ('nested-" + name + "', " + first + ") RETURNING Id");
