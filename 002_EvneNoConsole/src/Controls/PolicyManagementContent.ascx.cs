@@ -265,7 +265,7 @@ namespace EvneNo.Console.Controls
                         SettingItem item = settingItems.Where(s => s.Category == setting.Parent.PathIndex && s.Name == setting.Name).SingleOrDefault();
                         if (item != null && setting.Values.Count > 0)
                         {
-                            if (setting.SettingType == SettingType.StringList && !string.IsNullOrEmpty(item.Options))
+                            if (setting.SettingType == SettingType.StringList && string.IsNullOrEmpty(item.Options))
                             {
                                 item.Value = setting.Values.Join(Environment.NewLine);
                             }
@@ -401,6 +401,8 @@ namespace EvneNo.Console.Controls
         {
             try
             {
+                WebHelper.Authorization.Verify(Permission.SettingsManagement);
+
                 if (ids == null)
                 {
                     return true;
@@ -450,6 +452,8 @@ namespace EvneNo.Console.Controls
         {
             try
             {
+                WebHelper.Authorization.Verify(Permission.SettingsManagement);
+
                 if (string.IsNullOrEmpty(nodeIdStr))
                 {
                     return true;

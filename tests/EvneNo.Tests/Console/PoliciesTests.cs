@@ -67,9 +67,9 @@ namespace EvneNo.Tests.Console
         }
 
         // A setting's value as the settings grid saves it (null: the setting dialog's reset)
-        private static JObject SaveSetting(ConsoleClient client, string policyId, string category, string name, SettingType type, string value, bool draft = false)
+        private static JObject SaveSetting(ConsoleClient client, string policyId, string category, string name, SettingType type, string value, bool draft = false, string options = "")
         {
-            var record = new { IsCategory = false, Category = category, Name = name, Value = value, Type = (int)type, Multi = type == SettingType.Path, Options = "" };
+            var record = new { IsCategory = false, Category = category, Name = name, Value = value, Type = (int)type, Multi = type == SettingType.Path || options != "", Options = options };
             return client.Ajax("Default.aspx", "policyManagementControl$settingsStore", "save", new { policyId, pathIndex = category, draft },
                 "data", new JObject { ["Updated"] = new JArray(JObject.FromObject(record)) }.ToString());
         }
@@ -132,8 +132,11 @@ namespace EvneNo.Tests.Console
             Assert.True((bool)SaveSetting(client, policy, "Search/Locations", "Folders", SettingType.Path, "C:/Data,D:/Share")["success"]);
             Assert.Equal("C:/Data,D:/Share", (string)Settings(client, policy, "Search/Locations").Single(s => (string)s["Name"] == "Folders")["Value"]);
             Assert.Contains("<Value>D:/Share</Value>", (string)SiteScalar("SELECT Definition FROM Policies WHERE Id = '" + policy + "'"));
+            SaveSetting(client, policy, "Search/Locations", "FileTypes", SettingType.StringList, "doc,txt", options: "[\"doc\",\"txt\"]");
+            Assert.Equal("doc,txt", (string)Settings(client, policy, "Search/Locations").Single(s => (string)s["Name"] == "FileTypes")["Value"]); // as it is saved
 
             SaveSetting(client, policy, "Search/Locations", "Folders", SettingType.Path, null);
+            SaveSetting(client, policy, "Search/Locations", "FileTypes", SettingType.StringList, null, options: "[\"doc\",\"txt\"]");
             Assert.All(Settings(client, policy, "Search/Locations"), s => Assert.Equal(JTokenType.Null, s["Value"].Type));
         }
 
