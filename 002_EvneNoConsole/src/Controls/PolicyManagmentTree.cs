@@ -110,6 +110,8 @@ namespace EvneNo.Console.Controls
     {
       try
       {
+        if (!WebHelper.Authorization.Check(Permission.ConfigureWorkspace))
+          return false;
         using (var db = new DataHelper())
         {
           db.BeginTransaction();
@@ -130,6 +132,8 @@ namespace EvneNo.Console.Controls
     {
       try
       {
+        if (!WebHelper.Authorization.Check(Permission.ConfigureWorkspace))
+          return false;
         return Processing.Management.PoliciesDataHandler.RemovePolicy(new Guid(id));
       }
       catch (Exception ex)
@@ -243,6 +247,8 @@ namespace EvneNo.Console.Controls
     {
       try
       {
+        if (!WebHelper.Authorization.Check(Permission.ConfigureWorkspace))
+          return null;
         if (String.IsNullOrEmpty(policyIdStr))
           throw new ApplicationException("The policy ID was not provided.");
 
