@@ -153,7 +153,7 @@ namespace EvneNo.Console.Controls
 						Title = Res.Get(StringId.SavedReports)
 					});
 
-					var sets = GetReportsSets(db, filter);
+					var sets = GetReportsSets(db, null);
 					var reports = GetReports(db, filter);
 
 					// Add reports to their sets
