@@ -148,6 +148,7 @@ namespace EvneNo.Tests.Console
 
             Assert.DoesNotContain("changePassword$oldPasswordTextField", admin.Get("Default.aspx"));
             Assert.True((bool)change(admin, string.Empty, "d2")["success"]);
+            Assert.False((bool)change(admin, string.Empty, string.Empty)["success"]); // refused, and the password stays d2
 
             ConsoleClient helpdesk = site.NewClient().Login("eli", "e1");
             Assert.Contains("changePassword$oldPasswordTextField", helpdesk.Get("Default.aspx"));
