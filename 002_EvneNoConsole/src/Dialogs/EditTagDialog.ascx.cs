@@ -382,8 +382,16 @@ namespace EvneNo.Console.Dialogs
                 if (mode == EditTagMode.Edit)
                 {
                     bool updateName = false;
+                    int id = GetTagId(e);
+                    bool canEdit = isAlowedType && PermissionsHelper.HasTagEditPermission(auth, false);
 
-                    if (!isAlowedType)
+                    if (canEdit)
+                    {
+                        var existing = GetTagInfo(id);
+                        canEdit = existing != null && VerifyTagPermissions(auth, existing.Type);
+                    }
+
+                    if (!canEdit)
                     {
                         if (WebHelper.Authorization.Check(Permission.AdminTagPermissions))
                         {
@@ -396,7 +404,6 @@ namespace EvneNo.Console.Dialogs
                         }
                     }
 
-                    int id = GetTagId(e);
                     string name = this.nameTextField.Text.Trim();
                     string query = this.queryTextField.Text.Trim();
 
