@@ -40,7 +40,7 @@ namespace EvneNo.Console.Dialogs {
                 return UserState.NonExisting;
             }
             else if (mu.IsLockedOut) {
-                if (Request.Url.IsLoopback) {
+                if (Request.IsLocal) {
                     Boolean isAdmin;
                     using (DataHelper dh = new DataHelper()) {
                         isAdmin = SD.MembershipHelper.IsUserInAdminRole(dh, mu);
