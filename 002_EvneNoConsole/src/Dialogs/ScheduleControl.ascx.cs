@@ -115,19 +115,19 @@ namespace EvneNo.Console.Dialogs
             DurationType type;
             if (duration != null)
             {
-                if (duration.Value.Days > 0)
+                if (duration.Value.Days > 0 && duration.Value.Ticks % TimeSpan.TicksPerDay == 0)
                 {
                     numberField.Number = duration.Value.Days;
                     type = DurationType.Days;
                 }
-                else if (duration.Value.Hours > 0)
+                else if (duration.Value.Ticks >= TimeSpan.TicksPerHour && duration.Value.Ticks % TimeSpan.TicksPerHour == 0)
                 {
-                    numberField.Number = duration.Value.Hours;
+                    numberField.Number = (int)duration.Value.TotalHours;
                     type = DurationType.Hours;
                 }
                 else
                 {
-                    numberField.Number = duration.Value.Minutes;
+                    numberField.Number = (int)duration.Value.TotalMinutes;
                     type = DurationType.Minutes;
                 }
             }

@@ -194,8 +194,10 @@ namespace EvneNo.Tests.Console
 
             Assert.Contains("jobTypeComboBox.setValue(\"32\")", Scripts(Ajax(Dialog + "dialog", "BeforeShow", new { id })));
             Ajax(Dialog + "okButton", "Click", new { id }, Dialog + "jobTypeComboBox", "128", Schedule + "onceRadio", "false", Schedule + "weeklyRadio", "true",
-                Schedule + "weekRecurNumberField", "1", Schedule + "monCheckbox", "true");
+                Schedule + "weekRecurNumberField", "1", Schedule + "monCheckbox", "true", Schedule + "repetitionFieldSet", "true",
+                Schedule + "repeatNumberField", "90", Schedule + "repeatComboBox", "1", Schedule + "durationNumberField", "1", Schedule + "durationComboBox", "3");
             Assert.Equal("128", Scalar("SELECT j.Type FROM ServiceSchedules s JOIN ServiceJobs j ON j.Id = s.ServiceJobId WHERE s.Id = {0} AND s.Definition LIKE '%Monday%'", id));
+            Assert.Contains("repeatNumberField.setValue(\"90\")", Scripts(Ajax(Dialog + "dialog", "BeforeShow", new { id }))); // ninety minutes, not one hour
 
             // Queued jobs: those with a definition that no schedule runs.
             string queued = Scalar("INSERT INTO ServiceJobs (Type, Definition, Info) VALUES (2, '\\x00', 'queued {0}') RETURNING Id", tag);
