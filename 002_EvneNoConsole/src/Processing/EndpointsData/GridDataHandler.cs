@@ -142,7 +142,7 @@ namespace EvneNo.Console.Processing.EndpointsData
 
 		private static DataTable SelectRows(DataGridState state, DataHelper db)
 		{
-			SqlSelect select = state.GenerateSelectSql(DataDestination.View);
+			SqlSelect select = state.GenerateSelectSql(DataDestination.Grid);
 			if (!state.Permissions.IsFlagSet(TagPermissions.Write))
 			{
 				return null;
