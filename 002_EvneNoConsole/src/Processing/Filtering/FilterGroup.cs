@@ -98,7 +98,7 @@ namespace EvneNo.Console.Processing.Filtering
 			do
 			{
 				group = queue.Dequeue();
-				group.Groups.RemoveAll(delegate(FilterGroup theGroup) { return !theGroup.IsValid; });
+				group.Groups.RemoveAll(delegate(FilterGroup theGroup) { return !HasValuableConditions(theGroup); });
 				group.Groups.ForEach(delegate(FilterGroup theGroup) { queue.Enqueue(theGroup); });
 
 				group.Conditions.RemoveAll(delegate(IFilterCondition condition) { return !condition.HasValue; });
@@ -107,6 +107,12 @@ namespace EvneNo.Console.Processing.Filtering
 					action(group.Conditions);
 
 			} while (queue.Count > 0);
+		}
+
+		private static bool HasValuableConditions(FilterGroup group)
+		{
+			return group.Conditions.Exists(delegate(IFilterCondition condition) { return condition.HasValue; })
+				|| group.Groups.Exists(HasValuableConditions);
 		}
 
 		/// <summary>
