@@ -75,7 +75,7 @@ namespace EvneNo.Console.Processing.Filtering {
     }
 
     public override ISqlWhereClause GetSql(string columnDefinition) {
-      var operatorValue = SqlComparisonOperator.Equal;
+      var operatorValue = SqlComparisonOperator.Equals;
       switch (this.Operator) {
         case ListConditionOperator.Contains:
           operatorValue = SqlComparisonOperator.In;
