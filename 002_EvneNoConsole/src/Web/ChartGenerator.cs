@@ -189,7 +189,7 @@ namespace EvneNo.Console.Web
           chart.Items.Add(item);
         }
 
-        chart.Items.Sort((p1, p2) => Convert.ToInt32(p1.Value).CompareTo(Convert.ToInt32(p2.Value)));
+        chart.Items.Sort((p1, p2) => Convert.ToDouble(p1.Value).CompareTo(Convert.ToDouble(p2.Value)));
       }
       else
       {
@@ -206,7 +206,7 @@ namespace EvneNo.Console.Web
       {
         drillDownFilterJson = JsonConvert.SerializeObject(new { ReportId = this.reportInfo.DrillDownReport, DrillOn = drillOn });
       }
-      return ScriptHelper.GetScript(null, string.Format("Melviza.ChartInfo.Current.setRenderInfo('{0}')", drillDownFilterJson)).ToString(); 
+      return ScriptHelper.GetScript(null, string.Format("Melviza.ChartInfo.Current.setRenderInfo('{0}')", HttpUtility.JavaScriptStringEncode(drillDownFilterJson))).ToString(); 
     }
 
     private string SafeGuidStr()

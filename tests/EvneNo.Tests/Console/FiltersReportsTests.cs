@@ -209,7 +209,7 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
             Assert.Equal(LogByDay, (string)folder["children"].Single(n => (string)n["text"] == "Log Messages by Day")["id"]);
 
             Assert.Contains("<slice title=\"AGENT-" + tag + "\" url=\"Melviza.ChartInfo.Current.setRenderInfo('');\">3</slice>", Chart(client, ByEndpoint, string.Empty));
-            Assert.Contains("{&quot;ReportId&quot;:&quot;" + TypeDrillDown + "&quot;,&quot;DrillOn&quot;:&quot;Social Security Number&quot;}", Chart(client, ByType, string.Empty));
+            Assert.Contains("{\\&quot;ReportId\\&quot;:\\&quot;" + TypeDrillDown + "\\&quot;,\\&quot;DrillOn\\&quot;:\\&quot;Social Security Number\\&quot;}", Chart(client, ByType, string.Empty));
             Assert.Equal(new[] { "1 Credit Card Number", "2 Social Security Number", "3 Social Security Number" },
                 Rows(client, "reportsControl$store", ByType, string.Empty).Where(r => (string)r["Endpoint"] == "AGENT-" + tag)
                 .Select(r => r["Count"] + " " + r["MatchType"]).OrderBy(r => r));
