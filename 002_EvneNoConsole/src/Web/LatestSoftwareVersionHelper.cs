@@ -290,6 +290,7 @@ namespace EvneNo.Console.Web
             catch (Exception exception)
             {
                 DataHelper.HandleException(exception);
+                throw;
             }
         }
     }
