@@ -75,6 +75,8 @@ namespace EvneNo.Server.Data.SqlBuilder {
                 bool matchs = (string.Compare(token, 0, line, pos, token.Length, true) == 0);
                 if (matchs) {
                     if (separated) {
+                        if (pos > 0 && (char.IsLetterOrDigit(line[pos - 1]) || line[pos - 1] == '_'))
+                            return false;
                         int newpos = pos + token.Length;
                         if (newpos == count || char.IsWhiteSpace(line[newpos])) // Separador
                         {
@@ -174,7 +176,7 @@ namespace EvneNo.Server.Data.SqlBuilder {
                     return ProcessBodyResult.Append;
                 });
             }
-            string[] parts = extracted.ToString().Trim().Split(' ');
+            string[] parts = extracted.ToString().Trim().Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
             if (parts == null || parts.Length == 0 || parts.Length > 3)
                 throw new SqlParserException("The FROM clause was not properly parsed.");
             if (parts.Length == 3) {
