@@ -298,8 +298,9 @@ namespace EvneNo.Services.Processing.MatchDataImport
                                     processResult = LocationProcessor.Process( locationName, location.LocationType, endpoint, this );
                                 newEndpointId = processResult.EndpointId;
                                 newType = (int)processResult.Type;
-                                locationName = processResult.NewLocation;
-                                locationChanged = true;
+                                if( !string.IsNullOrEmpty( processResult.NewLocation ) )
+                                    locationName = processResult.NewLocation;
+                                locationChanged = processResult.NewLocation != null;
                                 if( processResult.HostNameAsIP != null )
                                     hostNameAsIPId = processResult.HostNameAsIP.Id;
                             }
