@@ -315,6 +315,8 @@ namespace EvneNo.Services.Processing
 				}
 				if ((data != null) && (data.Length > 0))
 					md5.TransformFinalBlock(data, 0, data.Length);
+				else
+					md5.TransformFinalBlock(new byte[0], 0, 0);
 
 				// checksum verification
 				if (!md5.Hash.Compare(checksum))

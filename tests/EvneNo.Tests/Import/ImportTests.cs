@@ -126,7 +126,8 @@ INSERT INTO actions VALUES ('L1-{0}', 'M1', '2024-03-01 10:00:00', 1), ('L2-{0}'
             var refused = UploadProcessor.UploadFile(config, rest, 99, md5.ComputeHash(data), true);
             Assert.Equal(100u, refused.BytesWritten);
             Assert.Equal(UploadState.Uploading, refused.State);
-            Assert.Equal(UploadState.Uploaded, UploadProcessor.UploadFile(config, rest, 100, md5.ComputeHash(data), true).State);
+            Assert.Equal(UploadState.Uploading, UploadProcessor.UploadFile(config, rest, 100, md5.ComputeHash(rest), false).State);
+            Assert.Equal(UploadState.Uploaded, UploadProcessor.UploadFile(config, new byte[0], (uint)data.Length, md5.ComputeHash(data), true).State); // an empty last chunk
 
             Import();
 
