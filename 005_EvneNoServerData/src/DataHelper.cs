@@ -471,17 +471,17 @@ namespace EvneNo.Server.Data
         public bool DeleteInBatches(SqlSelect sql, uint batchSize, DbTable tableToDelete, String id, Func<bool> isStop)
         {
             SqlDelete deleteBatchSql = SqlHelper.CreateDeleteTopRowsSql(sql, batchSize, tableToDelete, id);
-            int rowsSelected;
+            int rowsDeleted;
             do
             {
                 this.BeginTransaction();
-                rowsSelected = ExecuteNonQuery(deleteBatchSql);
+                rowsDeleted = ExecuteNonQuery(deleteBatchSql);
                 if (isStop != null && isStop())
                 {
                     return false;
                 }
                 this.CommitTransaction();
-            } while (rowsSelected >= batchSize);
+            } while (rowsDeleted >= batchSize);
             return true;
         }
 
@@ -525,10 +525,10 @@ namespace EvneNo.Server.Data
 
             RijndaelManaged symKey = new RijndaelManaged();
 
-            using (var cryptoEncryptor = symKey.CreateDecryptor(deriveBytes.GetBytes(DeriveBytesSaltSize * 2), deriveBytes.GetBytes(DeriveBytesSaltSize)))
+            using (var cryptoDecryptor = symKey.CreateDecryptor(deriveBytes.GetBytes(DeriveBytesSaltSize * 2), deriveBytes.GetBytes(DeriveBytesSaltSize)))
             using (MemoryStream resultStream = new MemoryStream())
             {
-                using (CryptoStream cryptoStream = new CryptoStream(resultStream, cryptoEncryptor, CryptoStreamMode.Write))
+                using (CryptoStream cryptoStream = new CryptoStream(resultStream, cryptoDecryptor, CryptoStreamMode.Write))
                 {
                     cryptoStream.Write(data, DeriveBytesSaltSize, data.Length - DeriveBytesSaltSize);
                 }

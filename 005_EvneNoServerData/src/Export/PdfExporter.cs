@@ -97,7 +97,7 @@ namespace EvneNo.Server.Data.Export
                 PagesCount = document.PageNumber;
 
                 header.WriteSelectedRows(0, -1, 0, document.PageSize.Height, writer.DirectContent);
-                ((PdfPRow)footer.Rows[1]).GetCells()[3].Phrase = new Phrase(document.PageNumber.ToString(), footerFont);
+                footer.Rows[1].GetCells()[3].Phrase = new Phrase(document.PageNumber.ToString(), footerFont);
                 footer.WriteSelectedRows(0, -1, 0, InToPt(0.5f), writer.DirectContent);
             }
 

@@ -31,7 +31,7 @@ namespace EvneNo.Server.Data.Export
                             processor.Initialize();
 
                     var keys = new List<string>();
-                    var keys1 = new List<string>();
+                    var mappedKeys = new List<string>();
 
                     foreach (int index in config.ColumnsOrder)
                     {
@@ -39,7 +39,7 @@ namespace EvneNo.Server.Data.Export
                         dictionary.Values[key] = null;
                         keys.Add(key);
 
-                        keys1.Add(config.MapField(key));
+                        mappedKeys.Add(config.MapField(key));
                     }
 
                     int length = keys.Count;
@@ -56,7 +56,7 @@ namespace EvneNo.Server.Data.Export
 
                         for (int i = 0; i < length; ++i)
                         {
-                            var value = dictionary.Values[keys1[i]];
+                            var value = dictionary.Values[mappedKeys[i]];
                             if (value == null)
                                 values[i] = string.Empty;
                             else

@@ -33,13 +33,13 @@ namespace EvneNo.Server.Data.Security
         public PermissionInfo FindPermission(int permission, PermissionType type)
         {
             return Find(
-                p => p.Type == type && p.Id == permission && p.Value != 0);
+                p => p.Type == type && p.Id == permission && p.Value != PermissionInfo.NoPermission);
         }
 
         public List<PermissionInfo> GetTagsPermissions()
         {
             return FindAll(
-                p =>  p.Type == PermissionType.Tag && p.Value != 0);
+                p =>  p.Type == PermissionType.Tag && p.Value != PermissionInfo.NoPermission);
         }
 
         public bool Check(Permission permission)

@@ -112,7 +112,7 @@ namespace EvneNo.Server.Data.Security
 			var userId = MembershipHelper.GetUserId();
 			if (userId == null)
 			{
-				return 0;
+				return PermissionInfo.NoPermission;
 			}
 
 			using (var db = new DataHelper())
@@ -304,20 +304,19 @@ namespace EvneNo.Server.Data.Security
 		internal static void AssignAllPermissionsToAdmin(DataHelper db)
 		{
 			db.ExecuteStoredProcedure(SpAssignAllPermissionsToAdmin, MembershipHelper.RolesApplicationName,
-			                          MembershipHelper.RoleAdministrator, GetMaxCodePermission(), 1, 7, 0, 1, 0);
+			                          MembershipHelper.RoleAdministrator, GetMaxCodePermission(), 1, (int)TagPermissions.All, (int)PermissionType.Code, (int)PermissionType.Tag, AllEndpointsPermissionId);
 		}
 
 		private static int GetMaxCodePermission()
 		{
-			var permissionsList = new List<int>((int[])Enum.GetValues(typeof(Permission)));
-			return permissionsList.Max();
+			return ((int[])Enum.GetValues(typeof(Permission))).Max();
 		}
 
 		public static Action<DataHelper> GetRegenerator()
 		{
 			return (db) =>
 			       	{
-						db.ExecuteStoredProcedure(SpRemoveUnusedPermissions, GetMaxCodePermission(), 0, (int)PermissionType.Tag, 0);
+						db.ExecuteStoredProcedure(SpRemoveUnusedPermissions, GetMaxCodePermission(), (int)PermissionType.Code, (int)PermissionType.Tag, AllEndpointsPermissionId);
 			       	};
 		}
 

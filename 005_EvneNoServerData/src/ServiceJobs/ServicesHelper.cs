@@ -68,11 +68,11 @@ namespace EvneNo.Server.Data.ServiceJobs
                 var jobId = Enqueue(db, job);
                 if (jobId == null)
                     throw new InformationException("There was an error during export scheduling.");
-                var scheduleDb = new SqlInsert(DbSchema.ServiceSchedules);
-                scheduleDb.AddField(DbSchema.ServiceSchedules.Definition, schedule.ToXmlString());
-                scheduleDb.AddField(DbSchema.ServiceSchedules.ServiceJobId, jobId);
-                scheduleDb.AddSelectId = true;
-                var scheduleId = db.ExecuteIntScalar(scheduleDb);
+                var scheduleInsert = new SqlInsert(DbSchema.ServiceSchedules);
+                scheduleInsert.AddField(DbSchema.ServiceSchedules.Definition, schedule.ToXmlString());
+                scheduleInsert.AddField(DbSchema.ServiceSchedules.ServiceJobId, jobId);
+                scheduleInsert.AddSelectId = true;
+                var scheduleId = db.ExecuteIntScalar(scheduleInsert);
                 db.CommitTransaction();
                 return scheduleId;
             }

@@ -65,14 +65,14 @@ namespace EvneNo.Server.Data.SqlBuilder {
                 sb.Append(Where);
             }
             temp = Parser[SqlClause.GroupBy];
-            bool groupByDefined;
+            bool addGroupByKeyword;
             if (!string.IsNullOrEmpty(temp)) {
                 sb.Append(GroupByKeyword);
                 sb.Append(temp);
-                groupByDefined = false;
+                addGroupByKeyword = false;
             } else
-                groupByDefined = true;
-            AddGroupBy(sb, groupByDefined);
+                addGroupByKeyword = true;
+            AddGroupBy(sb, addGroupByKeyword);
             temp = Parser[SqlClause.Having];
             if (!string.IsNullOrEmpty(temp)) {
                 sb.Append(" HAVING ");

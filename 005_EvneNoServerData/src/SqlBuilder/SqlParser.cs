@@ -21,7 +21,7 @@ namespace EvneNo.Server.Data.SqlBuilder {
                 if (processBody == null)
                     throw new ArgumentNullException("processBody", "processBody is null.");
                 int brackets = 0; // Es para robocar los parentesis
-                bool vxStr = false; // Flag para el string del SQL
+                bool inString = false; // Flag para el string del SQL
                 char actualChar;
                 line = null;
                 count = pos = 0;
@@ -33,15 +33,15 @@ namespace EvneNo.Server.Data.SqlBuilder {
                     while (pos < line.Length) {
                         actualChar = line[pos];
                         bool append = true;
-                        if (vxStr) {
+                        if (inString) {
                             if (actualChar == '\'')
                                 if (pos < (count - 1) && line[pos + 1] == '\'') {
                                     CurrentClause.Append(actualChar);
                                     pos++;
                                 } else
-                                    vxStr = false;
+                                    inString = false;
                         } else if (actualChar == '\'')
-                            vxStr = true;
+                            inString = true;
                         else if (actualChar == '(')
                             brackets++;
                         else if (actualChar == ')') {
@@ -63,7 +63,7 @@ namespace EvneNo.Server.Data.SqlBuilder {
                 }
                 if (brackets != 0)
                     throw new SqlParserException("Brackets in the SQL statement do not match.");
-                if (vxStr)
+                if (inString)
                     throw new SqlParserException("Strings in the SQL statement are not composed correctly.");
             }
 
@@ -156,7 +156,7 @@ namespace EvneNo.Server.Data.SqlBuilder {
             }
             foreach (SqlClause cl in new SqlClause[] { SqlClause.Select, SqlClause.From })
                 if (this[cl].Length == 0)
-                    throw new SqlParserException(string.Format("The {0} clause was not properly built.", ClauseKeywords[(int)cl].ToString().ToUpper()));
+                    throw new SqlParserException(string.Format("The {0} clause was not properly built.", ClauseKeywords[(int)cl].ToUpper()));
             if (this[SqlClause.Select].Length == 0 || this[SqlClause.From].Length == 0)
                 throw new SqlParserException("The SELECT FROM clause was not found in the SQL statement.");
             ParseMainTable();
