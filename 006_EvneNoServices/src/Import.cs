@@ -161,7 +161,7 @@ namespace EvneNo.Services
 	/// </summary>
 	static class CacheKeys
 	{
-		public const string ChukSize = "ChunkSize";
+		public const string ChunkSize = "ChunkSize";
 		public const string VersionInfo = "VersionInfo";
 	}
 	

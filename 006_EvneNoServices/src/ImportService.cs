@@ -20,18 +20,18 @@ namespace EvneNo.Services
 		/// </summary>
 		private static int GetChunkSize()
 		{
-			int defaultSIze = 2794838; 
+			int chunkSize = 2794838; 
 
 			//Find max request length
 			try
 			{
-				System.ServiceModel.Configuration.ServicesSection sectionGroup = ConfigurationManager.GetSection("system.serviceModel/services") as System.ServiceModel.Configuration.ServicesSection;
-				if(sectionGroup != null)
+				System.ServiceModel.Configuration.ServicesSection servicesSection = ConfigurationManager.GetSection("system.serviceModel/services") as System.ServiceModel.Configuration.ServicesSection;
+				if(servicesSection != null)
 				{
 					//Find binding configuration
 					string bindingConfiguration = null;
 					string ifaceName = typeof(IImportService).ToString();
-					foreach(System.ServiceModel.Configuration.ServiceElement elem in sectionGroup.Services)
+					foreach(System.ServiceModel.Configuration.ServiceElement elem in servicesSection.Services)
 					{
 						foreach(System.ServiceModel.Configuration.ServiceEndpointElement endpoint in elem.Endpoints)
 							if(String.Compare(endpoint.Contract, ifaceName) == 0 && !String.IsNullOrEmpty(endpoint.BindingConfiguration))
@@ -51,7 +51,7 @@ namespace EvneNo.Services
 							System.ServiceModel.Configuration.BasicHttpBindingElement el = bindSection.BasicHttpBinding.ConfiguredBindings.FirstOrDefault(
 								binding => binding.Name == bindingConfiguration) as System.ServiceModel.Configuration.BasicHttpBindingElement;
 							if(el != null && el.ReaderQuotas.MaxArrayLength > 0)
-								defaultSIze = el.ReaderQuotas.MaxArrayLength;
+								chunkSize = el.ReaderQuotas.MaxArrayLength;
 						}
 					}
 				}
@@ -63,7 +63,7 @@ namespace EvneNo.Services
 				log.LogError("The MaxRequestLength value could not be obtained from the config file.");
 			}
 
-			return defaultSIze;
+			return chunkSize;
 		}
 
 		//Implementation
@@ -76,14 +76,14 @@ namespace EvneNo.Services
 			ImportServiceConfig cfgObj;
 
 			//Try from cache
-			object o = HttpRuntime.Cache[CacheKeys.ChukSize];
+			object o = HttpRuntime.Cache[CacheKeys.ChunkSize];
 			if(o is int)
 				cfgObj = new ImportServiceConfig((int)o);
 			else
 			{
 				int chunkSize = GetChunkSize();
 				cfgObj = new ImportServiceConfig(chunkSize);
-				HttpRuntime.Cache[CacheKeys.ChukSize] = chunkSize;
+				HttpRuntime.Cache[CacheKeys.ChunkSize] = chunkSize;
 			}
 
 			return cfgObj;

@@ -111,7 +111,7 @@ namespace EvneNo.ServerService
         {
             get
             {
-                return "win";
+                return ServicesHelper.ServerServiceCode;
             }
         }
 

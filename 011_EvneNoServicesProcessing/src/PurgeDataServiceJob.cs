@@ -71,8 +71,8 @@ namespace EvneNo.Services.Processing
 
 			using (var helper = new DataHelper())
 			{
-				Func<bool> canContinue = () => processor.IsStop;
-				if (!helper.DeleteInBatches(oldest, DeleteCount, table, idField, canContinue))
+				Func<bool> isStop = () => processor.IsStop;
+				if (!helper.DeleteInBatches(oldest, DeleteCount, table, idField, isStop))
 					return;
 
 				#region Cleanup zombie locations
@@ -88,7 +88,7 @@ namespace EvneNo.Services.Processing
 
 					deleteLocations.Where.Add(matchLocations.ToString(), SqlComparisonOperator.NotExists);
 
-					helper.DeleteInBatches(deleteLocations, DeleteCount, DbSchema.MatchLocations, "Id", canContinue);
+					helper.DeleteInBatches(deleteLocations, DeleteCount, DbSchema.MatchLocations, "Id", isStop);
 				}
 
 				#endregion

@@ -344,15 +344,15 @@ namespace Coolite.Ext.Web
         public override void RaisePostBackEvent(string eventArgument)
         {
             AjaxRequest request = AjaxRequest.Current;
-            HttpRequest form = this.Page.Request;
-            ParameterCollection parameters = ParameterCollection.Parse(form.Form["extraParams"]);
+            HttpRequest httpRequest = this.Page.Request;
+            ParameterCollection parameters = ParameterCollection.Parse(httpRequest.Form["extraParams"]);
             if (eventArgument == "refresh" && this.RefreshData != null)
             {
                 int start, limit;
-                StoreRefreshDataEventArgs e = new StoreRefreshDataEventArgs(Int32.TryParse(form.Form["start"], out start) ? start : 0,
-                    Int32.TryParse(form.Form["limit"], out limit) ? limit : Int32.MaxValue, form.Form["sort"],
-                    String.Equals(form.Form["dir"], "DESC", StringComparison.OrdinalIgnoreCase) ? SortDirection.DESC
-                    : String.Equals(form.Form["dir"], "ASC", StringComparison.OrdinalIgnoreCase) ? SortDirection.ASC : SortDirection.Default,
+                StoreRefreshDataEventArgs e = new StoreRefreshDataEventArgs(Int32.TryParse(httpRequest.Form["start"], out start) ? start : 0,
+                    Int32.TryParse(httpRequest.Form["limit"], out limit) ? limit : Int32.MaxValue, httpRequest.Form["sort"],
+                    String.Equals(httpRequest.Form["dir"], "DESC", StringComparison.OrdinalIgnoreCase) ? SortDirection.DESC
+                    : String.Equals(httpRequest.Form["dir"], "ASC", StringComparison.OrdinalIgnoreCase) ? SortDirection.ASC : SortDirection.Default,
                     parameters);
                 request.Run(() => this.RefreshData(this, e));
                 request.Data = this.records;
@@ -360,11 +360,11 @@ namespace Coolite.Ext.Web
             }
             else if (eventArgument == "save" && this.BeforeStoreChanged != null)
             {
-                BeforeStoreChangedEventArgs e = new BeforeStoreChangedEventArgs(new StoreDataHandler(form.Form["data"]), parameters);
+                BeforeStoreChangedEventArgs e = new BeforeStoreChangedEventArgs(new StoreDataHandler(httpRequest.Form["data"]), parameters);
                 string idField = this.Reader.Select(r => r.ReaderID).FirstOrDefault();
-                if (idField != null && !String.IsNullOrEmpty(form.Form["data"]))
+                if (idField != null && !String.IsNullOrEmpty(httpRequest.Form["data"]))
                 {
-                    foreach (JToken record in JObject.Parse(form.Form["data"]).PropertyValues().SelectMany(v => v.Children()))
+                    foreach (JToken record in JObject.Parse(httpRequest.Form["data"]).PropertyValues().SelectMany(v => v.Children()))
                     {
                         _ = e.ConfirmationList[(string)record[idField] ?? String.Empty];
                     }

@@ -33,17 +33,17 @@ namespace EvneNo.Services.Processing.MatchDataImport
 
 			string value = null;
 			Func<string, bool> getValue = name => values.TryGetValue(name, out value);
-			if (getValue("searchusername"))
+			if (getValue(NameKeys.UserName))
 				UserName = value;
 
 			if (String.IsNullOrEmpty(UserName))
 				throw new DataProcessingException("The user name was not found in the details table.");
 
-			if (getValue("searchstart")) SearchStart = SQLiteDataHelper.ParseDate(value);
+			if (getValue(NameKeys.SearchStart)) SearchStart = SQLiteDataHelper.ParseDate(value);
 
-			if (getValue("searchcompleted")) SearchEnd = SQLiteDataHelper.ParseDate(value);
+			if (getValue(NameKeys.SearchEnd)) SearchEnd = SQLiteDataHelper.ParseDate(value);
 
-			if (getValue("taskid"))
+			if (getValue(NameKeys.TaskId))
 			{
 				try
 				{
@@ -53,15 +53,15 @@ namespace EvneNo.Services.Processing.MatchDataImport
 				catch (FormatException) { }
 			}
 
-			if (getValue("totallocations")) LocationsCount = ParseInt(value);
+			if (getValue(NameKeys.LocationsCount)) LocationsCount = ParseInt(value);
 
-			if (getValue("totalmatchlocations")) MatchLocationsCount = ParseInt(value);
+			if (getValue(NameKeys.MatchLocationsCount)) MatchLocationsCount = ParseInt(value);
 
-			if (getValue("totalmatches")) MatchesCount = ParseInt(value);
+			if (getValue(NameKeys.MatchesCount)) MatchesCount = ParseInt(value);
 
-			if (getValue("totalsecureskipped")) SecureSkippedCount = ParseInt(value);
+			if (getValue(NameKeys.SecureSkippedCount)) SecureSkippedCount = ParseInt(value);
 
-			if (getValue("disconnected")) IgnoreGUID = true;
+			if (getValue(NameKeys.Disconnected)) IgnoreGUID = true;
 		}
 
 		private static int? ParseInt(string value)

@@ -75,11 +75,11 @@ namespace EvneNo.Services.Processing.MatchDataImport
 								char driveChar = Char.ToUpper(absolutePath[1]);
 								if (driveChar >= 'A' && driveChar <= 'Z') // is drive letter
 								{ // it's C$
-									StringBuilder unchecked_path = new StringBuilder();
-									unchecked_path.Append(absolutePath[1]);
-									unchecked_path.Append(@":\");
-									unchecked_path.Append(absolutePath.Substring(4));
-									locPath = unchecked_path.ToString();
+									StringBuilder localPath = new StringBuilder();
+									localPath.Append(absolutePath[1]);
+									localPath.Append(@":\");
+									localPath.Append(absolutePath.Substring(4));
+									locPath = localPath.ToString();
 								}
 							}
 						}
@@ -206,13 +206,13 @@ namespace EvneNo.Services.Processing.MatchDataImport
 		{
 			// OleDB connection string: e.g.: \\sql-server\\Northwind.mdb[Customers]
 			// hosting string: e.g.: sql-server\\instance,1433
-			string stepOne = location.TrimStart(new[] { '\\' });
-			int indexOf = stepOne.IndexOfAny(new[] { '\\', '/', ',' });
+			string serverName = location.TrimStart(new[] { '\\' });
+			int indexOf = serverName.IndexOfAny(new[] { '\\', '/', ',' });
 			if (indexOf != -1)
 			{
-				stepOne = stepOne.Substring(0, indexOf);
+				serverName = serverName.Substring(0, indexOf);
 			}
-			return stepOne.Insert(0, @"\\");
+			return serverName.Insert(0, @"\\");
 		}
 
 		internal static void RemoveTableFromLocation(ref string location)

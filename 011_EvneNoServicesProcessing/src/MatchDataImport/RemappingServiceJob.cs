@@ -28,7 +28,7 @@ namespace EvneNo.Services.Processing.MatchDataImport
                             break;
                         db.BeginTransaction();
                         db.ExecuteStoredProcedure(RemappingServiceJob.SpRemap, new object[] { mapping.Location, mapping.Endpoint, mapping.MappedEndpoint.Id,                            
-							134217728, 268435456, 536870912, 1073741824 });
+							(int)LocationType.Processed, (int)LocationType.ExtractedName, (int)LocationType.ExtractedIP, (int)LocationType.Mapped });
                         mapping.ClearRemap(db);
                         db.CommitTransaction();
                     }

@@ -19,7 +19,7 @@ namespace EvneNo.Services.LogDataImport
 
         public FixedWidthLineProcessor( string path, List<int> widths ) : base(path)
         {
-            if( widths.Count != 3 )
+            if( widths.Count != ColumnsCount )
                 throw new DataProcessingException( "The number of columns' widths is invalid." );
 
             lineWidth = 0;
