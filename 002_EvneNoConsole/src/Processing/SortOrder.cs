@@ -25,9 +25,9 @@ namespace EvneNo.Console.Processing
 
             foreach (var order in this)
             {
-                var i = func(order.Field);
-                if (i != null)
-                    order.Field = i;
+                var mappedField = func(order.Field);
+                if (mappedField != null)
+                    order.Field = mappedField;
             }
         }
 

@@ -255,8 +255,7 @@ namespace EvneNo.Console.Web
 
             state.Permissions = TagPermissions.NormalUser;
 
-            var auth = WebHelper.Authorization;
-            auth.Verify(Permission.DataPurge);
+            WebHelper.Authorization.Verify(Permission.DataPurge);
 
             filter.ClearItems();
             state.Filter = filter;

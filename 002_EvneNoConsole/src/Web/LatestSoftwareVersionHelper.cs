@@ -180,15 +180,15 @@ namespace EvneNo.Console.Web
                 RemoteEntVersion = match.Groups["software"].Value;  //from the URL
                 RemoteEntVersionDat = Int32.Parse(match.Groups["dat"].Value); //from the URL
 
-                Match match2 = Regex.Match(info, @"\[ENT_Download\]\r\n
+                Match downloadMatch = Regex.Match(info, @"\[ENT_Download\]\r\n
 							DL=(?<dlurl>[\w].*)\r\n
 							DLDAT=(?<daturl>[\w].*)",
                               RegexOptions.Compiled | RegexOptions.IgnorePatternWhitespace);
 
-                if (match2.Success)
+                if (downloadMatch.Success)
                 {
-                    ClientDownloadUrl = match2.Groups["dlurl"].Value;
-                    ClientDatUrl = match2.Groups["daturl"].Value;
+                    ClientDownloadUrl = downloadMatch.Groups["dlurl"].Value;
+                    ClientDatUrl = downloadMatch.Groups["daturl"].Value;
                 }
             }
 
@@ -256,15 +256,15 @@ namespace EvneNo.Console.Web
         /// <param name="client">Whether to download the client software.</param>
         public void DownloadFile(bool dat, bool client)
         {
-            using (WebClient client1 = new WebClient())
+            using (WebClient webClient = new WebClient())
             {
                 if (dat)
                 {
-                    GetFile(client1, ClientDatUrl.Trim());
+                    GetFile(webClient, ClientDatUrl.Trim());
                 }
                 if (client)
                 {
-                    GetFile(client1, ClientDownloadUrl.Trim());
+                    GetFile(webClient, ClientDownloadUrl.Trim());
                 }
 
             }
@@ -278,8 +278,6 @@ namespace EvneNo.Console.Web
         /// <param name="url">The URL of the file.</param>
         private void GetFile(WebClient client, string url)
         {
-            HttpServerUtility httpServerUtility = HttpContext.Current.Server;
-
             string theFileName = Path.GetFileName(url);
 
             string serverSavePath = Path.Combine(ContentServerPath, theFileName);

@@ -379,7 +379,7 @@ namespace EvneNo.Console.Processing.EndpointsData
             else
             {
                 if (!permissionsCalculated)
-                    Permissions = Authorization.Check(0);
+                    Permissions = Authorization.Check(PermissionsHelper.AllEndpointsPermissionId);
             }
 
 

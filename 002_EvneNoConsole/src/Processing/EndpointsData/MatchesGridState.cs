@@ -37,7 +37,7 @@ namespace EvneNo.Console.Processing.EndpointsData
             FilterConfigInfos.Add(new FilterConfigInfo(new StringFilterItem((int) FilterId.Location, "Location"), null));
             FilterConfigInfos.Add(new FilterConfigInfo(new ListFilterItem((int) FilterId.LocationFileType, "Location Type"), DbSchema.LocationFileTypes));
             var lastActionFilter = new ListFilterItem((int) FilterId.LastAction, "Last Action");
-            lastActionFilter.Set.Add(new ListFilterItemValue(0, EnumUtility.GetNameFromValue(MatchAction.Active)));
+            lastActionFilter.Set.Add(new ListFilterItemValue((int)MatchAction.Active, EnumUtility.GetNameFromValue(MatchAction.Active)));
             var actions = EnumUtility.GetValuesAsList<MatchAction>(0x3F);
             lastActionFilter.Set.AddRange(actions.Select(actionPair => new ListFilterItemValue(actionPair.First, actionPair.Second)));
             FilterConfigInfos.Add(new FilterConfigInfo(lastActionFilter,null));
@@ -149,7 +149,7 @@ namespace EvneNo.Console.Processing.EndpointsData
                         var onlyActiveItems = false;
                         foreach (int value in sqlCondition.Values)
                         {
-                            if (value == 0)
+                            if (value == (int)MatchAction.Active)
                             {
                                 onlyActiveItems = true;
                                 break;

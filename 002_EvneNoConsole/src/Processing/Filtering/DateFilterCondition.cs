@@ -11,9 +11,9 @@ namespace EvneNo.Console.Processing.Filtering {
         }
 
         private DateTime GetDateTime() {
-            DateTime dtNow;
-            if (GetDateTime(this.Value, out dtNow)) {
-                return dtNow;
+            DateTime date;
+            if (GetDateTime(this.Value, out date)) {
+                return date;
             }
             else {
                 throw new ApplicationException("The date time value could not be parsed.");
@@ -23,16 +23,16 @@ namespace EvneNo.Console.Processing.Filtering {
         public override String Value {
             get { return base.Value; }
             set {
-                DateTime dtNow;
-                Int32 intNow;
+                DateTime parsedDate;
+                Int32 parsedInt;
 
                 switch (this.Type) {
                     case DateFilterType.Date:
-                        base.Value = GetDateTime(value, out dtNow) ? value : String.Empty;
+                        base.Value = GetDateTime(value, out parsedDate) ? value : String.Empty;
                         break;
 
                     case DateFilterType.Integer:
-                        base.Value = Int32.TryParse(value, out intNow) ? value : String.Empty;
+                        base.Value = Int32.TryParse(value, out parsedInt) ? value : String.Empty;
                         break;
 
                     case DateFilterType.Nothing:
@@ -94,14 +94,14 @@ namespace EvneNo.Console.Processing.Filtering {
 
         public override ISqlWhereClause GetSql(String columnDefinition) {
             if (this.Operator == DateConditionOperator.OnOrBefore || this.Operator == DateConditionOperator.OnOrAfter) {
-                DateTime dtNow = this.GetDateTime();
+                DateTime date = this.GetDateTime();
                 if (this.Operator == DateConditionOperator.OnOrBefore) {
                     return new SqlCondition(columnDefinition, SqlComparisonOperator.LessThan,
-                                            SqlHelper.GetDateString(dtNow.AddDays(1)));
+                                            SqlHelper.GetDateString(date.AddDays(1)));
                 }
                 else {
                     return new SqlCondition(columnDefinition, SqlComparisonOperator.GreaterEquals,
-                                            SqlHelper.GetDateString(dtNow));
+                                            SqlHelper.GetDateString(date));
                 }
             }
             else {

@@ -25,7 +25,7 @@ namespace EvneNo.Console.Processing.Management
         internal static void CreatePolicy(DataHelper db, Policy policy)
         {
             policy.Version = VersionHelper.GetNewVersion();
-            var type = policy.Containers.Any() ? policy.Containers.First().ContainerType : 0;
+            var type = policy.Containers.Any() ? policy.Containers.First().ContainerType : ContainerType.None;
             policy.ID = db.ExecuteStoredProcedureScalar<Guid>(SpCreatePolicy, policy.Name, policy.Version, policy.ToXmlString(), policy.Priority, type);
         }
 
@@ -84,7 +84,7 @@ namespace EvneNo.Console.Processing.Management
 
         internal static Policy LoadPolicy(DataHelper db, Guid id)
         {
-            var sql = new SqlSelect((DbTable)DbSchema.Policies);
+            var sql = new SqlSelect(DbSchema.Policies);
             sql.AddField(DbSchema.Policies.Definition);
             sql.Where.Add(DbSchema.Policies.Id, SqlComparisonOperator.Equals, id.ToString());
             var xml = db.ExecuteNStringScalar(sql);
@@ -197,8 +197,7 @@ namespace EvneNo.Console.Processing.Management
         internal static string GetState(long version, long? versionApplied)
         {
             if (versionApplied == null) return "Never Applied";
-            var versionAppliedSafe = versionApplied.Value;
-            return versionAppliedSafe >= version && versionApplied != null ? "Applied" : "Outdated";
+            return versionApplied.Value >= version ? "Applied" : "Outdated";
         }
 
 

@@ -15,7 +15,7 @@ namespace EvneNo.Console.Processing.Management
 
         private static Guid? GetTaskPolicyId(DataHelper db, Guid taskId)
         {
-            var sql = new SqlSelect((DbTable)DbSchema.ClientTasksAssociations);
+            var sql = new SqlSelect(DbSchema.ClientTasksAssociations);
             sql.AddField(DbSchema.ClientTasksAssociations.PolicyId);
             sql.Where.Add(DbSchema.ClientTasksAssociations.ClientTaskId, SqlComparisonOperator.Equals, taskId.ToString());
             sql.Where.Add(DbSchema.ClientTasksAssociations.Type, SqlComparisonOperator.Equals, (int)DataAssociationType.Task);
@@ -27,7 +27,7 @@ namespace EvneNo.Console.Processing.Management
 
         public static Task LoadTask(DataHelper db, Guid id)
         {
-            var sql = new SqlSelect((DbTable)DbSchema.ClientTasks);
+            var sql = new SqlSelect(DbSchema.ClientTasks);
             sql.AddField(DbSchema.ClientTasks.Name);
             sql.AddField(DbSchema.ClientTasks.Definition);
             sql.Where.Add(DbSchema.ClientTasks.Id, SqlComparisonOperator.Equals, id.ToString());
@@ -47,7 +47,7 @@ namespace EvneNo.Console.Processing.Management
 
         private static bool UpdateAssociatedPolicies(DataHelper db, Guid taskId)
         {
-            var sql = new SqlSelect((DbTable)DbSchema.ClientTasksAssociations);
+            var sql = new SqlSelect(DbSchema.ClientTasksAssociations);
             sql.AddField(DbSchema.ClientTasksAssociations.PolicyId);
             sql.Where.Add(DbSchema.ClientTasksAssociations.ClientTaskId, SqlComparisonOperator.Equals, taskId.ToString());
             var policyIds = new List<Guid>();
@@ -64,7 +64,7 @@ namespace EvneNo.Console.Processing.Management
         {
             if (updatePolicies && !UpdateAssociatedPolicies(db, id))
                 return false;
-            var sql = new SqlDelete((DbTable)DbSchema.ClientTasks);
+            var sql = new SqlDelete(DbSchema.ClientTasks);
             sql.Where.Add(DbSchema.ClientTasks.Id, SqlComparisonOperator.Equals, id.ToString());
             return (db.ExecuteNonQuery(sql) == 1);
         }
@@ -100,7 +100,7 @@ namespace EvneNo.Console.Processing.Management
         internal static bool CreateTask(DataHelper db, Task task, Guid policyId, bool updatePolicy)
         {
             CreateTask(db, task);
-            var sql = new SqlInsert((DbTable)DbSchema.ClientTasksAssociations);
+            var sql = new SqlInsert(DbSchema.ClientTasksAssociations);
             sql.AddField(DbSchema.ClientTasksAssociations.ClientTaskId, task.ID.ToString());
             sql.AddField(DbSchema.ClientTasksAssociations.PolicyId, policyId.ToString());
             sql.AddField(DbSchema.ClientTasksAssociations.Type, (int)DataAssociationType.Policy);
@@ -129,7 +129,7 @@ namespace EvneNo.Console.Processing.Management
                 policy.Priority = -1;
                 PoliciesDataHandler.CreatePolicy(db, policy);
                 taskPolicyId = policy.ID;
-                var sql = new SqlInsert((DbTable)DbSchema.ClientTasksAssociations);
+                var sql = new SqlInsert(DbSchema.ClientTasksAssociations);
                 sql.AddField(DbSchema.ClientTasksAssociations.ClientTaskId, task.ID.ToString());
                 sql.AddField(DbSchema.ClientTasksAssociations.PolicyId, taskPolicyId.ToString());
                 sql.AddField(DbSchema.ClientTasksAssociations.Type, (int)DataAssociationType.Task);
@@ -155,11 +155,11 @@ namespace EvneNo.Console.Processing.Management
         {
             if (creator == null)
                 throw new ArgumentNullException("creator", "creator is null.");
-            var sql = new SqlSelect((DbTable)DbSchema.ClientTasks);
+            var sql = new SqlSelect(DbSchema.ClientTasks);
             sql.AddField(DbSchema.ClientTasks.Id);
             sql.AddField(DbSchema.ClientTasks.Name);
             sql.AddField(DbSchema.ClientTasks.Definition);
-            sql.Joins.Add(new SqlJoin((DbTable)DbSchema.ClientTasksAssociations, DbSchema.ClientTasks.Id, DbSchema.ClientTasksAssociations.ClientTaskId));
+            sql.Joins.Add(new SqlJoin(DbSchema.ClientTasksAssociations, DbSchema.ClientTasks.Id, DbSchema.ClientTasksAssociations.ClientTaskId));
             sql.Where.Add(DbSchema.ClientTasksAssociations.PolicyId, SqlComparisonOperator.Equals, policyId.ToString());
 
             var list = new List<T>();
@@ -189,7 +189,7 @@ namespace EvneNo.Console.Processing.Management
                 endpointId, (int)DataGatheringStatus.Scheduled, (int)TaskHistoryState.Active))
                 while (reader.Read())
                 {
-                    var state = (TaskHistoryState)(reader.GetNInt(1) ?? 0);
+                    var state = (TaskHistoryState)(reader.GetNInt(1) ?? (int)TaskHistoryState.None);
                     if (stopOnActive && state != TaskHistoryState.Idle)
                         return null;
                     tasks.Add(new TaskInfo(reader.GetGuid(0), reader.GetGuid(2), state));

@@ -42,7 +42,7 @@ namespace EvneNo.Console.Processing.Reports
             var caseSql = new SqlCaseSelectField("Sql");
             var cond = new SqlConditions(SqlLogicalOperator.And, false);
             cond.Add(ReportsDbSchema.Reports.Style, SqlComparisonOperator.Equals, 0);
-            cond.Add(SqlCondition.GetBinaryAnd(ReportsDbSchema.Reports.Flags, 2), SqlComparisonOperator.DoesNotEqual, 0);
+            cond.Add(SqlCondition.GetBinaryAnd(ReportsDbSchema.Reports.Flags, (int)ReportFlags.FullDataSql), SqlComparisonOperator.DoesNotEqual, 0);
             caseSql.AddWhen(cond, ReportsDbSchema.Reports.DataSql);
             caseSql.ElseValue = ReportsDbSchema.Reports.Sql;
             select.Fields.Add(caseSql);
@@ -174,34 +174,34 @@ namespace EvneNo.Console.Processing.Reports
             using (var reader = new RowReader(SpGetReportFilterColumns, CommandBehavior.Default, db, Id))
                 while (reader.Read())
                 {
-                    var sqlId = reader.GetNGuid(3);
+                    var primaryKeyId = reader.GetNGuid(3);
                     var columnId = reader.GetInt(0);
 
                     if (neededColumns != null && !neededColumns.Contains(columnId))
                         continue;
 
                     var column = new ReportColumnInfo(columnId,
-                        reader.GetString(1), reader.GetString(2), sqlId, reader.GetNString(4), reader.GetNString(5));
+                        reader.GetString(1), reader.GetString(2), primaryKeyId, reader.GetNString(4), reader.GetNString(5));
 
                     result.Add(column);
 
                     if (neededColumns == null)
                         sqlDefinition.AddField(column.Definition);
 
-                    if (!addJoins || !sqlId.HasValue)
+                    if (!addJoins || !primaryKeyId.HasValue)
                         continue;
 
-                    var primaryKey = primaryKeys[sqlId.Value];
+                    var primaryKey = primaryKeys[primaryKeyId.Value];
                     if (primaryKey == null)
                     {
                         primaryKey = new PrimaryKeyInfo(reader.GetString(6), reader.GetString(7),
                             reader.GetNString(8));
-                        primaryKeys[sqlId.Value] = primaryKey;
+                        primaryKeys[primaryKeyId.Value] = primaryKey;
                     }
 
-                    if (!string.IsNullOrEmpty(column.ForeignKey) && !addedSources.Contains(sqlId.Value))
+                    if (!string.IsNullOrEmpty(column.ForeignKey) && !addedSources.Contains(primaryKeyId.Value))
                     {
-                        addedSources.Add(sqlId.Value);
+                        addedSources.Add(primaryKeyId.Value);
                         sqlDefinition.Joins.Add(new SqlJoin(primaryKey.TableDefinition,
                             column.ForeignKey, primaryKey.PrimaryKeyColumn));
                     }

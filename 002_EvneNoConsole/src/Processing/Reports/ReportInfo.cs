@@ -164,8 +164,8 @@ namespace EvneNo.Console.Processing.Reports
 				              string.Format(
 					              "dbo.func_Sec_GetAllowedEndpoints('{0}', {1}, {2}) {3}",
 					              userId == null ? null : userId.Replace("'", "''"),
-					              1,
-					              1,
+					              (int)PermissionType.Tag,
+					              (int)TagPermissions.View,
 					              "Permissions"),
 				              string.Format("{0}.EndpointId", "Permissions"),
 				              join));
@@ -237,7 +237,7 @@ namespace EvneNo.Console.Processing.Reports
 				return;
 			}
 
-			string userAuthorization = GetAllowedEndpointsToken(ref sqlString);
+			string allowedEndpointsToken = GetAllowedEndpointsToken(ref sqlString);
 
 			SqlTokenizer reportParser = new SqlTokenizer(sqlString, QueryToken);
 			SqlParsedSelect mergedSql = null;
@@ -249,21 +249,21 @@ namespace EvneNo.Console.Processing.Reports
 				// because there is no realization so far of sec filtering on relations of other tables
 				mergedSql = new SqlParsedSelect(reportParser.MainSql);
 
-				string tableName = ((Pair<string, string>)mergedSql.Parser.MainTable).First.Trim();
+				string tableName = mergedSql.Parser.MainTable.First.Trim();
 				string endpointKey;
 				if (tableName == "MatchData" ||
 					tableName == "LogData")
-					endpointKey = string.IsNullOrEmpty(((Pair<string, string>)mergedSql.Parser.MainTable).Second) ? tableName : ((Pair<string, string>)mergedSql.Parser.MainTable).Second;
+					endpointKey = string.IsNullOrEmpty(mergedSql.Parser.MainTable.Second) ? tableName : mergedSql.Parser.MainTable.Second;
 				else if (tableName == "MatchDataHistory")
 					endpointKey = "MatchData";
 				else
 					endpointKey = null;
 
 				if (endpointKey != null)
-					userAuthorization = string.Format("{0}.EndpointId", endpointKey);
+					allowedEndpointsToken = string.Format("{0}.EndpointId", endpointKey);
 
-				if (!string.IsNullOrEmpty(userAuthorization))
-					InjectAllowedEndpoints(mergedSql, userId, userAuthorization);
+				if (!string.IsNullOrEmpty(allowedEndpointsToken))
+					InjectAllowedEndpoints(mergedSql, userId, allowedEndpointsToken);
 			}
 
 			if (filterProvider != null)
@@ -296,12 +296,12 @@ namespace EvneNo.Console.Processing.Reports
 				throw new SecurityException("The anonymous user has no rights to save the filter.");
 
 			FilterSerializer serializer = new FilterSerializer();
-			string passphrase = serializer.Write(filter);
+			string definition = serializer.Write(filter);
 
 			SqlInsert sql = new SqlInsert(ReportsDbSchema.SavedReports);
 			sql.AddField(ReportsDbSchema.SavedReports.BaseReportId, id.ToString());
 			sql.AddField(ReportsDbSchema.SavedReports.Title, title);
-			sql.AddField(ReportsDbSchema.SavedReports.Definition, passphrase);
+			sql.AddField(ReportsDbSchema.SavedReports.Definition, definition);
 			sql.AddField(ReportsDbSchema.SavedReports.UserId, userId);
 			sql.AddField(ReportsDbSchema.SavedReports.Access, (int)access);
 

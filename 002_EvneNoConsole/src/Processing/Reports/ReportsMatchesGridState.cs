@@ -133,15 +133,15 @@ namespace EvneNo.Console.Processing.Reports
                     {
                         var field = reader.GetString(0);
                         var actualField = reader.GetNString(2);
-                        var ff = (ReportColumnFlags)reader.GetInt(1);
+                        var columnFlags = (ReportColumnFlags)reader.GetInt(1);
 
                         if (string.IsNullOrEmpty(DataSql.FirstColumn))
                             DataSql.FirstColumn = string.IsNullOrEmpty(actualField) ? field : actualField;
 
-                        if (ff.IsFlagSet(ReportColumnFlags.HtmlEscape))
+                        if (columnFlags.IsFlagSet(ReportColumnFlags.HtmlEscape))
                             DataSql.ColumnsToEscape.Add(field);
 
-                        if (ff.IsFlagSet(ReportColumnFlags.Summary))
+                        if (columnFlags.IsFlagSet(ReportColumnFlags.Summary))
                             DataSql.SummaryColumns.Add(field);
 
                         if (!string.IsNullOrEmpty(actualField))
@@ -155,7 +155,7 @@ namespace EvneNo.Console.Processing.Reports
 
             if (hasFullMatchesPermissions)
             {
-                Nodes.Nodes.Add(0);
+                Nodes.Nodes.Add(NodesIdsHelper.AllEndpointsNodeId);
                 Nodes.NodesType = EndpointsData.NodeType.AllEndpoints;
                 if (HasDataSql)
                     Permissions = permissions;
