@@ -67,9 +67,9 @@ namespace EvneNo.Setup.CustomUI
 
             // websites can only be listed when IIS is installed
             if (IISTool.IsIISInstalled()) {
-                List<EvneNo.Setup.InstallUtilities.IIS.Site> siteObject = null;
-                EvneNo.Setup.InstallUtilities.Helpers.GetIISSites(out siteObject);
-                ((SessionViewModel)this.pageRuleRunner.DataContext).Websites = siteObject;
+                List<EvneNo.Setup.InstallUtilities.IIS.Site> sites = null;
+                EvneNo.Setup.InstallUtilities.Helpers.GetIISSites(out sites);
+                ((SessionViewModel)this.pageRuleRunner.DataContext).Websites = sites;
             }
             LoadInstallRules();
 
@@ -319,13 +319,13 @@ namespace EvneNo.Setup.CustomUI
             addFeatures.Add("Feature_UPGRADEDB_201_SQLAUTH");
 
             // join features
-            String removalString = string.Empty;
+            String addLocalString = string.Empty;
             foreach (String featureName in addFeatures.Distinct())
             {
-                removalString += featureName + ",";
+                addLocalString += featureName + ",";
             }
-            removalString = removalString.TrimEnd(',');
-            this.SetProperty("ADDLOCAL", removalString);
+            addLocalString = addLocalString.TrimEnd(',');
+            this.SetProperty("ADDLOCAL", addLocalString);
         }
 
         private void RemoveFeatures()

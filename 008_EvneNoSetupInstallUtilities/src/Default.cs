@@ -20,36 +20,34 @@ namespace EvneNo.Setup.InstallUtilities
         public static string Encrypt(string InputText)
         {
             RijndaelManaged rijndaelManaged = new RijndaelManaged();
-            byte[] bytes = Encoding.Unicode.GetBytes(InputText);
-            byte[] bytes2 = Encoding.ASCII.GetBytes(Helpers.bytes.Length.ToString());
-            PasswordDeriveBytes passwordDeriveBytes = new PasswordDeriveBytes(Helpers.bytes, bytes2);
+            byte[] plainBytes = Encoding.Unicode.GetBytes(InputText);
+            byte[] salt = Encoding.ASCII.GetBytes(Helpers.bytes.Length.ToString());
+            PasswordDeriveBytes passwordDeriveBytes = new PasswordDeriveBytes(Helpers.bytes, salt);
             ICryptoTransform transform = rijndaelManaged.CreateEncryptor(passwordDeriveBytes.GetBytes(32), passwordDeriveBytes.GetBytes(16));
             MemoryStream memoryStream = new MemoryStream();
             CryptoStream cryptoStream = new CryptoStream(memoryStream, transform, CryptoStreamMode.Write);
-            cryptoStream.Write(bytes, 0, bytes.Length);
+            cryptoStream.Write(plainBytes, 0, plainBytes.Length);
             cryptoStream.FlushFinalBlock();
-            byte[] array = memoryStream.ToArray();
+            byte[] cipherBytes = memoryStream.ToArray();
             memoryStream.Close();
             cryptoStream.Close();
-            string result = Convert.ToBase64String(array);
-            return result;
+            return Convert.ToBase64String(cipherBytes);
         }
 
         public static string Decrypt(string InputText)
         {
             RijndaelManaged rijndaelManaged = new RijndaelManaged();
-            byte[] array = Convert.FromBase64String(InputText);
-            byte[] bytes = Encoding.ASCII.GetBytes(Helpers.bytes.Length.ToString());
-            PasswordDeriveBytes passwordDeriveBytes = new PasswordDeriveBytes(Helpers.bytes, bytes);
+            byte[] cipherBytes = Convert.FromBase64String(InputText);
+            byte[] salt = Encoding.ASCII.GetBytes(Helpers.bytes.Length.ToString());
+            PasswordDeriveBytes passwordDeriveBytes = new PasswordDeriveBytes(Helpers.bytes, salt);
             ICryptoTransform transform = rijndaelManaged.CreateDecryptor(passwordDeriveBytes.GetBytes(32), passwordDeriveBytes.GetBytes(16));
-            MemoryStream stream = new MemoryStream(array);
+            MemoryStream stream = new MemoryStream(cipherBytes);
             CryptoStream cryptoStream = new CryptoStream(stream, transform, CryptoStreamMode.Read);
-            byte[] array2 = new byte[array.Length];
-            int count = cryptoStream.Read(array2, 0, array2.Length);
+            byte[] plainBytes = new byte[cipherBytes.Length];
+            int count = cryptoStream.Read(plainBytes, 0, plainBytes.Length);
             stream.Close();
             cryptoStream.Close();
-            string result = Encoding.Unicode.GetString(array2, 0, count);
-            return result;
+            return Encoding.Unicode.GetString(plainBytes, 0, count);
         }
 
         public static bool GetIISSites(out List<EvneNo.Setup.InstallUtilities.IIS.Site> sites)
@@ -92,12 +90,7 @@ namespace EvneNo.Setup.InstallUtilities
                 // Export the key
                 rsa.ExportParameters(false);
 
-                string keystr = string.Empty;
-
-                byte[] array = Encoding.UTF8.GetBytes(rsa.ToXmlString(true));
-                keystr = Convert.ToBase64String(array);
-
-                privatekey = keystr;
+                privatekey = Convert.ToBase64String(Encoding.UTF8.GetBytes(rsa.ToXmlString(true)));
                 publickey = Convert.ToBase64String(rsa.ExportCspBlob(false));
             }
             catch (Exception e)
@@ -116,8 +109,7 @@ namespace EvneNo.Setup.InstallUtilities
                 RSACryptoServiceProvider rsa = new RSACryptoServiceProvider(1024);
                 // Export the key
                 rsa.ExportParameters(false);
-                byte[] fromBase64String = Convert.FromBase64String(rsaprivatekey);
-                rsa.FromXmlString(Encoding.UTF8.GetString(fromBase64String));
+                rsa.FromXmlString(Encoding.UTF8.GetString(Convert.FromBase64String(rsaprivatekey)));
                 publickey = Convert.ToBase64String(rsa.ExportCspBlob(false));
             }
             catch (Exception e)
@@ -370,10 +362,10 @@ namespace EvneNo.Setup.InstallUtilities
             }
 
             string sMajorVersion = sresult.Substring(0, sresult.IndexOf('.'));
-            int icheck;
-            if (int.TryParse(sMajorVersion, out icheck))
+            int majorVersion;
+            if (int.TryParse(sMajorVersion, out majorVersion))
             {
-                if (icheck >= 9) //SQL Server 2005 or greater.
+                if (majorVersion >= 9) //SQL Server 2005 or greater.
                 {
                     result = true;
                 }
@@ -617,17 +609,17 @@ namespace EvneNo.Setup.InstallUtilities
             bool result = false;
             reason = string.Empty;
 
-            string dbUser = "use [" + appDbConString.InitialCatalog.Replace("]", "]]") + "]\r\n" +
+            string query = "use [" + appDbConString.InitialCatalog.Replace("]", "]]") + "]\r\n" +
                             "if not exists (SELECT * FROM sys.database_principals WHERE name = @LoginName)\r\n" + 
                                 "CREATE USER [$LOGIN_NAME$] FOR LOGIN [$LOGIN_NAME$] WITH DEFAULT_SCHEMA=[dbo]\r\n" + 
                             "EXEC sp_addrolemember N'db_datareader', @LoginName\r\n" +
                             "EXEC sp_addrolemember N'db_datareader', @LoginName\r\n" +
                             "EXEC sp_addrolemember N'db_owner', @LoginName";
 
-            dbUser = Helpers.ReplaceTokens("LOGIN_NAME", (login ?? string.Empty).Replace("]", "]]"), dbUser);
+            query = Helpers.ReplaceTokens("LOGIN_NAME", (login ?? string.Empty).Replace("]", "]]"), query);
             using (SqlConnection conn = new SqlConnection(appDbConString.ToString()))
             {
-                using (SqlCommand sql = new SqlCommand(dbUser, conn))
+                using (SqlCommand sql = new SqlCommand(query, conn))
                 {
                     sql.Parameters.AddWithValue("@LoginName", login ?? string.Empty);
                     try

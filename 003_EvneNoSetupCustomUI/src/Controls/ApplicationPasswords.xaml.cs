@@ -27,15 +27,15 @@ namespace EvneNo.Setup.CustomUI.Controls
                 return;
             }
 
-            checkPassword1();
+            CheckEncryptionPassphrase();
         }
 
         private void passwordBox2_KeyUp(object sender, KeyEventArgs e)
         {
-            checkPassword1();
+            CheckEncryptionPassphrase();
         }
 
-        private void checkPassword1()
+        private void CheckEncryptionPassphrase()
         {
             ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphrase = passwordBox1.Password;
             ((SessionViewModel)this.DataContext).DatabaseEncryptionPassphraseOkay = passwordBox1.Password == passwordBox2.Password &&
@@ -46,7 +46,7 @@ namespace EvneNo.Setup.CustomUI.Controls
             ((WizardPage)this.Parent).CanGoNext = ((SessionViewModel)this.DataContext).PasswordsOkay;
         }
 
-        private void checkPassword3()
+        private void CheckConsoleAdminPassword()
         {
             ((SessionViewModel)this.DataContext).ConsoleAdminPassword = passwordBox3.Password;
             ((SessionViewModel)this.DataContext).ConsoleAdminPasswordOkay = passwordBox3.Password == passwordBox4.Password &&
@@ -64,12 +64,12 @@ namespace EvneNo.Setup.CustomUI.Controls
                 return;
             }
 
-            checkPassword3();
+            CheckConsoleAdminPassword();
         }
 
         private void passwordBox4_KeyUp(object sender, KeyEventArgs e)
         {
-            checkPassword3();
+            CheckConsoleAdminPassword();
         }
     }
 }

@@ -276,9 +276,9 @@ namespace EvneNo.Setup.InstallUtilities.IIS
 					// Backup name
 					backupName,
                     // Let the metabase pick the next version
-                        (uint)IISFlags.MD_BACKUP_NEXT_VERSION,
+                        IISFlags.MD_BACKUP_NEXT_VERSION,
                     // Save the metabase first and force the backup
-                        (uint)(IISFlags.MD_BACKUP_SAVE_FIRST | IISFlags.MD_BACKUP_FORCE_BACKUP)
+                        IISFlags.MD_BACKUP_SAVE_FIRST | IISFlags.MD_BACKUP_FORCE_BACKUP
                 });
             }
             return true;
@@ -297,7 +297,7 @@ namespace EvneNo.Setup.InstallUtilities.IIS
 					// Restore name
 					backupName,
 					// I'm going to go with the highest version.
-					(uint)IISFlags.MD_BACKUP_HIGHEST_VERSION
+					IISFlags.MD_BACKUP_HIGHEST_VERSION
 				});
             }
             return true;
@@ -317,7 +317,7 @@ namespace EvneNo.Setup.InstallUtilities.IIS
 					// BackupName name
 					backupName,
 					// I'm going to go with the highest version.
-					(uint)IISFlags.MD_BACKUP_HIGHEST_VERSION
+					IISFlags.MD_BACKUP_HIGHEST_VERSION
 				});
             }
             return true;
