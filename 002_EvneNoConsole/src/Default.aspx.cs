@@ -211,17 +211,17 @@ namespace EvneNo.Console
 				})
 				{
 					int permissionValue = auth.Infos.GetValue(p);
-					if (permissionValue != 0)
+					if (permissionValue != PermissionInfo.NoPermission)
 					{
 						if (p == Permission.ManageUsers) // Special case because it can be the case that the membership provider doesn't support the permission
 						{
 							if (!MembershipHelper.MembershipProvider.CanManageUsers)
-								permissionValue = 0;
+								permissionValue = PermissionInfo.NoPermission;
 						}
 						else if (p == Permission.ManageLDAPTags) // Special case because it can be the case we don't want to allow LDAP tags
 						{
 							if (!ADConfiguration.Current.AllowLdapTags)
-								permissionValue = 0;
+								permissionValue = PermissionInfo.NoPermission;
 						}
 					}
 					permissionProps[p.ToString()] = permissionValue;

@@ -340,7 +340,7 @@ namespace EvneNo.Console.Controls
                                         // an endpoint without tasks has one row of NULLs (OUTER APPLY)
                                         tasks.Add(new
                                         {
-                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), NodesIdsHelper.AllEndpointsNodeId),
                                             Name = reader.GetString(1),
                                             TaskName = reader.GetNString(2),
                                             TaskType = reader.IsNull(3) ? null : EnumUtility.GetNameFromValue((TaskType)reader.GetByte(3)),
@@ -430,7 +430,7 @@ namespace EvneNo.Console.Controls
                                         // an endpoint without policies has one row of NULLs (OUTER APPLY)
                                         policies.Add(new
                                         {
-                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), NodesIdsHelper.AllEndpointsNodeId),
                                             Name = reader.GetString(1),
                                             PolicyName = reader.GetNString(2),
                                             State = reader.IsNull(3) ? null : PoliciesDataHandler.GetState(reader.GetLong(3), reader.GetNLong(4))
@@ -516,7 +516,7 @@ namespace EvneNo.Console.Controls
                                     {
                                         endpoints.Add(new
                                         {
-                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), 0),
+                                            EndpointId = NodesIdsHelper.GenerateEndpointNodeId(reader.GetInt(0), NodesIdsHelper.AllEndpointsNodeId),
                                             Name = reader.GetString(1),
                                             LastPoll = reader.GetNDateTime(2)
                                         });

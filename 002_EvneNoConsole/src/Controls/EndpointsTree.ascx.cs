@@ -99,13 +99,13 @@ namespace EvneNo.Console.Controls
                     EndpointsData.NodeType childNodeType = NodesIdsHelper.ParseNodeId(info.NodeId, out childNodeIntId);
                     EndpointsData.NodeType parentNodeType = NodesIdsHelper.ParseNodeId(info.OldParentId, out oldParentIntId);
 
-                    bool isMove;
+                    bool isCopy;
                     if (childNodeType == EndpointsData.NodeType.Endpoint)
                     {
                         if (parentNodeType == EndpointsData.NodeType.AllEndpoints || parentNodeType == EndpointsData.NodeType.DynamicTag)
-                            isMove = true;
+                            isCopy = true;
                         else if (parentNodeType == EndpointsData.NodeType.SimpleTag)
-                            isMove = copy;
+                            isCopy = copy;
                         else
                         {
                             log.LogError("An unexpected endpoint parent node type.");
@@ -119,7 +119,7 @@ namespace EvneNo.Console.Controls
                             log.LogError("An unexpected tag parent node type.");
                             return null;
                         }
-                        isMove = false;
+                        isCopy = false;
                     }
                     else
                     {
@@ -129,7 +129,7 @@ namespace EvneNo.Console.Controls
                     nodesInfos.Add(new NodeChangeParentInfo(
                         childNodeIntId,
                         parentNodeType == EndpointsData.NodeType.AllEndpoints || parentNodeType == EndpointsData.NodeType.Root ? (int?)null : oldParentIntId,
-                        isMove,
+                        isCopy,
                         childNodeType == EndpointsData.NodeType.Endpoint));
                 }
 
@@ -215,8 +215,8 @@ namespace EvneNo.Console.Controls
                         }
                         foreach (var info in infos.Where(info => !info.IsEndpoint))
                         {
-                            TagPermissions destTagPerms = authorization.Check(info.NodeId);
-                            if ((destTagPerms | checkedDestination) != destTagPerms)
+                            TagPermissions movedTagPerms = authorization.Check(info.NodeId);
+                            if ((movedTagPerms | checkedDestination) != movedTagPerms)
                                 throw new InformationException("An element cannot be dropped to the node in which it has greater permissions.");
                         }
 
@@ -454,7 +454,7 @@ namespace EvneNo.Console.Controls
                     sel.Exists = true;
                     sel.AddField(DbSchema.TagsEndpoints.TagId);
                     sel.Joins.Add(new SqlJoin(DbSchema.Tags, DbSchema.Tags.Id, DbSchema.TagsEndpoints.TagId));
-                    sel.Where.Add(DbSchema.Tags.Type, SqlComparisonOperator.In, ValueMode.Default, new int[] { 2, 3 /*LDAP Types*/});
+                    sel.Where.Add(DbSchema.Tags.Type, SqlComparisonOperator.In, ValueMode.Default, new int[] { (int)TagType.LdapQuery, (int)TagType.Auto /*LDAP Types*/});
                     sel.Where.Add(DbSchema.TagsEndpoints.EndpointId, SqlComparisonOperator.In, ValueMode.Default, state.Nodes);
                     if (ctx.ExecuteIntScalar(sel) > 0)
                         return (int)CanRemoveEndpoint.InLdap;
@@ -515,33 +515,33 @@ namespace EvneNo.Console.Controls
                         return new IntStringPair(id, p.Second);
                     }).ToList();
 
-                bool planSynchRemove = true;
+                bool scheduleRemoval = true;
                 int rowsThreshold;
                 using (DataHelper ctx = new DataHelper())
                 {
                     var ids = state.Select(e => e.First);
                     if (int.TryParse(ConfigurationManager.AppSettings["RemoveEndpointsDataThreshold"], out rowsThreshold) && rowsThreshold > 0)
                     {
-                        var logSel = new SqlSelect(DbSchema.MatchLocations);
-                        logSel.Fields.Add(new SqlAggregateField(DbSchema.MatchLocations.Id, SqlAggregateFieldType.Count));
-                        logSel.Where.Aggregate = SqlLogicalOperator.Or;
-                        logSel.Where.Add(DbSchema.MatchLocations.EndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
-                        logSel.Where.Add(DbSchema.MatchLocations.SourceEndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
-                        int logCount = ctx.ExecuteIntScalar(logSel);
+                        var rowCountSelect = new SqlSelect(DbSchema.MatchLocations);
+                        rowCountSelect.Fields.Add(new SqlAggregateField(DbSchema.MatchLocations.Id, SqlAggregateFieldType.Count));
+                        rowCountSelect.Where.Aggregate = SqlLogicalOperator.Or;
+                        rowCountSelect.Where.Add(DbSchema.MatchLocations.EndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
+                        rowCountSelect.Where.Add(DbSchema.MatchLocations.SourceEndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
+                        int dataRowCount = ctx.ExecuteIntScalar(rowCountSelect);
 
-                        if (logCount < rowsThreshold)
+                        if (dataRowCount < rowsThreshold)
                         {
-                            logSel = new SqlSelect(DbSchema.LogData);
-                            logSel.Fields.Add(new SqlAggregateField(DbSchema.LogData.Id, SqlAggregateFieldType.Count));
-                            logSel.Where.Add(DbSchema.LogData.EndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
-                            logCount += ctx.ExecuteIntScalar(logSel);
+                            rowCountSelect = new SqlSelect(DbSchema.LogData);
+                            rowCountSelect.Fields.Add(new SqlAggregateField(DbSchema.LogData.Id, SqlAggregateFieldType.Count));
+                            rowCountSelect.Where.Add(DbSchema.LogData.EndpointId, SqlComparisonOperator.In, ValueMode.Default, ids);
+                            dataRowCount += ctx.ExecuteIntScalar(rowCountSelect);
 
-                            if (logCount < rowsThreshold)
-                                planSynchRemove = false;
+                            if (dataRowCount < rowsThreshold)
+                                scheduleRemoval = false;
                         }
                     }
 
-                    if (planSynchRemove)
+                    if (scheduleRemoval)
                     {
                         ctx.BeginTransaction();
 
@@ -710,8 +710,8 @@ namespace EvneNo.Console.Controls
                 if (serverNodes == null)
                     return;
 
-                if (!parentId.HasValue && mode != EndpointsData.LoadNodesMode.SimpleTags && auth.Check(0) != TagPermissions.None)
-                    e.Nodes.Add(new AsyncTreeNode(0.ToString(), "All Endpoints")
+                if (!parentId.HasValue && mode != EndpointsData.LoadNodesMode.SimpleTags && auth.Check(PermissionsHelper.AllEndpointsPermissionId) != TagPermissions.None)
+                    e.Nodes.Add(new AsyncTreeNode(NodesIdsHelper.AllEndpointsNodeId.ToString(), "All Endpoints")
                     {
                         IconCls = "iconNone",
                         AllowDrag = false,
@@ -824,7 +824,7 @@ namespace EvneNo.Console.Controls
 
                         if (querySearch)
                         {
-                            if (auth.Check(0 /*root*/) == TagPermissions.None)
+                            if (auth.Check(PermissionsHelper.AllEndpointsPermissionId) == TagPermissions.None)
                             {
                                 var endpointsIds = PermissionsHelper.GetEndpointsPermissions(auth, ctx, null).Select(e => e.Id).ToList();
                                 if (endpointsIds.Count == 0)

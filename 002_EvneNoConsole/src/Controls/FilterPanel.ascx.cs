@@ -201,7 +201,7 @@ namespace EvneNo.Console.Controls
 
         private string GetScriptWithMethod(string methodName)
         {
-            return this.GetScriptWithMethod(methodName, GetScriptReturnType.None).ToString();
+            return this.GetScriptWithMethod(methodName, GetScriptReturnType.None);
         }
 
         private string GetScriptWithMethod(string methodName, GetScriptReturnType retType)
@@ -315,8 +315,8 @@ namespace EvneNo.Console.Controls
 
         protected void addFilterButton_Click(object sender, EventArgs e)
         {
-            int idx = Int32.Parse(columnsList.SelectedValue);
-            var item = Config.Find(delegate(FilterItem it) { return it.Id == idx; });
+            int itemId = Int32.Parse(columnsList.SelectedValue);
+            var item = Config.Find(delegate(FilterItem it) { return it.Id == itemId; });
             if (item == null)
                 throw new ApplicationException("The selected column could not be found in the Config list.");
             Filter.Conditions.Add(item.CreateCondition());

@@ -83,13 +83,13 @@ namespace EvneNo.Console.Controls {
                   root.Add(node);
                   break;
                 case DataAssociationType.Tag:
-                  var node2 = new TagTreeNode() {
+                  var tagNode = new TagTreeNode() {
                     Text = name
                   };
-                  node2.NodeID = NodesIdsHelper.GenerateTagNodeId(associationId, 0);
-                  node2.IconCls = "iconTagDefault";
+                  tagNode.NodeID = NodesIdsHelper.GenerateTagNodeId(associationId, 0);
+                  tagNode.IconCls = "iconTagDefault";
 
-                  root.Add(node2);
+                  root.Add(tagNode);
                   break;
               }
             }

@@ -229,7 +229,7 @@ namespace EvneNo.Console.Controls
                     }
                     else
                     {
-                        data = EndpointsControlsHandler.GetMatchData((MatchesGridState)gridState, info, state);
+                        data = EndpointsControlsHandler.GetMatchData(gridState, info, state);
                     }
 
                     if (state.HasSummaries)

@@ -133,7 +133,7 @@ namespace EvneNo.Console.Controls {
                             Id = (Int32)p.Value,
                             Name = p.Description.Title,
                             Category = cat.Description.Title,
-                            Value = permissionInfos.GetValue(p.Value) != 0
+                            Value = permissionInfos.GetValue(p.Value) != SD.PermissionInfo.NoPermission
                         });
                     }
                 }

@@ -76,15 +76,15 @@ namespace EvneNo.Console.Controls
                 var changeSet = e.DataHandler.ObjectData<BaseScheduleItem>();
 
                 using (var db = new DataHelper()) {
-                    var amend = new SqlDelete(table);
-                    var idCond = amend.Where.Add(id, SqlComparisonOperator.EqualTo, 0);
+                    var deleteStatement = new SqlDelete(table);
+                    var idCond = deleteStatement.Where.Add(id, SqlComparisonOperator.EqualTo, 0);
 
                     db.BeginTransaction();
 
                     foreach (var row in changeSet.Deleted) {
                         idCond.SetValue(row.Id);
 
-                        db.ExecuteNonQuery(amend);
+                        db.ExecuteNonQuery(deleteStatement);
                         e.ConfirmationList[row.Id.ToString()].ConfirmRecord();
                     }
 

@@ -6,6 +6,7 @@ using System.Linq;
 using System.Data;
 using System.Text;
 using EvneNo.Server.Data;
+using EvneNo.Server.Data.Matches;
 using EvneNo.Server.Data.Security;
 using EvneNo.Server.Data.SqlBuilder;
 using EvneNo.Server.Data.Tags;
@@ -192,7 +193,7 @@ namespace EvneNo.Console.Controls
 
         static List<SummaryDataScalar> GetSummaryDataScalars()
         {
-            var unsecuredActionTypes = new List<int> { 0, 1 };
+            var unsecuredActionTypes = new List<int> { (int)MatchAction.None, (int)MatchAction.Ignore };
 
             return new List<SummaryDataScalar>
             {

@@ -108,13 +108,13 @@ namespace EvneNo.Console.Dialogs
 					var id = GetScheduleId(e);
 					if (id.HasValue)
 					{
-						var jobId = new SqlSelect(DbSchema.ServiceSchedules);
-						jobId.AddField(DbSchema.ServiceSchedules.ServiceJobId);
-						jobId.Where.Add(DbSchema.ServiceSchedules.Id, SqlComparisonOperator.Equals, id.Value);
+						var jobIdSelect = new SqlSelect(DbSchema.ServiceSchedules);
+						jobIdSelect.AddField(DbSchema.ServiceSchedules.ServiceJobId);
+						jobIdSelect.Where.Add(DbSchema.ServiceSchedules.Id, SqlComparisonOperator.Equals, id.Value);
 
 						var updateJob = new SqlUpdate(DbSchema.ServiceJobs);
 						updateJob.AddField(DbSchema.ServiceJobs.Type, (int)jobType);
-						updateJob.Where.Add(DbSchema.ServiceJobs.Id, SqlComparisonOperator.Equals, db.ExecuteIntScalar(jobId));
+						updateJob.Where.Add(DbSchema.ServiceJobs.Id, SqlComparisonOperator.Equals, db.ExecuteIntScalar(jobIdSelect));
 						db.ExecuteNonQuery(updateJob);
 
 						var updateSchedule = new SqlUpdate(DbSchema.ServiceSchedules);

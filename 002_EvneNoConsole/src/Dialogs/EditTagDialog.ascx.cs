@@ -280,7 +280,7 @@ namespace EvneNo.Console.Dialogs
                 if (!parentId.HasValue)
                 {
                     bool setInherit = true;
-                    Guid? foundOminus = null;
+                    Guid? roleWithoutTagPermissionsId = null;
 
                     foreach (var role in MembershipHelper.GetUserRoles(null))
                     {
@@ -300,21 +300,21 @@ namespace EvneNo.Console.Dialogs
                             {
                                 PermissionsHelper.SetTagPermission(db, role.Id, id, minimal);
 
-                                if (foundOminus.HasValue)
-                                    foundOminus = null;
+                                if (roleWithoutTagPermissionsId.HasValue)
+                                    roleWithoutTagPermissionsId = null;
                                 else if (setInherit)
                                     setInherit = false;
                             }
                             else if (setInherit)
                             {
-                                foundOminus = role.Id;
+                                roleWithoutTagPermissionsId = role.Id;
                                 setInherit = false;
                             }
                         }
                     }
 
-                    if (foundOminus != null)
-                        PermissionsHelper.SetTagPermission(db, foundOminus.Value, id, TagPermissions.ThisNodeAndChildren);
+                    if (roleWithoutTagPermissionsId != null)
+                        PermissionsHelper.SetTagPermission(db, roleWithoutTagPermissionsId.Value, id, TagPermissions.ThisNodeAndChildren);
 
                     PermissionsHelper.SetPermissionForAdmin(db, id, PermissionType.Tags);
                 }

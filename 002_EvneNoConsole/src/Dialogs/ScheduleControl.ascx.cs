@@ -141,17 +141,17 @@ namespace EvneNo.Console.Dialogs
 
         private TimeSpan? GetDuration(NumberField numberField, ComboBox typeComboBox)
         {
-            int givenUpTo = (int)numberField.Number;
+            int unitCount = (int)numberField.Number;
             switch ((DurationType)int.Parse(typeComboBox.SelectedItem.Value))
             {
                 case DurationType.Indifinitely:
                     return null;
                 case DurationType.Days:
-                    return new TimeSpan(givenUpTo, 0, 0, 0);
+                    return new TimeSpan(unitCount, 0, 0, 0);
                 case DurationType.Hours:
-                    return new TimeSpan(givenUpTo, 0, 0);
+                    return new TimeSpan(unitCount, 0, 0);
                 case DurationType.Minutes:
-                    return new TimeSpan(0, givenUpTo, 0);
+                    return new TimeSpan(0, unitCount, 0);
                     
             }
             throw new ApplicationException("Unknown duration type.");

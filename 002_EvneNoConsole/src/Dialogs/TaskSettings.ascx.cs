@@ -53,7 +53,7 @@ namespace EvneNo.Console.Dialogs
 			}
 			else
 			{
-				stopTaskComboBox.SelectedItem.Value = ((int)0).ToString();
+				stopTaskComboBox.SelectedItem.Value = ((int)StopTask.None).ToString();
 				userContextCheckBox.Checked = false;
 			}
 		}
