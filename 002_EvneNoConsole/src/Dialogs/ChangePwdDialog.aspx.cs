@@ -1,5 +1,4 @@
 using System;
-using System.Text.RegularExpressions;
 using Coolite.Ext.Web;
 using EvneNo.Console.Controls;
 using EvneNo.Console.Web;
@@ -30,21 +29,6 @@ namespace EvneNo.Console.Dialogs
             return System.Web.Security.Membership.GetUser(name, false);
         }
 
-        private static bool MeetsProviderRules(string pwd)
-        {
-            var provider = System.Web.Security.Membership.Provider;
-            if (pwd.Length < provider.MinRequiredPasswordLength)
-                return false;
-            int nonAlphanumeric = 0;
-            foreach (char c in pwd)
-                if (!char.IsLetterOrDigit(c))
-                    nonAlphanumeric++;
-            if (nonAlphanumeric < provider.MinRequiredNonAlphanumericCharacters)
-                return false;
-            return string.IsNullOrEmpty(provider.PasswordStrengthRegularExpression)
-                || Regex.IsMatch(pwd, provider.PasswordStrengthRegularExpression);
-        }
-
         protected void OkButtonOnClick(object sender, AjaxEventArgs e)
         {
             try
@@ -55,7 +39,7 @@ namespace EvneNo.Console.Dialogs
                 if (String.IsNullOrEmpty(oldPwd))
                 {
                     PermissionsHelper.VerifyManageUsersPermission(Permission.ChangeUserPasswordWithoutOldPwd);
-                    if (!MeetsProviderRules(this.passwordTextField.Text.Trim()))
+                    if (!MembershipHelper.MeetsPasswordRules(System.Web.Security.Membership.Provider, this.passwordTextField.Text.Trim()))
                     {
                         throw new InformationException("Changing the password of the user '{0}' was unsuccessful.", name);
                     }

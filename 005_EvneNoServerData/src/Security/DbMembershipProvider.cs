@@ -151,14 +151,7 @@ namespace EvneNo.Server.Data.Security
 
 		private bool IsValidPassword(string password)
 		{
-			if (password == null || password.Length < minRequiredPasswordLength)
-				return false;
-
-			int nonAlphanumeric = 0;
-			foreach (char c in password)
-				if (!char.IsLetterOrDigit(c))
-					nonAlphanumeric++;
-			return nonAlphanumeric >= minRequiredNonAlphanumericCharacters;
+			return MembershipHelper.MeetsPasswordRules(this, password);
 		}
 
 		private bool SetPassword(string userName, string password)

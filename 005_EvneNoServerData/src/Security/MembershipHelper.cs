@@ -26,6 +26,23 @@ namespace EvneNo.Server.Data.Security {
             return new List<string> { RoleAdministrator, RoleUser };
         }
 
+        /// <summary>
+        /// Whether the password meets the provider's rules: its length, non-alphanumeric characters and strength expression.
+        /// </summary>
+        public static bool MeetsPasswordRules(MembershipProvider provider, string password) {
+            if (password == null || password.Length < provider.MinRequiredPasswordLength)
+                return false;
+
+            int nonAlphanumeric = 0;
+            foreach (char c in password)
+                if (!char.IsLetterOrDigit(c))
+                    nonAlphanumeric++;
+            if (nonAlphanumeric < provider.MinRequiredNonAlphanumericCharacters)
+                return false;
+            return string.IsNullOrEmpty(provider.PasswordStrengthRegularExpression)
+                || System.Text.RegularExpressions.Regex.IsMatch(password, provider.PasswordStrengthRegularExpression);
+        }
+
         public static string AdminUserName {
             get { return ConfigHelper.GetCommonAppSettingsValue("AdminUserName", false); }
         }
