@@ -124,7 +124,7 @@ Public Class dialogs_scheduledayswindow_ascx
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Sub BuildCancelClickListener(ByVal ctrl As Global.Coolite.Ext.Web.ComponentListener)
-        ctrl.Handler = "#{daysWindow}.hide()"
+        ctrl.Handler = "#{dialog}.hide()"
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -21,7 +21,7 @@
 		</ext:Button>
 		<ext:Button runat="server" Text="Cancel">
 			<Listeners>
-				<Click Handler="#{daysWindow}.hide()" />
+				<Click Handler="#{dialog}.hide()" />
 			</Listeners>
 		</ext:Button>
 	</Buttons>
