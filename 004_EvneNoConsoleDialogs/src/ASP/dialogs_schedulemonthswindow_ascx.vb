@@ -115,7 +115,7 @@ Namespace Global.ASP
 
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControl__control11(__ctrl As Global.Coolite.Ext.Web.ComponentListener)
-            __ctrl.Handler = "#{monthsWindow}.hide()"
+            __ctrl.Handler = "#{dialog}.hide()"
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
