@@ -475,9 +475,18 @@ namespace EvneNo.Server.Data
             do
             {
                 this.BeginTransaction();
-                rowsDeleted = ExecuteNonQuery(deleteBatchSql);
+                try
+                {
+                    rowsDeleted = ExecuteNonQuery(deleteBatchSql);
+                }
+                catch
+                {
+                    this.RollbackTransaction();
+                    throw;
+                }
                 if (isStop != null && isStop())
                 {
+                    this.RollbackTransaction();
                     return false;
                 }
                 this.CommitTransaction();

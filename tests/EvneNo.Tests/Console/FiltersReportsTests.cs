@@ -25,8 +25,8 @@ namespace EvneNo.Tests.Console
 
         /// <summary>
         /// Imports, as the services do, into the site's database: endpoints AGENT-tag and HOST-tag,
-        /// four matches (Social Security Numbers counted 2 in C:\tag\a.txt and 3 in C:\tag\b.txt on AGENT, 1 in
-        /// D:\tag\x.doc on HOST; a Credit Card Number counted 1 in C:\tag\a.txt) and three log lines of AGENT (Error
+        /// five matches (Social Security Numbers counted 2 in C:\tag\a.txt and 3 in C:\tag\b.txt on AGENT, 1 in
+        /// D:\tag\x.doc on HOST; a Credit Card Number counted 1 in C:\tag\a.txt; a Mother's Maiden Name in D:\tag\x.doc) and three log lines of AGENT (Error
         /// 2024-01-02, Error 2024-01-05, Debug 2024-01-06).
         /// </summary>
         private void Import()
@@ -42,7 +42,7 @@ INSERT INTO locations VALUES (1, 1, 'C:\{0}\a.txt', NULL, NULL, NULL, 1, NULL, N
   (2, 1, 'C:\{0}\b.txt', NULL, NULL, NULL, 1, NULL, NULL, 9, NULL, 'L2-{0}'), (3, 2, 'D:\{0}\x.doc', NULL, NULL, NULL, 1, NULL, NULL, 9, NULL, 'L3-{0}');
 CREATE TABLE matches (matchid integer, locationid integer, match text, identitytype integer, instances integer, matchdistinctid text);
 INSERT INTO matches VALUES (1, 1, '123-45-6789', 1, 2, 'M1'), (2, 1, '4111111111111111', 2, 1, 'M2'), (3, 2, '987-65-4320', 1, 3, 'M3'),
-  (4, 3, '987-65-4321', 1, 1, 'M4');
+  (4, 3, '987-65-4321', 1, 1, 'M4'), (5, 3, 'Smith', 11, 1, 'M5');
 CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime text, actiontype integer);", tag), Guid.NewGuid(), "bob", "AGENT-" + tag, 7,
                 "2024-01-02 10:00:00,Error,disk full\r\n2024-01-05 10:00:00,Error,disk error\r\n2024-01-06 10:00:00,Debug,step 1\r\n");
         }
@@ -219,6 +219,8 @@ CREATE TABLE actions (locationdistinctid text, matchdistinctid text, actiontime 
             Assert.Contains("<slice title=\"AGENT-" + tag + "\" url=\"Melviza.ChartInfo.Current.setRenderInfo('');\">2</slice>", Chart(client, drillDown, string.Empty));
             Assert.Equal(new[] { "AGENT-" + tag, "AGENT-" + tag, "HOST-" + tag }, Rows(client, "reportsControl$store", drillDown, string.Empty)
                 .Where(r => ((string)r["Endpoint"]).EndsWith(tag)).Select(r => (string)r["Endpoint"]).OrderBy(e => e));
+            Assert.Equal(new[] { "HOST-" + tag }, Rows(client, "reportsControl$store", ByType + "|" + TypeDrillDown + "|Mother's Maiden Name", string.Empty)
+                .Where(r => ((string)r["Endpoint"]).EndsWith(tag)).Select(r => (string)r["Endpoint"]));
 
             // the log report's own select, sorted by a column mapped to its expression
             Assert.Equal(new[] { "step 1", "disk error", "disk full" }, Rows(client, "reportsControl$store", LogByDay, string.Empty, "sort", "Timestamp", "dir", "DESC")

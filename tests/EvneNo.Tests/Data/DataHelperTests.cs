@@ -102,6 +102,30 @@ namespace EvneNo.Tests.Data
         }
 
         [Fact]
+        public void BatchDeleteThatIsStoppedRollsBackItsBatchAndEndsItsTransaction()
+        {
+            var prefix = "batch " + Guid.NewGuid() + " ";
+            using (var db = new DataHelper())
+            {
+                for (int i = 1; i <= 3; i++)
+                    Insert(db, DbSchema.Endpoints, DbSchema.Endpoints.Name, prefix + i);
+                var endpoints = new SqlSelect(DbSchema.Endpoints);
+                endpoints.AddField(DbSchema.Endpoints.Id);
+                endpoints.Where.Add(DbSchema.Endpoints.Name, SqlComparisonOperator.Like, prefix + "%");
+                var count = new SqlSelect(DbSchema.Endpoints);
+                count.Fields.Add(new SqlAggregateField(DbSchema.Endpoints.Id, SqlAggregateFieldType.Count));
+                count.Where.Add(DbSchema.Endpoints.Name, SqlComparisonOperator.Like, prefix + "%");
+
+                Assert.False(db.DeleteInBatches(endpoints, 2, DbSchema.Endpoints, "Id", () => true));
+                Assert.Null(db.Transaction);
+                Assert.Equal(3, db.ExecuteIntScalar(count));
+
+                Assert.True(db.DeleteInBatches(endpoints, 2, DbSchema.Endpoints, "Id", () => false));
+                Assert.Equal(0, db.ExecuteIntScalar(count));
+            }
+        }
+
+        [Fact]
         public void InitializeDbRunsTheRegeneratorsUntilTheDatabaseIsInitialized()
         {
             var notInitialized = new SqlSelect(DbSchema.VersionInfo);
