@@ -69,7 +69,7 @@ namespace EvneNo.Console.Processing.Reports
                     var tmpSql = reader.GetNString(index);
                     if (string.IsNullOrEmpty(tmpSql))
                         return null;
-                    tmpSql = SqlTokenizer.Replace(tmpSql, "DRILLDOWN", nodeData.DrillDownOn?.Replace("'", "''"));
+                    tmpSql = SqlTokenizer.Replace(tmpSql, "DRILLDOWN", StringProcessors.EscapeForSql(nodeData.DrillDownOn ?? string.Empty));
                     return tmpSql;
                 };
                 string sql;
